@@ -1,0 +1,11 @@
+''' <summary>
+''' None = 0 is what an unassigned DataType variable holds.
+''' </summary>
+Public Enum DataType
+    None = 0
+    Game = 1
+    List = 2
+    OnGame = 3
+    NextGame = 4
+    TabletControl = 5
+End Enum
