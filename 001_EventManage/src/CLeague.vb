@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports System.Windows.Forms.VisualStyles
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports Microsoft.VisualBasic.PowerPacks

@@ -188,10 +188,10 @@ Public Class RemoteServer
         If SetDataTypeDelegate IsNot Nothing AndAlso Not UDPListenerEnd Then
             Dim message As String = owner.Invoke(SetDataTypeDelegate, info.Type, info.Parm)
             Try
-                If sc.Item(info.ConnectWord) Is Nothing Then
+                If sc(info.ConnectWord) Is Nothing Then
                     Log("sc_RaiseGetEvent:リモートが見つかりません" & vbCrLf & info.ConnectWord, "RemoteServer", False, Nothing)
                 Else
-                    sc.Item(info.ConnectWord).Invoke(info.Type, message)
+                    sc(info.ConnectWord).Invoke(info.Type, message)
                 End If
             Catch ex As Exception
                 Log("sc_RaiseGetEvent:" & ex.Message, "RemoteServer", False, ex)

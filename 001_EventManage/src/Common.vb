@@ -4,7 +4,7 @@ Public Module Common
     ''' <summary>
     ''' The folder of the executable, without a trailing backslash.
     ''' </summary>
-    Public AppDir As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+    Public AppDir As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
     Public ConfigDir As String
     Private Const FileName As String = "main.cfg"
     Public Const PassCfg As String = "pass.cfg"
@@ -115,6 +115,11 @@ Public Module Common
             None
             ChiefOnly
             ChiefLine
+        End Enum
+        Public Enum AwardType
+            None
+            WORD
+            Elravan
         End Enum
         Public Enum AutoWay
             PrintOnly = -1

@@ -7,6 +7,8 @@ Public Class EventClass
 
     Private name, shortname As String
     Public type As Long
+    ''' <summary>団体戦の種目のtype(シングルスは1、ダブルスは2)</summary>
+    Public Const TYPE_TEAM As Long = 0
     Private numbers As List(Of Long)
     Public rallypoint As Boolean
     Public PlayMethod As PMType
@@ -216,6 +218,12 @@ Public Class PM_League
         End Get
     End Property
 
+    Default ReadOnly Property Item(ByVal key As String) As PM_LeagueBlock
+        Get
+            Return block(key)
+        End Get
+    End Property
+
     Friend ReadOnly Property PointStr(ByVal key As String) As String
         Get
             ' Unlike block(key), a missing key throws here.
@@ -327,7 +335,7 @@ Public Class TeamGameFormat
         End If
     End Sub
 
-    Property Point(ByVal i As Integer) As Integer
+    Default Property Point(ByVal i As Integer) As Integer
         Get
             ' An out-of-range index reads as 0 (or "0" for the string properties), and writes to
             ' it are ignored.

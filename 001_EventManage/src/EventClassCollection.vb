@@ -60,7 +60,7 @@ Public Class EventClassCollection
     ''' <summary>
     ''' An unknown key gives Nothing rather than an error.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal key As String) As EventClass
+    Default Public ReadOnly Property Item(ByVal key As String) As EventClass
         Get
             If Items.Contains(key) Then
                 Return CType(Items.Item(key), EventClass)

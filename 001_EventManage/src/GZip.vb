@@ -196,7 +196,7 @@ Public Class GZip
     ''' <remarks></remarks>
     Public Sub New(ByVal zipFile As String, ByVal zip As Boolean)
         'Zipファイルをストリームとしてオープン
-        baseStream = New FileStream(zipFile, CInt(IIf(zip, System.IO.FileMode.Create, System.IO.FileMode.Open)))
+        baseStream = New FileStream(zipFile, CType(IIf(zip, System.IO.FileMode.Create, System.IO.FileMode.Open), FileMode))
         baseStream.Seek(0, SeekOrigin.Begin)
         md5 = New MD5CryptoServiceProvider()
     End Sub

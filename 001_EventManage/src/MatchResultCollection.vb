@@ -507,7 +507,7 @@ Public Class MatchResultCollection
 			wdwLeagueType.Clear()
 			dLeaguePoint.Clear()
 			dLeagueSet.Clear()
-			Dim ec() As EventClass = eccMain(False, 0)
+			Dim ec() As EventClass = eccMain.Values(False, 0)
 			For i As Integer = 0 To ec.Length - 1
 				Dim eve As EventClass = ec(i)
 				Dim lg As PM_League = Nothing

@@ -109,7 +109,7 @@ Public Class ConfigClear
                     EventManageMain.Entrants.ReadConfig()
                     EventManageMain.EventClasses.ReadConfig(EventManageMain.Entrants)
                     mrc.ReadConfig(EventManageMain.EventClasses)
-                    mrc.AddLeagueDecision(False, key, "")
+                    mrc.AddLeagueDecision(False, key, "", Nothing)
                     mrc.WriteConfig2()
                 End If
                 DeleteFolderFile(Common.EventDir & "\result", key)

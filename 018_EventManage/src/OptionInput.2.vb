@@ -73,11 +73,11 @@ Partial Public Class OptionInput
                     rbAutoLeagueCourtMain.Checked = True
                 Case Common.SystemSetting.AutoWay.Court
                     rbAutoCourtMain.Checked = True
-                Case Common.SystemSetting.AutoWay.Timetable
+                Case Common.SystemSetting.AutoWay.Order
                     rbAutoTimetableMain.Checked = True
-                Case Common.SystemSetting.AutoWay.AreaPair
+                Case Common.SystemSetting.AutoWay.PrintOnly
                     rbAutoPossibleMain.Checked = True
-                Case Common.SystemSetting.AutoWay.Hand
+                Case Common.SystemSetting.AutoWay.None
                     rbAutoHandMain.Checked = True
             End Select
             Select Case .TTAutoWay(1)
@@ -85,46 +85,46 @@ Partial Public Class OptionInput
                     rbAutoLeagueCourtSub.Checked = True
                 Case Common.SystemSetting.AutoWay.Court
                     rbAutoCourtSub.Checked = True
-                Case Common.SystemSetting.AutoWay.Timetable
+                Case Common.SystemSetting.AutoWay.Order
                     rbAutoTimetableSub.Checked = True
-                Case Common.SystemSetting.AutoWay.AreaPair
+                Case Common.SystemSetting.AutoWay.PrintOnly
                     rbAutoPossibleSub.Checked = True
-                Case Common.SystemSetting.AutoWay.Hand
+                Case Common.SystemSetting.AutoWay.None
                     rbAutoHandSub.Checked = True
             End Select
 
             Select Case .UmpireSet(0)
-                Case Common.SystemSetting.UmpireSetWay.LoserChiefUmpire
+                Case Common.SystemSetting.UmpireSetWay.LoserChief
                     rbUmpireSetLoserChiefMain.Checked = True
-                Case Common.SystemSetting.UmpireSetWay.LoserLineJudge
+                Case Common.SystemSetting.UmpireSetWay.LoserLine
                     rbUmpireSetLoserLineMain.Checked = True
-                Case Common.SystemSetting.UmpireSetWay.LoserWinner
+                Case Common.SystemSetting.UmpireSetWay.LoserWiner
                     rbUmpireSetLoserWinnerMain.Checked = True
                 Case Common.SystemSetting.UmpireSetWay.None
                     rbUmpireSetNoneMain.Checked = True
             End Select
             Select Case .UmpireCheck(0)
-                Case Common.SystemSetting.AutoUmpireCheckWay.ChiefUmpire
+                Case Common.SystemSetting.AutoUmpireCheckWay.ChiefOnly
                     rbUmpireCheckChiefMain.Checked = True
-                Case Common.SystemSetting.AutoUmpireCheckWay.LineJudege
+                Case Common.SystemSetting.AutoUmpireCheckWay.ChiefLine
                     rbUmpireCheckLineMain.Checked = True
                 Case Common.SystemSetting.AutoUmpireCheckWay.None
                     rbUmpireCheckNoneMain.Checked = True
             End Select
             Select Case .UmpireSet(1)
-                Case Common.SystemSetting.UmpireSetWay.LoserChiefUmpire
+                Case Common.SystemSetting.UmpireSetWay.LoserChief
                     rbUmpireSetLoserChiefSub.Checked = True
-                Case Common.SystemSetting.UmpireSetWay.LoserLineJudge
+                Case Common.SystemSetting.UmpireSetWay.LoserLine
                     rbUmpireSetLoserLineSub.Checked = True
-                Case Common.SystemSetting.UmpireSetWay.LoserWinner
+                Case Common.SystemSetting.UmpireSetWay.LoserWiner
                     rbUmpireSetLoserWinnerSub.Checked = True
                 Case Common.SystemSetting.UmpireSetWay.None
                     rbUmpireSetNoneSub.Checked = True
             End Select
             Select Case .UmpireCheck(1)
-                Case Common.SystemSetting.AutoUmpireCheckWay.ChiefUmpire
+                Case Common.SystemSetting.AutoUmpireCheckWay.ChiefOnly
                     rbUmpireCheckChiefSub.Checked = True
-                Case Common.SystemSetting.AutoUmpireCheckWay.LineJudege
+                Case Common.SystemSetting.AutoUmpireCheckWay.ChiefLine
                     rbUmpireCheckLineSub.Checked = True
                 Case Common.SystemSetting.AutoUmpireCheckWay.None
                     rbUmpireCheckNoneSub.Checked = True

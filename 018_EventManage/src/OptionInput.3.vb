@@ -43,33 +43,33 @@ Partial Public Class OptionInput
             ' Index 0 takes the Main buttons and index 1 the Sub buttons. With one button checked
             ' per group, exactly one of these assignments runs; if none is checked, the previous
             ' value is kept.
-            If rbAutoPossibleMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.Possible
-            If rbAutoHandMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.Hand
-            If rbAutoTimetableMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.Timetable
+            If rbAutoPossibleMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.PrintOnly
+            If rbAutoHandMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.None
+            If rbAutoTimetableMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.Order
             If rbAutoCourtMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.Court
-            If rbAutoLeagueCourtMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.LeaueCourt
-            If rbAutoPossibleSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.Possible
-            If rbAutoHandSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.Hand
-            If rbAutoTimetableSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.Timetable
+            If rbAutoLeagueCourtMain.Checked Then .TTAutoWay(0) = SystemSetting.AutoWay.LeagueCourt
+            If rbAutoPossibleSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.PrintOnly
+            If rbAutoHandSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.None
+            If rbAutoTimetableSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.Order
             If rbAutoCourtSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.Court
-            If rbAutoLeagueCourtSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.LeaueCourt
+            If rbAutoLeagueCourtSub.Checked Then .TTAutoWay(1) = SystemSetting.AutoWay.LeagueCourt
 
             ' Umpire set and check ways follow the same rule: one checked button per group decides
             ' the value, and index 0 is Main, index 1 is Sub.
-            If rbUmpireSetLoserWinnerMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.LoserUver
-            If rbUmpireSetLoserChiefMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.LoserChiefUmpire
-            If rbUmpireSetLoserLineMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.LoserLineUmpire
-            If rbUmpireSetNoneMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.NoSet
-            If rbUmpireCheckChiefMain.Checked Then .UmpireCheck(0) = SystemSetting.AutoUmpireCheckWay.ChiefUmpire
-            If rbUmpireCheckLineMain.Checked Then .UmpireCheck(0) = SystemSetting.AutoUmpireCheckWay.LineUmpire
-            If rbUmpireCheckNoneMain.Checked Then .UmpireCheck(0) = SystemSetting.AutoUmpireCheckWay.NoSet
-            If rbUmpireSetLoserWinnerSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.LoserUver
-            If rbUmpireSetLoserChiefSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.LoserChiefUmpire
-            If rbUmpireSetLoserLineSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.LoserLineUmpire
-            If rbUmpireSetNoneSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.NoSet
-            If rbUmpireCheckChiefSub.Checked Then .UmpireCheck(1) = SystemSetting.AutoUmpireCheckWay.ChiefUmpire
-            If rbUmpireCheckLineSub.Checked Then .UmpireCheck(1) = SystemSetting.AutoUmpireCheckWay.LineUmpire
-            If rbUmpireCheckNoneSub.Checked Then .UmpireCheck(1) = SystemSetting.AutoUmpireCheckWay.NoSet
+            If rbUmpireSetLoserWinnerMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.LoserWiner
+            If rbUmpireSetLoserChiefMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.LoserChief
+            If rbUmpireSetLoserLineMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.LoserLine
+            If rbUmpireSetNoneMain.Checked Then .UmpireSet(0) = SystemSetting.UmpireSetWay.None
+            If rbUmpireCheckChiefMain.Checked Then .UmpireCheck(0) = SystemSetting.AutoUmpireCheckWay.ChiefOnly
+            If rbUmpireCheckLineMain.Checked Then .UmpireCheck(0) = SystemSetting.AutoUmpireCheckWay.ChiefLine
+            If rbUmpireCheckNoneMain.Checked Then .UmpireCheck(0) = SystemSetting.AutoUmpireCheckWay.None
+            If rbUmpireSetLoserWinnerSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.LoserWiner
+            If rbUmpireSetLoserChiefSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.LoserChief
+            If rbUmpireSetLoserLineSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.LoserLine
+            If rbUmpireSetNoneSub.Checked Then .UmpireSet(1) = SystemSetting.UmpireSetWay.None
+            If rbUmpireCheckChiefSub.Checked Then .UmpireCheck(1) = SystemSetting.AutoUmpireCheckWay.ChiefOnly
+            If rbUmpireCheckLineSub.Checked Then .UmpireCheck(1) = SystemSetting.AutoUmpireCheckWay.ChiefLine
+            If rbUmpireCheckNoneSub.Checked Then .UmpireCheck(1) = SystemSetting.AutoUmpireCheckWay.None
 
 
             .AutoTermMain = txtAutoTermMain.Value
