@@ -155,7 +155,7 @@ Public Class LeagueList
 
         ' Returning False here can leave earlier blocks already filled, because restoring stops at
         ' the first saved block key that has no panel.
-        For Each glb In gpl.Items.Values
+        For Each glb In gpl.Items
             If Not lvpc.ContainsKey(glb.Key) Then
                 Return False
             End If

@@ -1,4 +1,4 @@
-Imports EventClassSetting.EventManage
+Imports EventManage
 
 Public Class TornamentPanel
     Public Class TornamentTextBox

@@ -228,7 +228,7 @@ Public Class TornamentPanelControl
     Public Sub SetContent(ByVal classname As String)
 
         'returnオブジェクト：GamePairsTournamentのList属性しかいれないこと！！
-        Dim ret As GamePairTornament = CType(GamePair.GetList(classname, EventClass.PMType.Undefined), GamePairTornament)
+        Dim ret As GamePairTornament = CType(GamePair.GetList(classname, EventClass.PMType.Tornament), GamePairTornament)
         If ret Is Nothing Then Exit Sub
         Dim md As Object() = PacksCollection.Item(1)
         For Each pk As GamePairTornamentPack In ret.Items
@@ -301,7 +301,7 @@ Public Class TornamentPanelControl
     Public Sub SaveTornament(ByVal classname As String)
         ' Existing pairs for the class are removed first, so the saved set matches only what the
         ' panel now shows.
-        GamePair.Remove(classname, EventClass.PMType.Undefined)
+        GamePair.Remove(classname, EventClass.PMType.Tornament)
 
         For Each pk As Pack In PacksCollection.Item(1)
             Dim tag1 As Object = Nothing
