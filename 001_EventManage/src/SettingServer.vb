@@ -221,7 +221,7 @@ Public Class RemoteSettingServer
     Private Sub sc_RaiseGetEvent(ByVal info As ClientInformation) Handles ssRemote.RaiseGetEvent
         If GetData IsNot Nothing AndAlso Not MyBase.UDPListenerEnd Then
             Dim txt As String = ""
-            If info.Type <> DataType.OnGame Then txt = CStr(owner.Invoke(GetData, New Object() {info.Type, info.Parm}))
+            If CType(info.Type, DataMatchType) <> DataMatchType.GamePair Then txt = CStr(owner.Invoke(GetData, New Object() {CType(info.Type, DataMatchType), info.Parm}))
             Dim rc As SettingClient = CType(Activator.GetObject(GetType(SettingClient), info.ConnectWord), SettingClient)
             Try
                 Select Case CType(info.Type, DataMatchType)
@@ -230,7 +230,7 @@ Public Class RemoteSettingServer
                     Case DataMatchType.EventClass
                         rc.ReturnEventClass(ReadConfFile(txt))
                     Case DataMatchType.GamePair
-                        rc.ReturnGamePair(CType(owner.Invoke(GetArrData, New Object() {info.Type, info.Parm}), GamePairInformation()))
+                        rc.ReturnGamePair(CType(owner.Invoke(GetArrData, New Object() {CType(info.Type, DataMatchType), info.Parm}), GamePairInformation()))
                     Case DataMatchType.Allowance
                         rc.ReturnAllowance(CType(IIf(txt = "Yes", System.Windows.Forms.DialogResult.Yes, System.Windows.Forms.DialogResult.No), System.Windows.Forms.DialogResult))
                 End Select

@@ -82,14 +82,14 @@ Public Class MatchSetting
         Dim ec As EventClass = CType(ComboBox1.SelectedItem, EventClass)
 
         Select Case ec.PlayMethod
-            Case EventClass.PMType.pmLeague
+            Case EventClass.PMType.League
                 'ここに自動組み合わせを実施する      
                 lvpc.AutoSet(mlv.Items)
                 mlv.Items.Clear()
-            Case EventClass.PMType.pmTornament
+            Case EventClass.PMType.Tornament
                 tpc.AutoSet(mlv.Items, ec.key)
                 mlv.Items.Clear()
-            Case EventClass.PMType.pmLeagueTornament
+            Case EventClass.PMType.LeageTornament
                 If TabControl1.SelectedTab.Name = "LeagueTab" Then
                     lvpc.AutoSet(mlvl.Items)
                     mlvl.Items.Clear()
@@ -98,7 +98,7 @@ Public Class MatchSetting
                     tpc.AutoSet(mlvt)
                     mlvt.Items.Clear()
                 End If
-            Case EventClass.PMType.pmLeagueLeague
+            Case EventClass.PMType.LeagueLeague
                 If TabControl1.SelectedTab.Name = "LeagueTab" Then
                     lvpc.AutoSet(mlvl.Items)
                     mlvl.Items.Clear()
@@ -134,8 +134,9 @@ Public Class MatchSetting
     End Sub
 
     Private Sub MatchSetting_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing the form always goes through the same save path as the back button.
-        Button2_Click(Nothing, Nothing)
+        ' Closing the form goes through the same save path as the back button, unless that button
+        ' already ran it (it leaves the form disabled until its OK closes the form).
+        If Me.Enabled Then Button2_Click(Nothing, Nothing)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -178,6 +179,7 @@ Public Class MatchSetting
         ' rssServer is Nothing when networking is off or when Open failed.
         If Not rssServer Is Nothing Then
             rssServer.Close()
+            rssServer = Nothing
         End If
 
         lbl.Text = "組み合わせ編集を行ったらタイムテーブル編集を行ってください" & ControlChars.CrLf & "タイムテーブルが不要な場合はタイムテーブル編集を実施せずに結果入力を行ってください"
@@ -203,14 +205,14 @@ Public Class MatchSetting
         Dim ec As EventClass = CType(ComboBox1.SelectedItem, EventClass)
 
         Select Case ec.PlayMethod
-            Case EventClass.PMType.pmLeague
+            Case EventClass.PMType.League
                 SaveLeagueList(ec.key, lvpc)
-            Case EventClass.PMType.pmTornament
+            Case EventClass.PMType.Tornament
                 SaveTornament(ec.key)
-            Case EventClass.PMType.pmLeagueTornament
+            Case EventClass.PMType.LeageTornament
                 SaveTornament(ec.key)
                 SaveLeagueList(ec.key, lvpc)
-            Case EventClass.PMType.pmLeagueLeague
+            Case EventClass.PMType.LeagueLeague
                 SaveLeagueList(ec.key, lvpc)
                 ' The second league of a league-league event is stored under the class key with
                 ' "-@" appended.
@@ -279,7 +281,7 @@ Public Class MatchSetting
             tpc = Nothing
 
             Select Case ec.PlayMethod
-                Case EventClass.PMType.pmLeague, EventClass.PMType.pmTornament
+                Case EventClass.PMType.League, EventClass.PMType.Tornament
                     Me.Controls.Add(Panel1)
                     With Panel1
                         .Top = Label1.Bottom + 15
@@ -287,7 +289,7 @@ Public Class MatchSetting
                         .Height = Me.ClientSize.Height - .Top
                     End With
                     TabControl1.Visible = False
-                    If ec.PlayMethod = EventClass.PMType.pmLeague Then
+                    If ec.PlayMethod = EventClass.PMType.League Then
                         lvpc = SetLeague(CType(ec.pm, PM_League), ec.type, mlv, ec.key)
                         If mlv.SetMember(ec, lvpc, "ダブルクリックで一番少ないブロックにセットされます") Then
                             CheckBox1.Checked = True
@@ -299,7 +301,7 @@ Public Class MatchSetting
                     End If
                     mlv.Visible = True
 
-                Case EventClass.PMType.pmLeagueTornament, EventClass.PMType.pmLeagueLeague
+                Case EventClass.PMType.LeageTornament, EventClass.PMType.LeagueLeague
                     mlv.Visible = False
                     ' Tag is raised around the index change so TabControl1_SelectedIndexChanged
                     ' exits at once.
@@ -338,7 +340,7 @@ Public Class MatchSetting
 
     Private Function SetTornament(ByVal cnt As Integer, ByVal ec As EventClass, ByVal pmt As PM_Tornament, ByVal m As EventClassSetting.MemberListView) As EventClassSetting.TornamentPanelControl
         ' The bracket gets True only for the Repercussion tournament type.
-        tpc = New EventClassSetting.TornamentPanelControl(cnt, CBool(IIf(pmt.type = PM_Tornament.TornamentType.Repercussion, True, False)))
+        tpc = New EventClassSetting.TornamentPanelControl(cnt, CBool(IIf(pmt.type = PM_Tornament.TornamentType.Bronze, True, False)))
 
         tpc.SetPos(Panel1, 0, 0)
 
@@ -382,7 +384,7 @@ Public Class MatchSetting
 
         If TabControl1.SelectedTab.Name = "LeagueTab" Then
 
-            If ec.PlayMethod = EventClass.PMType.pmLeagueTornament Then
+            If ec.PlayMethod = EventClass.PMType.LeageTornament Then
                 SaveTornament(ec.key)
             Else
                 SaveLeagueList(ec.key & "-@", lvpc2)
@@ -420,9 +422,9 @@ Public Class MatchSetting
             ' finalists gives 5.
             Dim cnt As Long = IIf(ec.MemberCount < pml.getFinalistCount(), ec.MemberCount, pml.getFinalistCount)
 
-            If ec.PlayMethod = EventClass.PMType.pmLeagueTornament Then
+            If ec.PlayMethod = EventClass.PMType.LeageTornament Then
                 mlvt.SetFinalistMember(ec, SetTornament(cnt, ec, CType(ec.pm(0), PM_Tornament), mlvt), "ダブルクリックでシード順にセットされます")
-            ElseIf ec.PlayMethod = EventClass.PMType.pmLeagueLeague Then
+            ElseIf ec.PlayMethod = EventClass.PMType.LeagueLeague Then
                 lvpc2 = SetLeague(CType(ec.pm(0), PM_League), ec.type, mlvt, ec.key & "-@")
                 mlvt.SetFinalistMember(ec, lvpc2, "ダブルクリックで一番少ないブロックにセットされます")
             End If
@@ -490,18 +492,18 @@ Public Class MatchSetting
         Dim ec As EventClass = CType(ComboBox1.SelectedItem, EventClass)
 
         Select Case ec.PlayMethod
-            Case EventClass.PMType.pmLeague
+            Case EventClass.PMType.League
                 'ここに組み合わせクリアを実施する      
                 lvpc.RemoveAllItem()
-            Case EventClass.PMType.pmTornament
+            Case EventClass.PMType.Tornament
                 tpc.ClearContent()
-            Case EventClass.PMType.pmLeagueTornament
+            Case EventClass.PMType.LeageTornament
                 If TabControl1.SelectedTab.Name = "LeagueTab" Then
                     lvpc.RemoveAllItem()
                 Else
                     tpc.ClearContent()
                 End If
-            Case EventClass.PMType.pmLeagueLeague
+            Case EventClass.PMType.LeagueLeague
                 If TabControl1.SelectedTab.Name = "LeagueTab" Then
                     lvpc.RemoveAllItem()
                 Else
@@ -562,7 +564,7 @@ Public Class MatchSetting
         If Not EdittedClass.ContainsKey(cls) Then
             ' Data for a second league key (class & "-@") is accepted when its base class is
             ' locked. Any other type must match a locked key exactly.
-            If type <> EventClass.PMType.pmLeague OrElse Not EdittedClass.ContainsKey(cls.Replace("-@", "")) Then
+            If type <> EventClass.PMType.League OrElse Not EdittedClass.ContainsKey(cls.Replace("-@", "")) Then
                 MsgBox("組み合わせ編集クライアントからのデータを受信しましたが編集が許可されていない種目でした", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "注意")
                 Exit Sub
             End If
@@ -580,11 +582,11 @@ Public Class MatchSetting
                 Return EventDir & "\Entrant.cfg"
             Case DataMatchType.EventClass
                 Return EventDir & "\EventClass.cfg"
-            Case DataMatchType.CreationData
+            Case DataMatchType.GamePair
                 Return EventDir & "\Entrant.cfg"
             ' The first caller claims the class and gets "Yes". Later callers get "No" until
             ' ReleaseClass or a combo change removes the key.
-            Case DataMatchType.GetEditAllow
+            Case DataMatchType.Allowance
                 If EdittedClass.ContainsKey(cls) Then
                     Return "No"
                 End If
@@ -597,28 +599,28 @@ Public Class MatchSetting
     Private Function ReturnArrData(ByVal type As DataMatchType, ByVal cls As String) As GamePairInformation()
         Dim ary As New List(Of GamePairInformation)
         Select Case type
-            Case DataMatchType.CreationData
+            Case DataMatchType.GamePair
                 'EventMainのロード時に収集に必要なデータを返す
 
                 'ベース種目はリーグリスト
-                If SettingCommon.GamePair.Contains(cls, EventClass.PMType.pmLeague) Then
-                    ary.Add(New GamePairInformation(EventClass.PMType.pmLeague, cls, SettingCommon.GamePair.GetLeagueString(cls)))
+                If SettingCommon.GamePair.Contains(cls, EventClass.PMType.League) Then
+                    ary.Add(New GamePairInformation(EventClass.PMType.League, cls, SettingCommon.GamePair.GetLeagueString(cls)))
                 End If
 
                 '決勝種目は決勝進出者
-                If SettingCommon.GamePair.Contains(cls & "-@", EventClass.PMType.pmLeague) Then
-                    ary.Add(New GamePairInformation(EventClass.PMType.pmLeague, cls & "-@", SettingCommon.GamePair.GetLeagueString(cls & "-@")))
+                If SettingCommon.GamePair.Contains(cls & "-@", EventClass.PMType.League) Then
+                    ary.Add(New GamePairInformation(EventClass.PMType.League, cls & "-@", SettingCommon.GamePair.GetLeagueString(cls & "-@")))
                 End If
 
                 'トーナメントリストはすべて取得
-                If SettingCommon.GamePair.Contains(cls, EventClass.PMType.pmTornament) Then
-                    ary.Add(New GamePairInformation(EventClass.PMType.pmTornament, cls, SettingCommon.GamePair.GetTornamentString(cls)))
+                If SettingCommon.GamePair.Contains(cls, EventClass.PMType.Tornament) Then
+                    ary.Add(New GamePairInformation(EventClass.PMType.Tornament, cls, SettingCommon.GamePair.GetTornamentString(cls)))
                 End If
 
                 ' Only the entries that exist are returned, so the array may be empty.
                 Return ary.ToArray
 
-            Case DataMatchType.Entrant, DataMatchType.EventClass, DataMatchType.GetEditAllow
+            Case DataMatchType.Entrant, DataMatchType.EventClass, DataMatchType.Allowance
                 'この関数では消去・返却の処理はない
         End Select
         ' Every type other than CreationData returns Nothing rather than an empty array.

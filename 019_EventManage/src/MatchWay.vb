@@ -99,7 +99,7 @@ Public Class MatchWay
                 ' builds a fresh grid.
                 TextBox22.Text = "1"
                 SetLeague(ec.type, ec.pm)
-            Case EventClass.PMType.TornamentLeague
+            Case EventClass.PMType.LeageTornament
                 GroupBox1.Visible = True
                 GroupBox2.Visible = True
                 GroupBox3.Visible = True
@@ -156,7 +156,7 @@ Public Class MatchWay
                         txtFinalLeagueSet.Text = setting.defaultgames
                     End If
                 End If
-            Case EventClass.PMType.FreeEdit
+            Case EventClass.PMType.none
                 GroupBox1.Visible = False
                 GroupBox2.Visible = False
                 GroupBox3.Visible = False
@@ -196,11 +196,11 @@ Public Class MatchWay
             TextBox13.Text = obj.games
             txtTornamentMaxPoint.Text = obj.maxpoint
             Select Case obj.type
-                Case PM_Tornament.TornamentType.TournamentDecision
+                Case PM_Tornament.TornamentType.Gold
                     RadioButton11.Checked = True
-                Case PM_Tornament.TornamentType.FinalAndThirdDecision
+                Case PM_Tornament.TornamentType.Bronze
                     RadioButton12.Checked = True
-                Case PM_Tornament.TornamentType.discretionaryDecision
+                Case PM_Tornament.TornamentType.Best
                     RadioButton13.Checked = True
                     TextBox11.Text = obj.rank
                     TextBox11.ReadOnly = False
@@ -254,7 +254,7 @@ Public Class MatchWay
                 Dim row As Integer
                 .Rows.Clear()
                 If obj.block.Count > 0 Then
-                    For Each b As PM_League.PM_LeagueBlock In obj.block.Values
+                    For Each b As PM_League.PM_LeagueBlock In obj.block
                         If type > 0 Then
                             row = .Rows.Add(b.name, b.entries, b.games, b.point, b.maxpoint, b.rank)
                         Else
@@ -276,11 +276,11 @@ Public Class MatchWay
                 End If
             End With
             Select Case obj.WinnerDecideWay
-                Case PM_League.WinnerDecideWayType.GameGetRatio
+                Case PM_League.WinnerDecideWayType.Rate
                     rbLeagueRankWay1.Checked = True
-                Case PM_League.WinnerDecideWayType.GameWonAndLost
+                Case PM_League.WinnerDecideWayType.Difference
                     rbLeagueRankWay2.Checked = True
-                Case PM_League.WinnerDecideWayType.GameWonAndLostAdv
+                Case PM_League.WinnerDecideWayType.ManyWin
                     rbLeagueRankWay3.Checked = True
             End Select
         End If
@@ -305,7 +305,7 @@ Public Class MatchWay
                 Dim rank As Double = CLng(TextBox11.Text)
                 ' Passes only when rank is a power of two. For example, 8 → 4 → 2 → 1 passes,
                 ' while 12 → 6 → 3 stops at 3 and is refused.
-                Do While rank Mod 2 = 0
+                Do While rank <> 0 AndAlso rank Mod 2 = 0
                     rank /= 2
                 Loop
                 If rank <> 1 Then
@@ -344,7 +344,7 @@ Public Class MatchWay
                 ec.pm = SaveTornament()
             Case EventClass.PMType.League
                 ec.pm = SaveLeague()
-            Case EventClass.PMType.TornamentLeague
+            Case EventClass.PMType.LeageTornament
                 ' Tournament first, league second. SetForm reads pm(0) as the tournament and pm(1)
                 ' as the league.
                 ec.pm = New Object() {SaveTornament(), SaveLeague()}
@@ -388,11 +388,11 @@ Public Class MatchWay
         p.rank = 1   '未使用
         ' rank keeps 1 unless the discretionary option is chosen.
         If RadioButton11.Checked Then
-            p.type = PM_Tornament.TornamentType.TournamentDecision
+            p.type = PM_Tornament.TornamentType.Gold
         ElseIf RadioButton12.Checked Then
-            p.type = PM_Tornament.TornamentType.FinalAndThirdDecision
+            p.type = PM_Tornament.TornamentType.Bronze
         ElseIf RadioButton13.Checked Then
-            p.type = PM_Tornament.TornamentType.discretionaryDecision
+            p.type = PM_Tornament.TornamentType.Best
             p.rank = TextBox11.Text
         End If
         p.UmpireTwice = cbUmpireTwice.Checked
@@ -402,11 +402,11 @@ Public Class MatchWay
         Dim pm As New PM_League
         pm.block_initial = TextBox22.Text
         If rbLeagueRankWay1.Checked Then
-            pm.WinnerDecideWay = PM_League.WinnerDecideWayType.GameGetRatio
+            pm.WinnerDecideWay = PM_League.WinnerDecideWayType.Rate
         ElseIf rbLeagueRankWay2.Checked Then
-            pm.WinnerDecideWay = PM_League.WinnerDecideWayType.GameWonAndLost
+            pm.WinnerDecideWay = PM_League.WinnerDecideWayType.Difference
         ElseIf rbLeagueRankWay3.Checked Then
-            pm.WinnerDecideWay = PM_League.WinnerDecideWayType.GameWonAndLostAdv
+            pm.WinnerDecideWay = PM_League.WinnerDecideWayType.ManyWin
         End If
         With DataGridView1
             For i As Long = 0 To .Rows.Count - 1
