@@ -34,6 +34,7 @@ Public Class LeagueCheck
         Controls.AddRange({btnReset, btnEach2, lp})
         FormBorderStyle = FormBorderStyle.FixedToolWindow
         ShowInTaskbar = False
+        StartPosition = FormStartPosition.Manual
         ClientSize = New Size(lp.Width, lp.Bottom)
     End Sub
 

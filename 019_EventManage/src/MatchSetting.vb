@@ -134,9 +134,8 @@ Public Class MatchSetting
     End Sub
 
     Private Sub MatchSetting_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing the form goes through the same save path as the back button, unless that button
-        ' already ran it (it leaves the form disabled until its OK closes the form).
-        If Me.Enabled Then Button2_Click(Nothing, Nothing)
+        ' Closing the form always goes through the same save path as the back button.
+        Button2_Click(Nothing, Nothing)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -189,6 +188,10 @@ Public Class MatchSetting
     End Sub
 
     Private Sub fclose(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The back button has already saved, so closing doesn't run it again; Mono closes only an
+        ' enabled form.
+        RemoveHandler Me.FormClosing, AddressOf MatchSetting_FormClosing
+        Me.Enabled = True
         Me.Close()
     End Sub
 

@@ -341,5 +341,18 @@ Namespace Microsoft.VisualBasic.PowerPacks
             Dim s = ShapeAt(e.Location)
             If s IsNot Nothing Then s.OnDoubleClick(e)
         End Sub
+
+        ' The shapes lie beneath the other controls of the same parent, also those added later
+        ' (such as the bracket's name boxes), since a sibling drawn under this container is hidden.
+        Private _host As Control
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If _host IsNot Nothing Then RemoveHandler _host.ControlAdded, AddressOf SiblingAdded
+            _host = Parent
+            If _host IsNot Nothing Then AddHandler _host.ControlAdded, AddressOf SiblingAdded : SendToBack()
+        End Sub
+        Private Sub SiblingAdded(sender As Object, e As ControlEventArgs)
+            SendToBack()
+        End Sub
     End Class
 End Namespace
