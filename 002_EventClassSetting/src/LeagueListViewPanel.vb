@@ -110,7 +110,8 @@ Public Class LeagueListViewPanel
     End Sub
 
     Friend Sub Clear()
-        For Each lvi As ListViewItem In PanelListView.Items
+        ' A copy is walked (as .NET's enumerator does itself); Mono's skips items removed meanwhile.
+        For Each lvi As ListViewItem In PanelListView.Items.Cast(Of ListViewItem).ToArray()
             mlv.AddMember(-1, lvi.Clone)
             PanelListView.Items.Remove(lvi)
         Next

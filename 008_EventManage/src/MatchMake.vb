@@ -17,13 +17,13 @@ Public Class MatchMake
 
         For Each ev As EventClass In EventClassSetting.SettingCommon.EventClasses.Values
             Select Case ev.PlayMethod
-                Case EventClass.PMType.Tournament
+                Case EventClass.PMType.Tornament
                     type = "トーナメント"
                 Case EventClass.PMType.League
                     type = "リーグ戦"
-                Case EventClass.PMType.Tournament_League
+                Case EventClass.PMType.LeageTornament
                     type = "予選リーグ・決勝トーナメント"
-                Case EventClass.PMType.League_League
+                Case EventClass.PMType.LeagueLeague
                     type = "予選リーグ・決勝リーグ"
                 Case Else
                     type = ""
@@ -51,7 +51,7 @@ Public Class MatchMake
             End If
 
             If Not ev.pm Is Nothing Then
-                If ev.PlayMethod = EventClass.PMType.Tournament_League OrElse ev.PlayMethod = EventClass.PMType.League_League Then
+                If ev.PlayMethod = EventClass.PMType.LeageTornament OrElse ev.PlayMethod = EventClass.PMType.LeagueLeague Then
                     ' Two-stage formats take the count from pm(1).
                     type = CType(ev.pm(1).blocks, String)
                 End If
