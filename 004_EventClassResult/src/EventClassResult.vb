@@ -1,6 +1,5 @@
 Imports EventManage
 Imports System.Windows.Forms
-Imports System.Speech
 
 Public Module EventClassResult
     Public EventClasses As EventManage.EventClassCollection = Nothing
@@ -9,6 +8,13 @@ Public Module EventClassResult
     Public MatchResults As EventManage.MatchResultCollection = Nothing
     Public TimeTableList As EventManage.TimeTableCollection = Nothing
     Public EventName, EventDate, Message As String
+    ''' <summary>
+    ''' The side of a match: the index of the left and the right team or player.
+    ''' </summary>
+    Public Enum Left_Type
+        LEFT_SIDE = 0
+        RIGHT_SIDE = 1
+    End Enum
     ''' <summary>
     ''' This also selects upload type 1 or 2, rather than 3 or 4, in UploadTimetable.
     ''' </summary>
@@ -48,11 +54,11 @@ Public Module EventClassResult
                 courtNo = courtNo + 1
                 If courtNo > iTmp Then courtNo = 1
 
-                ' Only the first iTmp entries, the first row, are marked Suspend and saved.
-                ' CheckOnGameUmpire searches Suspend matches for busy officials.
+                ' Only the first iTmp entries, the first row, are marked in play (OnGame) and saved.
+                ' CheckOnGameUmpire searches the games in play for busy officials.
                 If rowno < iTmp Then
                     If MatchResults.ContainsKey(ky.Key) Then
-                        MatchResults.Item(ky.Key).GameStat = MatchResult.GameStatus.Suspend
+                        MatchResults.Item(ky.Key).GameStat = MatchResult.GameStatus.OnGame
                         MatchResults.WriteResult(ky.Key)
                     End If
                     rowno += 1
@@ -93,7 +99,7 @@ Public Module EventClassResult
             '--- Courtファイルが存在しない場合 ---
             For i As Integer = 0 To iTmp - 1
                 ' The default is one group per court, keyed by its 0-based column index.
-                Court.Add(i, New CourtInfo({i}))
+                Court.Add(i, New CourtInfo(CStr(i)))
             Next
         Else
             Dim sr As System.IO.StreamReader = Nothing
@@ -130,7 +136,7 @@ Public Module EventClassResult
                 If Court.Count <> iTmp Then
                     Court.Clear()
                     For i As Integer = 0 To iTmp - 1
-                        Court.Add(i, New CourtInfo({i}))
+                        Court.Add(i, New CourtInfo(CStr(i)))
                     Next
                 End If
             Catch ex As Exception
@@ -168,7 +174,7 @@ Public Module EventClassResult
                 If Court.ContainsKey(col.Index) Then
                     col.CrtInfo = Court.Item(col.Index)
                 Else
-                    col.CrtInfo = New CourtInfo({col.Index})
+                    col.CrtInfo = New CourtInfo(CStr(col.Index))
                 End If
             Else
                 Court.Add(col.Index, col.CrtInfo)
@@ -360,7 +366,7 @@ EndResult:
 
     Public Function PrintScoreSheetStr(strGameno As String, ByVal iCourt As Integer, blSubarene As Boolean) As String
         ' Team events give no line. The class is the part of the game number before the first "-".
-        If EventClasses.Item(strGameno.Split("-")(0)).type = EventManage.EventClass.PMType.Team Then Return ""
+        If EventClasses.Item(strGameno.Split("-")(0)).type = EventManage.EventClass.TYPE_TEAM Then Return ""
 
         Dim ltmp As Integer = MatchResults.GetPlayers(strGameno, 0, True)
         Dim lrmp As Integer = MatchResults.GetPlayers(strGameno, 1, True)
@@ -467,7 +473,7 @@ EndResult:
     ''' <summary>
     ''' The result has one digit per name, grouped in pairs: left players, right players, umpires,
     ''' linesmen, e.g. "10/00/02/00". 1 (playing elsewhere) takes precedence over 2 or 3 (umpire or
-    ''' linesman in another Suspend match). 0 means free.
+    ''' linesman in another game in play). 0 means free.
     ''' </summary>
     Private Function CheckOnGame(ExceptGame As String, EntL As Entrant, EntR As Entrant, strUmpire() As String, strLinesman() As String) As String
         'EntLの選手名1,2、EntRの選手名1,2、ｱﾝﾊﾟｲﾔｰ1,2、ﾗｲﾝｽﾞﾏﾝ1,2でチェックかける
@@ -531,9 +537,9 @@ EndResult:
         'ByVal strExceptGame - チェック対象にしない試合
         If strEntrant Is Nothing OrElse strEntrant.Length = 0 Then Return New Integer(0) {}
 
-        ' Only Suspend matches count, and the excepted match is skipped by GameNo. Within each
+        ' Only games in play count, and the excepted match is skipped by GameNo. Within each
         ' slot pair, the umpire slot is checked before the linesman slot.
-        Dim suspensionGame() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.Suspend)
+        Dim suspensionGame() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
         Dim rtn(strEntrant.Length - 1) As Integer
         Array.Clear(rtn, 0, rtn.Length)
 
@@ -568,7 +574,7 @@ EndResult:
         Dim rtnValue(2) As Integer
         Dim tmp As String() = strGameno.Split("-"c)
         Dim cls As EventManage.EventClass = EventClasses.Item(tmp(0))
-        If cls.type = EventManage.EventClass.PMType.Team Then
+        If cls.type = EventManage.EventClass.TYPE_TEAM Then
             '['種目' + ゲームあたりの取得ポイント数] //団体戦の場合はゲーム数
             rtnValue(0) = 0
             rtnValue(1) = cls.TeamGame.Count
@@ -614,20 +620,20 @@ EndResult:
                     html &= "<td nowrap bgcolor='white'>"
                     Dim gs As MatchResult.GameStatus
                     If ky.Key = "" Then
-                        gs = MatchResult.GameStatus.NoGame
+                        gs = MatchResult.GameStatus.None
                     Else
                         gs = MatchResults.GetGameStat(ky.Key)
                     End If
                     Dim Fontcolor As String = "black"
-                    ' At start every key is black. Otherwise finished matches are grey, Suspend
-                    ' matches are blue, and empty slots (NoGame) and any other states are white.
+                    ' At start every key is black. Otherwise finished matches are grey, games
+                    ' in play are blue, empty slots are blank, and any other states are white.
                     If blStart = False Then
                         Select Case gs
-                            Case MatchResult.GameStatus.Win, MatchResult.GameStatus.Lose
+                            Case MatchResult.GameStatus.GameFinished, MatchResult.GameStatus.DropOut
                                 Fontcolor = "lightgrey"
-                            Case MatchResult.GameStatus.None, MatchResult.GameStatus.Ready, MatchResult.GameStatus.Draw
+                            Case MatchResult.GameStatus.None, MatchResult.GameStatus.NotStart, MatchResult.GameStatus.CantInput
                                 Fontcolor = "black"
-                            Case MatchResult.GameStatus.Suspend
+                            Case MatchResult.GameStatus.OnGame
                                 Fontcolor = "blue"
                             Case Else
                                 Fontcolor = "white"

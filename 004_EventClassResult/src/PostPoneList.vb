@@ -19,7 +19,7 @@ Public Class PostPoneList
 
         Dim ppal As New PostPonePlayerList
         For Each RefNo As Long In EventClasses(classname).Member
-            If MatchResults.IsGameExist(MatchResult.RankPoint, GamePair, classname, RefNo) Then
+            If MatchResults.IsGameExist(1, GamePair, classname, RefNo) Then
                 For Each ec As EventClass In EventClasses.Values(False, 2)
                     If ec.key <> classname Then
                         For Each mrkvp As KeyValuePair(Of String, MatchResult) In MatchResults.MatchResultInClass(ec.key, 0, False)
@@ -28,9 +28,9 @@ Public Class PostPoneList
                             For i As Integer = 0 To 1
                                 If ids(i) <> 0 Then
                                     Select Case MatchResults.GetGameStat(mrkvp.Key)
-                                        Case MatchResult.GameStatus.Normal,
-                                                MatchResult.GameStatus.WalkOver,
-                                                MatchResult.GameStatus.Retired
+                                        Case MatchResult.GameStatus.NotStart,
+                                                MatchResult.GameStatus.CantInput,
+                                                MatchResult.GameStatus.PostPone
                                             For j As Integer = 1 To 2
                                                 For k As Integer = 1 To 2
                                                     ' Blank names are skipped so that two empty slots
@@ -77,7 +77,7 @@ Public Class PostPoneList
             For i As Integer = 0 To ids.Length - 1
                 ' Holds for a player are released only once that player has no game left in this
                 ' class.
-                If ids(i) <> 0 AndAlso Not MatchResults.IsGameExist(MatchResult.RankPoint, GamePair, sp(0), ids(i)) Then
+                If ids(i) <> 0 AndAlso Not MatchResults.IsGameExist(1, GamePair, sp(0), ids(i)) Then
                     For j As Integer = 1 To 2
                         Dim key As String
                         key = Entrants(ids(i)).Value(j)(0)

@@ -69,9 +69,9 @@ Public Class DataGridViewCourtColumn
             For Each entry In DataGridView.Rows(i).Cells
                 If entry.Tag - 1 = Index Then
                     Dim sta = MatchResults.GetGameStat(entry.Value)
-                    If sta <> EventManage.MatchResult.GameStatus.GAME_COMPLETED AndAlso _
-                        sta <> EventManage.MatchResult.GameStatus.GAME_IN_CUE _
-                        AndAlso sta <> EventManage.MatchResult.GameStatus.MATCH_VIRTUAL_BYE Then
+                    If sta <> EventManage.MatchResult.GameStatus.GameFinished AndAlso _
+                        sta <> EventManage.MatchResult.GameStatus.OnGame _
+                        AndAlso sta <> EventManage.MatchResult.GameStatus.None Then
                         Return i
                     End If
                 End If

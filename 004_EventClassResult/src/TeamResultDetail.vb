@@ -1,6 +1,4 @@
 Imports System.ComponentModel
-Imports System.Speech
-Imports System.Speech.Recognition
 
 
 Public Class TeamResultDetail
