@@ -95,7 +95,7 @@ Public Class DropOutQry
                 Try
                     ' 棄権 is included so that matches the opponent already forfeited are rewritten
                     ' with both sides forfeited.
-                    For Each gstat As MatchResult.GameStatus In {MatchResult.GameStatus.未定, MatchResult.GameStatus.待機, MatchResult.GameStatus.試合中, MatchResult.GameStatus.棄権}
+                    For Each gstat As MatchResult.GameStatus In {MatchResult.GameStatus.CantInput, MatchResult.GameStatus.NotStart, MatchResult.GameStatus.OnGame, MatchResult.GameStatus.DropOut}
                         For Each mth As MatchResult In EventClassResult.MatchResults.GetMatchByStat(gstat)
                             ' ii 0 is the left slot and 1 the right, matching SetPoint's blLeft.
                             For ii As Integer = 0 To 1
@@ -113,16 +113,16 @@ Public Class DropOutQry
                                         ' Skip the match if this side or both sides (dropper 2)
                                         ' already forfeited. A match forfeited only by the
                                         ' opponent goes on and becomes a double forfeit.
-                                        If gstat = MatchResult.GameStatus.棄権 AndAlso (EventClassResult.MatchResults(mth.GameNo).dropper = ii OrElse EventClassResult.MatchResults(mth.GameNo).dropper = 2) Then Exit For ' 既に棄権
+                                        If gstat = MatchResult.GameStatus.DropOut AndAlso (EventClassResult.MatchResults(mth.GameNo).dropper = ii OrElse EventClassResult.MatchResults(mth.GameNo).dropper = 2) Then Exit For ' 既に棄権
 
                                         Dim dblResult()() As Integer = Nothing
-                                        If EventClassResult.EventClasses(EventClassResult.MatchResults(mth.GameNo).ClassName).type = EventClass.ClassType.団体連盟 Then
+                                        If EventClassResult.EventClasses(EventClassResult.MatchResults(mth.GameNo).ClassName).type = EventClass.TYPE_TEAM Then
                                             Dim ec As EventClass = EventClassResult.EventClasses(EventClassResult.MatchResults(mth.GameNo).ClassName)
                                             Dim t As New MatchTeamResult(mth.GameNo, ec.TeamGame)
                                             EventClassResult.MatchResults(mth.GameNo).TeamResult = t
                                             ReDim dblResult(ec.TeamGame.Count - 1)
                                             For jj As Integer = 0 To ec.TeamGame.Count - 1
-                                                Dim tresult = SetPoint({ec.TeamGame.Point(jj), ec.TeamGame.Games(jj)}, ii = 0, gstat = MatchResult.GameStatus.棄権)
+                                                Dim tresult = SetPoint({ec.TeamGame.Point(jj), ec.TeamGame.Games(jj)}, ii = 0, gstat = MatchResult.GameStatus.DropOut)
                                                 t.Items(jj).SetResult(tresult)
                                                 ' Half the games, rounded up, is the winning count:
                                                 ' 3 games give 2 and 4 give 2. The withdrawing side
@@ -133,7 +133,7 @@ Public Class DropOutQry
                                             t.WriteConfig()
                                             ec = Nothing
                                         Else
-                                            dblResult = SetPoint(EventClassResult.GetWinPoint(mth.GameNo), ii = 0, gstat = MatchResult.GameStatus.棄権)
+                                            dblResult = SetPoint(EventClassResult.GetWinPoint(mth.GameNo), ii = 0, gstat = MatchResult.GameStatus.DropOut)
                                         End If
 
                                         ' AutoWayUpdate is switched off around SetResult and back
@@ -186,7 +186,7 @@ Public Class DropOutQry
             If MsgBox("棄権を取消してもいいですか？" & vbCrLf & "※棄権している全ての試合が取消されます", vbOKCancel, "確認") <> vbCancel Then
                 If TypeOf DataGridView1.Rows(e.RowIndex).Cells(2) Is DataGridViewTextBoxCell Then
                     Dim gme As String = DataGridView1.Rows(e.RowIndex).Cells(2).Value
-                    If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.棄権 Then
+                    If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.DropOut Then
                         EventClassResult.MatchResults.SetResult(gme, Nothing, False)
                         EventClassResult.MatchResults.WriteResult(gme)
                     End If
@@ -195,7 +195,7 @@ Public Class DropOutQry
                     ' in 棄権 are reset.
                     Dim cmb As DataGridViewComboBoxCell = DataGridView1.Rows(e.RowIndex).Cells(2)
                     For Each gme As String In cmb.Items
-                        If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.棄権 Then
+                        If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.DropOut Then
                             EventClassResult.MatchResults.SetResult(gme, Nothing, False)
                             EventClassResult.MatchResults.WriteResult(gme)
                         End If

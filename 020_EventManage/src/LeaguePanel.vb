@@ -197,7 +197,7 @@ Partial Public Class LeaguePanel
             ' A game number missing from the results leaves the cell's default content.
             Try
                 If (EventClassResult.MatchResults.Item(CStr(value).ToString.Trim).NoHold) Then
-                    oItems(x, y).SquareContent = SquareShape.EnumSquareContent.changeScore
+                    oItems(x, y).SquareContent = SquareShape.EnumSquareContent.Line
                 End If
             Catch ex As Exception
             End Try

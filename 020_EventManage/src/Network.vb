@@ -39,10 +39,10 @@ Public Class Network
     Public Sub Close()
         If setting.Network AndAlso sv IsNot Nothing Then
             If setting.NetworkTablet Then
-                SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Tablet, "")
+                SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Gateway, "")
             End If
             If ResultMain.Mainform.ttSub IsNot Nothing Then
-                SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Sub, "")
+                SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, "")
             End If
             If setting.Log Then Common.Log("RemoteServer.Close()", MyClass.GetType.Assembly.GetName.Name & ":Network")
             sv.Close()
@@ -82,7 +82,7 @@ Public Class Network
                             Dim str As String
                             If EventClassResult.EventClassResult.EventClasses.Item(EventClassResult.EventClassResult.MatchResults.Item(values(1)).ClassName).type > 0 Then
                                 str = EventClassResult.EventClassResult.PrintScoreSheetStr(values(1), ResultMain.Mainform.ttSub.GetCourtNum(values(1)), True)
-                                SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Sub, values(0) & vbCrLf & str)
+                                SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, values(0) & vbCrLf & str)
                             Else
                                 Dim Umpire As String = EventClassResult.EventClassResult.MatchResults.Item(values(1)).strUmpire(0)
                                 Dim index As Integer = -1
@@ -96,15 +96,15 @@ Public Class Network
                                 If index = -1 Then
                                     For i As Integer = 0 To EventClassResult.EventClassResult.EventClasses.Item(EventClassResult.EventClassResult.MatchResults.Item(values(1)).ClassName).TeamGame.Count - 1
                                         str = values(0) & vbCrLf & EventClassResult.EventClassResult.PrintTeamParaStr(Umpire, values(1), i)
-                                        SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Sub, str)
+                                        SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, str)
                                     Next
                                 Else
                                     str = values(0) & vbCrLf & EventClassResult.EventClassResult.PrintTeamParaStr(Umpire, values(1), index)
-                                    SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Sub, str)
+                                    SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, str)
                                 End If
                             End If
                         Case "4"
-                            SendMessage(DataType.Resultput, clsRemoteClient.ClientType.Sub, "0")
+                            SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, "0")
                         Case "5"
                             Dim cols() = values(1).Split(","c)
                             If cols.Length >= 2 AndAlso IsNumeric(cols(1)) = True Then
@@ -142,7 +142,7 @@ Public Class Network
                                     If IsNumeric(dt(2)) = False Then
                                         dt(2) = "0"
                                     End If
-                                    mr.SetGameInfo(dt(0), dt(1), CInt(dt(2)), New String() {dt(3)})
+                                    mr.SetGameInfo(dt(0), dt(1), CInt(dt(2)), New String() {dt(3)}, Nothing)
                                 End If
                             End If
                             EventClassResult.EventClassResult.MatchResults.Item(values(0)).TeamResult.WriteConfig()
@@ -182,11 +182,11 @@ Public Class Network
                 Case DataType.SetGameNumber
                     Dim cols() As String = values(0).Split(","c)
                     Dim stat As MatchResult.GameStatus = CType(CInt(cols(1)), MatchResult.GameStatus)
-                    If stat = MatchResult.GameStatus.NotUse Then
+                    If stat = MatchResult.GameStatus.None Then
                         MsgBox(cols(0) & "の試合状況を変更できません", MsgBoxStyle.Critical)
                     Else
-                        Dim skipCourt As Boolean = stat = MatchResult.GameStatus.GameEnd OrElse _
-                            (EventClassResult.EventClassResult.MatchResults.GetGameStat(cols(0)) = MatchResult.GameStatus.GameEnd AndAlso stat = MatchResult.GameStatus.Calling)
+                        Dim skipCourt As Boolean = stat = MatchResult.GameStatus.GameFinished OrElse _
+                            (EventClassResult.EventClassResult.MatchResults.GetGameStat(cols(0)) = MatchResult.GameStatus.GameFinished AndAlso stat = MatchResult.GameStatus.NotStart)
                         Dim court As Integer = ResultMain.Mainform.ttMain.GetCourtNum(cols(0))
                         Dim arena As ResultTimeTable = Nothing
                         If court > 0 Then
@@ -199,19 +199,19 @@ Public Class Network
                                     CType(arena.DataGridView1.Columns(court - 1), EventClassResult.DataGridViewCourtColumn).EnableTablet Then
                                     Dim courtName As String = "S/" & court.ToString()
                                     Select Case EventClassResult.EventClassResult.MatchResults.GetGameStat(cols(0))
-                                        Case MatchResult.GameStatus.Calling
-                                            SendMessage(DataType.GetNextGame, clsRemoteClient.ClientType.Tablet, courtName, cols(0))
-                                        Case MatchResult.GameStatus.GameNow
-                                            SendMessage(DataType.SetGameNumber, clsRemoteClient.ClientType.Tablet, courtName, cols(0))
+                                        Case MatchResult.GameStatus.NotStart
+                                            SendMessage(DataType.GetNextGame, clsRemoteClient.ClientType.Gateway, courtName, cols(0))
+                                        Case MatchResult.GameStatus.OnGame
+                                            SendMessage(DataType.SetGameNumber, clsRemoteClient.ClientType.Gateway, courtName, cols(0))
                                     End Select
                                     arena = Nothing
                                 End If
                             End If
                         End If
                         If arena IsNot Nothing Then
-                            If skipCourt OrElse arena.SetCourtOnGame(court, stat = MatchResult.GameStatus.GameNow) Then
+                            If skipCourt OrElse arena.SetCourtOnGame(court, stat = MatchResult.GameStatus.OnGame) Then
                                 EventClassResult.EventClassResult.MatchResults.Item(cols(0)).GameStat = stat
-                                If stat = MatchResult.GameStatus.GameNow AndAlso EventClassResult.EventClassResult.MatchResults.Item(cols(0)).tmGameStart = "" Then
+                                If stat = MatchResult.GameStatus.OnGame AndAlso EventClassResult.EventClassResult.MatchResults.Item(cols(0)).tmGameStart = "" Then
                                     EventClassResult.EventClassResult.MatchResults.Item(cols(0)).tmGameStart = Now.ToString("HH:mm")
                                 End If
                                 EventClassResult.EventClassResult.MatchResults.WriteResult(cols(0))
@@ -291,7 +291,7 @@ Public Class Network
                                 ret &= "," & .Items(i).MCPlayer1(0).ToString
                                 If .Items(i).MCPlayer1.Length > 1 Then ret &= "," & .Items(i).MCPlayer1(1).ToString
                                 ret &= vbCrLf
-                                ret &= Common.Join(.Items(i).PointString()) & vbCrLf
+                                ret &= Common.Join(.Items(i).PointString(False)) & vbCrLf
                                 ret &= .Items(i).tmGameStart & "," & .Items(i).tmGameEnd & "," & .Items(i).NumofShuttles.ToString() & vbCrLf
                             Next
                         End With
@@ -353,10 +353,9 @@ Public Class Network
 
                         For Each dt In EventClassResult.EventClassResult.TimeTableList.List(CInt(parm))
                             If dt.Key = "" Then
-                                ret &= ",," & MatchResult.GameStatus.NotUse & vbCrLf
+                                ret &= ",," & MatchResult.GameStatus.None & vbCrLf
                             Else
                                 Dim s = EventClassResult.EventClassResult.MatchResults.GetGameStat(dt.Key)
-                                If s = MatchResult.GameStatus.Suspend Then s = MatchResult.GameStatus.Waiting
                                 ret &= dt.Key & "," & dt.Value & "," & s & vbCrLf
                             End If
                         Next
@@ -364,7 +363,7 @@ Public Class Network
                 Case DataType.SetGameNumber
                     If parm <> "1" AndAlso parm <> "2" Then
                     Else
-                        Dim values() As MatchResult = EventClassResult.EventClassResult.MatchResults.GetMatchByStat(MatchResult.GameStatus.GameNow)
+                        Dim values() As MatchResult = EventClassResult.EventClassResult.MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
                         For n As Integer = 0 To values.Length - 1
                             Dim c = ResultMain.Mainform.ttSub.GetCourtNum(values(n).GameNo)
                             Dim name = IIf(c = 0, IIf(parm = "1", "サブ", "メイン"), c.ToString)

@@ -11,7 +11,7 @@ Public Class OnGameQry
         Dim lvitm As ListViewItem
         Dim intEntrantNo As Integer
 
-        Dim matches() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.Playing)
+        Dim matches() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
 
         For i As Integer = 0 To matches.Length - 1
             'コートの設定

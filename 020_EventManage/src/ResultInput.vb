@@ -115,7 +115,7 @@ Public Class ResultInput
             Dim result() As String = EventClassResult.MatchResults.Item(txtGameNo.Text).PointString(True, TextBox1.Value)
             Dim Status As MatchResult.GameStatus = EventClassResult.MatchResults.GetGameStat(n)
             ' For a walkover, no stored scores are loaded.
-            If Status <> MatchResult.GameStatus.walkover Then
+            If Status <> MatchResult.GameStatus.DropOut Then
 
                 For i As Integer = 0 To result.Length - 1
                     If Not result(i) Is Nothing Then
@@ -162,7 +162,7 @@ Public Class ResultInput
             ' with status nowPlaying or UnderControl. ttSub may be Nothing.
             If ((ResultMain.Mainform.ttMain.GetCourtNum(n) > 0 AndAlso ResultMain.Mainform.ttMain.isAutoModeEnabled) _
                 OrElse (Not ResultMain.Mainform.ttSub Is Nothing AndAlso ResultMain.Mainform.ttSub.GetCourtNum(n) > 0 AndAlso ResultMain.Mainform.ttSub.isAutoModeEnabled)) _
-                AndAlso (Status = MatchResult.GameStatus.nowPlaying OrElse Status = MatchResult.GameStatus.UnderControl) Then
+                AndAlso (Status = MatchResult.GameStatus.OnGame OrElse Status = MatchResult.GameStatus.Temporary) Then
 
                 blNextMacthmode = True
             End If
@@ -220,7 +220,7 @@ Public Class ResultInput
 
             blConfigChanged = EventClassResult.MatchResults.SetResult(txtGameNo.Text, result, False)
 
-        ElseIf EventClassResult.MatchResults.GetGameStat(txtGameNo.Text) <> MatchResult.GameStatus.walkover _
+        ElseIf EventClassResult.MatchResults.GetGameStat(txtGameNo.Text) <> MatchResult.GameStatus.DropOut _
             AndAlso Not EventClassResult.MatchResults.Item(txtGameNo.Text).PointString(True, TextBox1.Value)(0) Is Nothing Then
             ' When no side has reached the needed games but stored scores exist, the result is
             ' cleared with Nothing.

@@ -280,7 +280,7 @@ Module ResultMain
         Dim szm As Single = CSng(IIf(EventClasses(key).type = 0, 1.5, IIf(EventClasses(key).type = 1, 2.5, 4.5)))
         Dim fKey As New Font(PrintTitleFont, FontStyle.Bold Or FontStyle.Underline)
         Dim fNorm As Font = PrintNormalFont
-        Dim Title As String = EventClasses(key).EventName & IIf(EventClasses(key).PlayMethod = EventClass.PMType.Tornament2, " 決勝トーナメント", "")
+        Dim Title As String = EventClasses(key).EventName & IIf(EventClasses(key).PlayMethod = EventClass.PMType.LeageTornament, " 決勝トーナメント", "")
         Dim size As SizeF = g.MeasureString(Title, fKey, 500)
         Dim margin As Integer = 10
         Dim roundsize As String = CStr(4)
@@ -343,12 +343,12 @@ Module ResultMain
             height = CInt(height - (size.Height + margin))
             Dim blQuana As Boolean = False
 
-            If EventClasses(key).PlayMethod = EventClass.PMType.Tornament2 Then
-                If EventClasses(key).pm(0).type = PM_Tornament.TornamentType.Quana Then
+            If EventClasses(key).PlayMethod = EventClass.PMType.LeageTornament Then
+                If EventClasses(key).pm(0).type = PM_Tornament.TornamentType.Bronze Then
                     blQuana = True
                 End If
             Else
-                If EventClasses(key).pm.type = PM_Tornament.TornamentType.Quana Then
+                If EventClasses(key).pm.type = PM_Tornament.TornamentType.Bronze Then
                     blQuana = True
                 End If
             End If
@@ -622,7 +622,7 @@ Module ResultMain
         Dim rc As New RectangleF(x + 4, y, width, height)
 
         Dim tat As New Utility.TextAlignmentStyleInfo
-        tat.Style = Utility.TextAlignmentStyle.StartAlignment
+        tat.Style = Utility.TextAlignmentStyle.Left
 
         ' Oversized text is fitted by scaling g. Rendering hint, pixel offset mode and transform
         ' changes are left on g afterwards, with the transform reset to identity.
@@ -669,14 +669,14 @@ Module ResultMain
                 Dim trns As New TornamentResult(cls)
                 f = trns.SetTornament()
                 If f Then trns.CreateMatchResult()
-            ElseIf cls.PlayMethod = EventClass.PMType.Tornament2 Then
+            ElseIf cls.PlayMethod = EventClass.PMType.LeageTornament Then
                 f = GamePair.SetLeague(MatchResults, cls.key, DirectCast(cls.pm(1), PM_League), False)
                 If f Then
                     Dim trns As New TornamentResult(cls, DirectCast(cls.pm(1), PM_League))
                     f = trns.SetTornament()
                     If f Then trns.CreateMatchResult()
                 End If
-            ElseIf cls.PlayMethod = EventClass.PMType.League_Tornament Then
+            ElseIf cls.PlayMethod = EventClass.PMType.LeagueLeague Then
                 ' For League_Tornament, pm(1) is set first and then pm(0) with the last argument
                 ' True.
                 f = GamePair.SetLeague(MatchResults, cls.key, DirectCast(cls.pm(1), PM_League), False)

@@ -3,7 +3,6 @@ Imports EventClassResult
 Imports System.Runtime.CompilerServices
 Imports System.Drawing.Printing
 Imports System.Drawing.Imaging
-Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 
 
 Public Class ResultManage
@@ -158,7 +157,7 @@ Public Class ResultManage
             clst.Add(ec, e.key)
 
             '決勝リーグ版
-            If e.PlayMethod = EventClass.PMType.LeagueComp Then
+            If e.PlayMethod = EventClass.PMType.LeageTornament Then
                 ec = New EventDisplay(e.EventName & " 決勝トーナメント", e)
                 ec.final = True
                 clst.Add(ec, e.key & "F")
@@ -217,10 +216,10 @@ Public Class ResultManage
                 Panel1.Controls.Add(btnCorrectSieze)
             End If
             btnCorrectSieze.Left = Panel1.Width - btnCorrectSieze.Width
-            SetTornament(cnt, ec.type, ec.key, IIf(CType(ec.pm(0), PM_Tornament).type = PM_Tornament.TornamentType.DoubleLoser, True, False))
+            SetTornament(cnt, ec.type, ec.key, IIf(CType(ec.pm(0), PM_Tornament).type = PM_Tornament.TornamentType.Bronze, True, False))
         Else
             Select Case ec.PlayMethod
-                Case EventClass.PMType.League, EventClass.PMType.LeagueComp, EventClass.PMType.LeagueAndAnother
+                Case EventClass.PMType.League, EventClass.PMType.LeageTornament, EventClass.PMType.LeagueLeague
                     Me.Controls.Add(TabControl1)
                     TabControl1.Top = Button2.Bottom + 15
                     ' Detached so that building the tabs fires no tab handler. It is attached
@@ -228,7 +227,7 @@ Public Class ResultManage
                     RemoveHandler TabControl1.SelectedIndexChanged, AddressOf TabControl1_SelectedIndexChanged
                     SetLeague(ec.type, ec.key)
                     '最終的なリーグ表作成タブを追加
-                    If ec.PlayMethod = EventClass.PMType.LeagueAndAnother Then
+                    If ec.PlayMethod = EventClass.PMType.LeagueLeague Then
                         SetFinalLeague(ec.type, ec.key)
                         AddHandler TabControl1.SelectedIndexChanged, AddressOf TabControl1_SelectedIndexChanged
                     End If
@@ -239,7 +238,7 @@ Public Class ResultManage
                     End If
                     btnCorrectSieze.Left = Panel1.Width - btnCorrectSieze.Width
                     SetTornament(ec.MemberCount, ec.type, ec.key,
-                         IIf(DirectCast(ec.pm, PM_Tornament).type = PM_Tornament.TornamentType.DoubleLoser, True, False))
+                         IIf(DirectCast(ec.pm, PM_Tornament).type = PM_Tornament.TornamentType.Bronze, True, False))
             End Select
         End If
         Me.ResumeLayout(False)
@@ -301,6 +300,59 @@ Public Class ResultManage
         Me.Left = 0
         Return tpc
     End Function
+    'リーグ表示
+    Private Sub SetLeague(ByVal type As Long, ByVal key As String)
+        Dim gpl As GamePairLeague = GamePair.GetList(key, EventClass.PMType.League)
+        If gpl Is Nothing Then Exit Sub
+        For Each blk As GamePairLeagueBlock In gpl.Items
+            AddLeagueTab(key, blk.Key, blk.Key & " ブロック", gpl)
+        Next
+    End Sub
+    '決勝リーグ表示
+    Private Sub SetFinalLeague(ByVal type As Long, ByVal key As String)
+        ' The final league is kept under the class key followed by "-@", block "@".
+        Dim gpl As GamePairLeague = GamePair.GetList(key & "-@", EventClass.PMType.League)
+        If gpl IsNot Nothing Then AddLeagueTab(key, "@", "決勝リーグ", gpl)
+    End Sub
+    ''' <summary>
+    ''' One tab per block, holding a LeaguePanel (also kept in the tab's Tag for printing). Its
+    ''' headers are the block's entrants in their order, and the squares above the diagonal hold
+    ''' the games in league order, as the league pairs are made (0-1, 0-2, ... 1-2, ...).
+    ''' </summary>
+    Private Sub AddLeagueTab(ByVal key As String, ByVal block As String, ByVal title As String, ByVal gpl As GamePairLeague)
+        Dim load As List(Of Object) = gpl(block).Items
+        Dim lo() As Long = gpl.GetLeagueOrder(block)
+        Dim lp As New LeaguePanel(load.Count, key, block)
+        For i As Integer = 0 To load.Count - 1
+            lp(i) = load(i)
+        Next
+        Dim cnt As Integer = 0
+        For row As Integer = 0 To load.Count - 2
+            For col As Integer = row + 1 To load.Count - 1
+                If cnt < lo.Length Then lp.Items(col, row) = MatchResults.GetGameNoText(key, block, lo(cnt))
+                cnt += 1
+            Next
+        Next
+        lp.DrawRank()
+        Dim tp As New TabPage(title) With {.Tag = lp, .AutoScroll = True}
+        tp.Controls.Add(lp)
+        TabControl1.TabPages.Add(tp)
+    End Sub
+    ''' <summary>
+    ''' The final league's entrants are block ranks ("A/1"), which show names only once their
+    ''' block is decided, so its headers are set again each time its tab is shown.
+    ''' </summary>
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Dim tp As TabPage = TabControl1.SelectedTab
+        If tp Is Nothing OrElse tp.Text <> "決勝リーグ" Then Exit Sub
+        Dim key As String = ComboBox1.SelectedItem.ec.key
+        Dim gpl As GamePairLeague = GamePair.GetList(key & "-@", EventClass.PMType.League)
+        Dim lp As LeaguePanel = tp.Tag
+        For i As Integer = 0 To gpl("@").Items.Count - 1
+            lp(i) = gpl("@").Items(i)
+        Next
+        lp.DrawRank()
+    End Sub
     Private Sub ResultManage_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         ' The first SizeChanged only records the size, so the constructor's layout is not shifted
         ' by a zero baseline.
@@ -449,11 +501,11 @@ Public Class ResultManage
                             For Each plb As PM_League.PM_LeagueBlock In DirectCast(ec.pm, PM_League).block
                                 lst.Add(plb.name)
                             Next
-                        Case EventClass.PMType.LeagueComp
+                        Case EventClass.PMType.LeageTornament
                             For Each plb As PM_League.PM_LeagueBlock In DirectCast(ec.pm(1), PM_League).block
                                 lst.Add(plb.name)
                             Next
-                        Case EventClass.PMType.LeagueAndAnother
+                        Case EventClass.PMType.LeagueLeague
                             For Each plb As PM_League.PM_LeagueBlock In DirectCast(ec.pm(1), PM_League).block
                                 lst.Add(plb.name)
                             Next

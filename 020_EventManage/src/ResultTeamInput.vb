@@ -116,10 +116,10 @@ Public Class ResultTeamInput
                     Dim tr As MatchTeamResultDetail = MatchResults(gameno).TeamResult.Items(i)
                     If tr.LPlayer0 > 0 Then s0 = Entrants(PlayerNo(0)).Values(tr.LPlayer0)(0)
                     ' Doubles always get a comma, even when a name is blank.
-                    If tmf.GameType(i) = GameStyle.Double Then s0 = s0 & ","
+                    If tmf.GameType(i) = 2 Then s0 = s0 & ","
                     If tr.LPlayer1 > 0 Then s0 = s0 & Entrants(PlayerNo(0)).Values(tr.LPlayer1)(0)
                     If tr.RPlayer0 > 0 Then s1 = Entrants(PlayerNo(1)).Values(tr.RPlayer0)(0)
-                    If tmf.GameType(i) = GameStyle.Double Then s1 = s1 & ","
+                    If tmf.GameType(i) = 2 Then s1 = s1 & ","
                     If tr.RPlayer1 > 0 Then s1 = s1 & Entrants(PlayerNo(1)).Values(tr.RPlayer1)(0)
                     For j As Integer = 0 To tr.PointString(False, 0).Length - 1
                         p(j) = tr.PointString(False, 0)(j)

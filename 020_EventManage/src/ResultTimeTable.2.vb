@@ -121,10 +121,10 @@ Partial Public Class ResultTimeTable
             For j As Integer = 0 To .RowCount - 1
                 For i As Integer = 0 To CourtNum - 1
                     If .Item(i, j).Value <> "" Then
-                        If EventClassResult.MatchResults.GetGameStat(.Item(i, j).Value) = MatchResult.GameStatus.Playing Then
+                        If EventClassResult.MatchResults.GetGameStat(.Item(i, j).Value) = MatchResult.GameStatus.OnGame Then
                             If Not SetCourtOnGame(.Item(i, j).Tag, True) Then
                                 '組み合わせは試合中になっているが戻ってきている場合は、チェックリング
-                                EventClassResult.MatchResults(.Item(i, j).Value).GameStat = MatchResult.GameStatus.Checking
+                                EventClassResult.MatchResults(.Item(i, j).Value).GameStat = MatchResult.GameStatus.NotStart
                                 EventClassResult.MatchResults.WriteResult(.Item(i, j).Value)
                             End If
                         End If
@@ -152,7 +152,7 @@ Partial Public Class ResultTimeTable
         Dim idx As Integer = IIf(Me.Name = "メイン", 0, 1)
         If Not EventClassResult.TimeTableList.NoTimeTable Then
             ' The settings arrays use idx 0 for メイン and 1 otherwise, not the 1/2 used by
-            ' TimeTableList.List. Any value above 0 means auto mode, so AutoWay.Possible only
+            ' TimeTableList.List. Any value above 0 means auto mode, so AutoWay.PrintOnly only
             ' matches if it is 0 or below.
             If setting.TTAutoWay(idx) > 0 Then
                 Me.cbAuto.Checked = True
@@ -164,27 +164,27 @@ Partial Public Class ResultTimeTable
                     Case SystemSetting.AutoWay.LeagueCourt
                         Me.tsmiLeagueCourt.Checked = True
                 End Select
-            ElseIf setting.TTAutoWay(idx) = SystemSetting.AutoWay.Possible Then
+            ElseIf setting.TTAutoWay(idx) = SystemSetting.AutoWay.PrintOnly Then
                 Me.cbPrintPossible.Checked = True
             End If
 
             Select Case setting.UmpireSet(idx)
-                Case SystemSetting.UmpireSetWay.Winner
+                Case SystemSetting.UmpireSetWay.LoserWiner
                     Me.tsmiUumpireLoserWinner.Checked = True
-                Case SystemSetting.UmpireSetWay.Main
+                Case SystemSetting.UmpireSetWay.LoserChief
                     Me.tsmiUumpireLoserMain.Checked = True
-                Case SystemSetting.UmpireSetWay.[Sub]
+                Case SystemSetting.UmpireSetWay.LoserLine
                     Me.tsmiUumpireLoserSub.Checked = True
-                Case SystemSetting.UmpireSetWay.[Nothing]
+                Case SystemSetting.UmpireSetWay.None
                     Me.tsmiUumpireNothing.Checked = True
             End Select
 
             Select Case setting.UmpireCheck(idx)
-                Case SystemSetting.AutoUmpireCheckWay.NoCheck
+                Case SystemSetting.AutoUmpireCheckWay.None
                     Me.rbNoCheck.Checked = True
-                Case SystemSetting.AutoUmpireCheckWay.CheckUmpire
+                Case SystemSetting.AutoUmpireCheckWay.ChiefOnly
                     Me.rbOnlyUmpire.Checked = True
-                Case SystemSetting.AutoUmpireCheckWay.CheckUmpireAndLinesman
+                Case SystemSetting.AutoUmpireCheckWay.ChiefLine
                     Me.rbUmpireandLinesman.Checked = True
             End Select
 

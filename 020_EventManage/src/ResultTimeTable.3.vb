@@ -12,24 +12,24 @@ Partial Public Class ResultTimeTable
 		Timer1.Stop()
 		Dim cell As DataGridViewCheckBoxLabelCellEx = Timer1.Tag
 		With cell
-			If MatchResults.GetGameStat(.Value) <> MatchResult.GameStatus.順延 Then
+			If MatchResults.GetGameStat(.Value) <> MatchResult.GameStatus.PostPone Then
 				' On tablet courts a click only sends the court to the tablet. The status is not
 				' changed here.
 				If CType(DataGridView1.Columns(.Tag - 1), DataGridViewCourtColumn).EnableTablet Then
 					' The court key is "M/" or "S/" plus the court number, for example "M/3".
 					Dim strCourtToTablet As String = IIf(Me.Name = "メイン", "M/", "S/") & .Tag
 					Select Case MatchResults.GetGameStat(.Value)
-						Case MatchResult.GameStatus.入力可
-							Net.SendMessage(DataType.SetCourtToTablet, clsRemoteClient.ClientType.tablet, strCourtToTablet, .Value)
-						Case MatchResult.GameStatus.対戦中
-							Net.SendMessage(DataType.ClearCourtToTablet, clsRemoteClient.ClientType.tablet, strCourtToTablet, .Value)
+						Case MatchResult.GameStatus.NotStart
+							Net.SendMessage(DataType.SetCourtToTablet, clsRemoteClient.ClientType.Gateway, strCourtToTablet, .Value)
+						Case MatchResult.GameStatus.OnGame
+							Net.SendMessage(DataType.ClearCourtToTablet, clsRemoteClient.ClientType.Gateway, strCourtToTablet, .Value)
 					End Select
 					Exit Sub
 				End If
 				Select Case MatchResults.GetGameStat(.Value)
-					Case MatchResult.GameStatus.入力可
+					Case MatchResult.GameStatus.NotStart
 						If SetCourtOnGame(.Tag, True) Then
-							MatchResults(.Value).GameStat = MatchResult.GameStatus.対戦中
+							MatchResults(.Value).GameStat = MatchResult.GameStatus.OnGame
 							' The start time is kept from the first start, so toggling back and
 							' forth does not reset it.
 							If MatchResults(.Value).tmGameStart = "" Then
@@ -38,9 +38,9 @@ Partial Public Class ResultTimeTable
 							MatchResults.WriteResult(.Value)
 							UpdateCell(cell)
 						End If
-					Case MatchResult.GameStatus.対戦中
+					Case MatchResult.GameStatus.OnGame
 						If SetCourtOnGame(.Tag, False) Then
-							MatchResults(.Value).GameStat = MatchResult.GameStatus.入力可
+							MatchResults(.Value).GameStat = MatchResult.GameStatus.NotStart
 							MatchResults.WriteResult(.Value)
 							UpdateCell(cell)
 						End If
@@ -55,8 +55,9 @@ Partial Public Class ResultTimeTable
 	Private Sub GetMouseClickSpeed()
 		Dim hkey As Microsoft.Win32.RegistryKey
 		hkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Control Panel\\Mouse", True)
-		Dim strClickTime As String = hkey.GetValue("DoubleClickSpeed")
-		hkey.Close()
+		' Where the key does not exist (Mono), the system's double-click time is used.
+		Dim strClickTime As String = If(hkey Is Nothing, SystemInformation.DoubleClickTime.ToString, hkey.GetValue("DoubleClickSpeed"))
+		If hkey IsNot Nothing Then hkey.Close()
 		' The timer interval is the double-click time plus 50 ms: 500 gives 550, and a non-numeric
 		' value gives 950.
 		Timer1.Interval = IIf(IsNumeric(strClickTime), strClickTime, 900) + 50
@@ -74,9 +75,9 @@ Partial Public Class ResultTimeTable
 			' Tag is a 1-based court number, so the column index is Tag - 1.
 			Dim col As DataGridViewCourtColumn = DataGridView1.Columns(cell.Tag - 1)
 			Select Case MatchResults.GetGameStat(strGameNo)
-				Case MatchResult.GameStatus.終了, MatchResult.GameStatus.仮試合終了
+				Case MatchResult.GameStatus.GameFinished, MatchResult.GameStatus.Temporary
 					col.LastInputGame(True) = strGameNo
-				Case MatchResult.GameStatus.入力可
+				Case MatchResult.GameStatus.NotStart
 					col.LastInputGame(False) = strGameNo
 			End Select
 			UpdateCell(cell)	'セルの色の更新：欠場等
@@ -122,13 +123,13 @@ Partial Public Class ResultTimeTable
 						' A game still in play on this court goes back to ready first, so the
 						' court holds one game in play.
 						If strOnGameNo <> "" Then 		'対戦中のコードを入力したり、time-outやbreakの試合を開始する場合はコートをクリアする
-							MatchResults(strOnGameNo).GameStat = MatchResult.GameStatus.入力可
+							MatchResults(strOnGameNo).GameStat = MatchResult.GameStatus.NotStart
 							SetCourtOnGame(nextCell.Tag, False)
 							MatchResults.WriteResult(strOnGameNo)
 							UpdateCell(strOnGameNo)
 						End If
 						If SetCourtOnGame(nextCell.Tag, True) Then
-							MatchResults(nextCell.Value).GameStat = MatchResult.GameStatus.対戦中
+							MatchResults(nextCell.Value).GameStat = MatchResult.GameStatus.OnGame
 						End If
 						MatchResults(nextCell.Value).strUmpire = strUmpire
 						MatchResults(nextCell.Value).strLinesman = strLinesman
@@ -225,7 +226,7 @@ Partial Public Class ResultTimeTable
 				If blCourt Then
 					'まずは入力可のRowIndexを探す
 					For i As Integer = 0 To DataGridView1.RowCount - 1
-						If MatchResults.GetGameStat(DataGridView1.Item(col.Index, i).Value) = MatchResult.GameStatus.入力可 Then
+						If MatchResults.GetGameStat(DataGridView1.Item(col.Index, i).Value) = MatchResult.GameStatus.NotStart Then
 							col.Tag = i
 							Exit For
 						End If
@@ -262,7 +263,7 @@ Partial Public Class ResultTimeTable
 					Dim cellTemp As DataGridViewCheckBoxLabelCellEx = DataGridView1.Rows(iRow).Cells(iCourse)
 					If cellTemp.Value = "" Then Continue For
 					Dim gs As MatchResult.GameStatus = MatchResults.GetGameStat(cellTemp.Value)
-					If gs = MatchResult.GameStatus.入力可 AndAlso
+					If gs = MatchResult.GameStatus.NotStart AndAlso
 					strCourtGroup = CType(DataGridView1.Columns(cellTemp.Tag - 1), DataGridViewCourtColumn).ActiveCourtGroup(iRow) Then
 						iFound += 1
 						' When searching across courts, finding more ready games than courts in
@@ -277,19 +278,19 @@ Partial Public Class ResultTimeTable
 							cellTemp.Tag <> iCourt Then Continue For
 						If Not blCourt AndAlso AutoMode = AutoWay.LeagueCourt AndAlso EventClasses.IsLeague(cellTemp.Value.ToString) Then Continue For
 						'対戦中の試合を待つ設定、かつ未入力の試合であれば、冒頭で試合を記録する	#215
-						If blTablet AndAlso gs = MatchResult.GameStatus.対戦中 Then
+						If blTablet AndAlso gs = MatchResult.GameStatus.OnGame Then
 							If cellTemp.Tag <> iCourt Then Continue For
 						End If
 						'コートオートでリーグ戦な場合はコート未入力分を引き受ける	#215
-						If blCourt AndAlso AutoMode = AutoWay.LeagueCourt AndAlso gs <> MatchResult.GameStatus.終了 AndAlso gs <> MatchResult.GameStatus.中止 AndAlso
-							gs <> MatchResult.GameStatus.仮試合終了 AndAlso Not EventClasses.IsLeague(cellTemp.Value.ToString) Then
+						If blCourt AndAlso AutoMode = AutoWay.LeagueCourt AndAlso gs <> MatchResult.GameStatus.GameFinished AndAlso gs <> MatchResult.GameStatus.DropOut AndAlso
+							gs <> MatchResult.GameStatus.Temporary AndAlso Not EventClasses.IsLeague(cellTemp.Value.ToString) Then
 							iRowIndex = iRow
 							Exit For
 						End If
 						' The first unfinished game on its own court sets the row limit for a
 						' search by court.
-						If blCourt AndAlso Not StartIgnore AndAlso cellTemp.Tag = iCourt AndAlso gs <> MatchResult.GameStatus.終了 AndAlso gs <> MatchResult.GameStatus.中止 AndAlso
-							gs <> MatchResult.GameStatus.仮試合終了 Then
+						If blCourt AndAlso Not StartIgnore AndAlso cellTemp.Tag = iCourt AndAlso gs <> MatchResult.GameStatus.GameFinished AndAlso gs <> MatchResult.GameStatus.DropOut AndAlso
+							gs <> MatchResult.GameStatus.Temporary Then
 							StartIgnore = True
 							iRowIndex = iRow
 						End If
@@ -304,7 +305,7 @@ Partial Public Class ResultTimeTable
 							GetArangedUmpire(strUmpire, strLinesman)
 						End If
 						' In-play games on a tablet court are returned without the input check.
-						If blTablet AndAlso gs = MatchResult.GameStatus.対戦中 Then Return cellTemp
+						If blTablet AndAlso gs = MatchResult.GameStatus.OnGame Then Return cellTemp
 
 						' Nothing accepts the game. A reason with an empty game number rejects it
 						' without recording a skip.
@@ -344,16 +345,16 @@ Partial Public Class ResultTimeTable
 				.Style.BackColor = sc.Disable
 			Else
 				Select Case MatchResults.GetGameStat(.Value)
-					Case MatchResult.GameStatus.中止 : .Style.BackColor = sc.DropOut
-					Case MatchResult.GameStatus.終了 : .Style.BackColor = sc.Finish
-					Case MatchResult.GameStatus.未入力 : .Style.BackColor = sc.None
-					Case MatchResult.GameStatus.入力可 : .Style.BackColor = sc.CanInput
-					Case MatchResult.GameStatus.対戦中 : .Style.BackColor = sc.OnGame
-					Case MatchResult.GameStatus.順延 : .Style.BackColor = sc.Postpone
-					Case MatchResult.GameStatus.仮試合終了 : .Style.BackColor = sc.Temporary
+					Case MatchResult.GameStatus.DropOut : .Style.BackColor = sc.DropOut
+					Case MatchResult.GameStatus.GameFinished : .Style.BackColor = sc.Finish
+					Case MatchResult.GameStatus.CantInput : .Style.BackColor = sc.None
+					Case MatchResult.GameStatus.NotStart : .Style.BackColor = sc.CanInput
+					Case MatchResult.GameStatus.OnGame : .Style.BackColor = sc.OnGame
+					Case MatchResult.GameStatus.PostPone : .Style.BackColor = sc.Postpone
+					Case MatchResult.GameStatus.Temporary : .Style.BackColor = sc.Temporary
 				End Select
 				' The sub screen broadcasts a change on every non-empty cell update.
-				If Net.isEnable AndAlso Me.Name = "サブ" Then Net.SendMessage(DataType.ResultChange, clsRemoteClient.ClientType.all, "", "2")
+				If Net.isEnable AndAlso Me.Name = "サブ" Then Net.SendMessage(DataType.ResultChange, clsRemoteClient.ClientType.ResultClient, "", "2")
 			End If
 			' The selection colour matches the back colour so selecting a cell does not hide its
 			' status.

@@ -141,7 +141,7 @@ Partial Public Class ResultTimeTable
         Next
 
         Dim strMsg As String = ""
-        Dim curr() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.試合中)
+        Dim curr() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
         For i As Integer = 0 To strName.Count - 1
             ' Empty names, such as an unassigned umpire, are skipped so they do not match each
             ' other.
@@ -184,8 +184,8 @@ Partial Public Class ResultTimeTable
     End Function
 
     Private Function GetPreviousGameTime(ByVal PlayerName As String) As Date
-        Dim allmatchend As New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.終了))
-        allmatchend.AddRange(New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.問題終了)))
+        Dim allmatchend As New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.GameFinished))
+        allmatchend.AddRange(New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.Temporary)))
         ' Sorting by Ticks descending makes the first hit the most recent finish, counting both
         ' normal and problem finishes. The name is matched here with =, not Entrant.Compare.
         For Each prev In allmatchend.OrderByDescending(Function(pred) CType(pred.Ticks, Long))
@@ -265,16 +265,16 @@ Partial Public Class ResultTimeTable
                     End If
                     ' Only 試合中, 手入力集計 and any status not listed reach the printing code.
                     Select Case MatchResults.GetGameStat(objCell.Value)
-                        Case MatchResult.GameStatus.未発生
+                        Case MatchResult.GameStatus.CantInput
                             Continue For
-                        Case MatchResult.GameStatus.試合中
-                        Case MatchResult.GameStatus.終了
+                        Case MatchResult.GameStatus.OnGame
+                        Case MatchResult.GameStatus.GameFinished
                             Continue For
-                        Case MatchResult.GameStatus.問題終了
+                        Case MatchResult.GameStatus.Temporary
                             Continue For
-                        Case MatchResult.GameStatus.試合中断
+                        Case MatchResult.GameStatus.PostPone
                             Continue For
-                        Case MatchResult.GameStatus.手入力集計
+                        Case MatchResult.GameStatus.NotStart
                     End Select
                     Dim i1 As Integer = MatchResults.GetPlayers(objCell.Value, 0, False)
                     Dim i2 As Integer = MatchResults.GetPlayers(objCell.Value, 1, False)

@@ -15,13 +15,13 @@ Partial Public Class ResultTimeTable
                     strID = IIf(Name = "メイン", "M/", "S/") & .Tag
                     Select Case MatchResults.GetGameStat(.Value)
                         Case 1 'On Game
-                            Net.SendMessage(Ini.DataType.OnGame, clsRemoteClient.ClientType.UserClient, strID, .Value.ToString)
+                            Net.SendMessage(DataType.OnGame, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
                         Case 2 'Over
-                            Net.SendMessage(Ini.DataType.GameFin, clsRemoteClient.ClientType.UserClient, strID, .Value.ToString)
+                            Net.SendMessage(DataType.GameFin, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
                     End Select
                 Else
                     Select Case MatchResults.GetGameStat(.Value)
-                        Case MatchResult.GameStatus.Scheduled
+                        Case MatchResult.GameStatus.NotStart
                             ' The status changes only if the court accepts the change.
                             If SetCourtOnGame(.Tag, True) Then
                                 MatchResults(.Value).GameStat = MatchResult.GameStatus.OnGame
@@ -33,7 +33,7 @@ Partial Public Class ResultTimeTable
                             End If
                         Case MatchResult.GameStatus.OnGame
                             If SetCourtOnGame(.Tag, False) Then
-                                MatchResults(.Value).GameStat = MatchResult.GameStatus.Scheduled
+                                MatchResults(.Value).GameStat = MatchResult.GameStatus.NotStart
                                 MatchResults.WriteResult(.Value)
                                 UpdateCell(c)
                             End If
@@ -49,13 +49,13 @@ Partial Public Class ResultTimeTable
                 ' Postpone is a toggle. Scheduled and NoGame become Postpone, and Postpone becomes
                 ' Scheduled. Any other status exits without writing.
                 Select Case MatchResults.GetGameStat(.Value)
-                    Case MatchResult.GameStatus.Scheduled
-                        MatchResults(.Value).GameStat = MatchResult.GameStatus.Postpone
-                    Case MatchResult.GameStatus.Postpone
-                        MatchResults(.Value).GameStat = MatchResult.GameStatus.Scheduled
+                    Case MatchResult.GameStatus.NotStart
+                        MatchResults(.Value).GameStat = MatchResult.GameStatus.PostPone
+                    Case MatchResult.GameStatus.PostPone
+                        MatchResults(.Value).GameStat = MatchResult.GameStatus.NotStart
                         Mainform.RemovePostPoneFlag(.Value)
-                    Case MatchResult.GameStatus.NoGame
-                        MatchResults(.Value).GameStat = MatchResult.GameStatus.Postpone
+                    Case MatchResult.GameStatus.None
+                        MatchResults(.Value).GameStat = MatchResult.GameStatus.PostPone
                     Case Else
                         Exit Sub
                 End Select
@@ -94,7 +94,7 @@ Partial Public Class ResultTimeTable
             Return False
         Else
             ' This sets the status directly and does not call RemovePostPoneFlag.
-            MatchResults(gameno).GameStat = IIf(blPostPone, MatchResult.GameStatus.Postpone, MatchResult.GameStatus.Scheduled)
+            MatchResults(gameno).GameStat = IIf(blPostPone, MatchResult.GameStatus.PostPone, MatchResult.GameStatus.NotStart)
             MatchResults.WriteResult(gameno)
             UpdateCell(c)
         End If
@@ -200,7 +200,7 @@ Partial Public Class ResultTimeTable
 
             Dim gameStat As MatchResult.GameStatus = MatchResults.GetGameStat(c.Value)
             Select Case gameStat
-                Case MatchResult.GameStatus.Scheduled, MatchResult.GameStatus.OnGame
+                Case MatchResult.GameStatus.NotStart, MatchResult.GameStatus.OnGame
                     Dim t As New ToolStripMenuItem("試合中")
                     t.CheckOnClick = True
                     t.DisplayStyle = ToolStripItemDisplayStyle.Text
@@ -233,11 +233,11 @@ Partial Public Class ResultTimeTable
             End Select
             Select Case gameStat
                 ' These are the same statuses the postpone handler accepts.
-                Case MatchResult.GameStatus.Scheduled, MatchResult.GameStatus.Postpone, MatchResult.GameStatus.NoGame
+                Case MatchResult.GameStatus.NotStart, MatchResult.GameStatus.PostPone, MatchResult.GameStatus.None
                     Dim t As New ToolStripMenuItem("保留")
                     t.CheckOnClick = True
                     t.DisplayStyle = ToolStripItemDisplayStyle.Text
-                    t.Checked = (gameStat = MatchResult.GameStatus.Postpone)
+                    t.Checked = (gameStat = MatchResult.GameStatus.PostPone)
                     t.Name = "Postpone"
                     AddHandler t.Click, AddressOf 保留ToolStripMenuItem_Click
                     Me.ContextMenuStrip1.Items.Add(t)
@@ -272,7 +272,7 @@ Partial Public Class ResultTimeTable
                     ' Only unprinted matches that are Scheduled or in play are printed. The flag
                     ' is set only when printing succeeds, so a failed sheet is printed again next
                     ' time.
-                    If c.Value <> "" AndAlso (MatchResults.GetGameStat(c.Value) = MatchResult.GameStatus.Scheduled OrElse MatchResults.GetGameStat(c.Value) = MatchResult.GameStatus.OnGame) Then
+                    If c.Value <> "" AndAlso (MatchResults.GetGameStat(c.Value) = MatchResult.GameStatus.NotStart OrElse MatchResults.GetGameStat(c.Value) = MatchResult.GameStatus.OnGame) Then
                         If Not MatchResults(c.Value).printed Then
                             If PrintScoreSheet(c.Value, c.Tag) Then
                                 c.Checked = True
@@ -308,7 +308,7 @@ Partial Public Class ResultTimeTable
         ' Once the source match is Over or Decided, real names are stored: its loser as umpire,
         ' and its winner or loser as line judge. Before that, only the first slot gets a reference
         ' such as "A-12-L" or "A-12-W" for source "A-12".
-        If MatchResults.GetGameStat(str(1)) = MatchResult.GameStatus.Over OrElse MatchResults.GetGameStat(str(1)) = MatchResult.GameStatus.Decided Then
+        If MatchResults.GetGameStat(str(1)) = MatchResult.GameStatus.GameFinished OrElse MatchResults.GetGameStat(str(1)) = MatchResult.GameStatus.Temporary Then
             If sender Is tsmiUmpireLinesman OrElse sender Is tsmiUmpire Then MatchResults(str(0)).strUmpire = Entrants(MatchResults.GetPlayers(str(1), MatchResults(str(1)).loser, False)).LongName
             If sender Is tsmiUmpireLinesman Then MatchResults(str(0)).strLinesman = Entrants(MatchResults.GetPlayers(str(1), MatchResults(str(1)).winner, False)).LongName
             If sender Is tsmiLinesman Then MatchResults(str(0)).strLinesman = Entrants(MatchResults.GetPlayers(str(1), MatchResults(str(1)).loser, False)).LongName

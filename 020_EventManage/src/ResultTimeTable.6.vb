@@ -87,7 +87,7 @@ Partial Public Class ResultTimeTable
             End If
             ' The first row also prints matches already on game. PrintAll below prints only NotYet
             ' matches.
-            If EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.NotYet OrElse
+            If EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.NotStart OrElse
                 EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.OnGame Then
                 If EventClassResult.MatchResults.Item(CType(cell.Value, String)).printed = False Then
                     ' The printed flag is set and saved only after a successful print. A failed
@@ -109,7 +109,7 @@ Partial Public Class ResultTimeTable
                 If cell.Value = "" OrElse CType(DataGridView1.Columns(cell.Tag - 1), DataGridViewCourtColumn).EnableTablet Then
                     Continue For
                 End If
-                If EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.NotYet AndAlso
+                If EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.NotStart AndAlso
                     EventClassResult.MatchResults.Item(CType(cell.Value, String)).printed = False Then
                     If PrintScoreSheet(CType(cell.Value, String), CInt(cell.Tag)) Then
                         cell.Checked = True
@@ -200,8 +200,8 @@ Partial Public Class ResultTimeTable
                 ' The menu appears only when the target cell holds a match and either auto mode is
                 ' on or that match is scored or protested.
                 If isAutoModeEnabled OrElse
-                    EventClassResult.MatchResults.GetGameStat(CType(DataGridView1.Item(hInfo.ColumnIndex, hInfo.RowIndex).Value, String)) = MatchResult.GameStatus.Scored OrElse
-                    EventClassResult.MatchResults.GetGameStat(CType(DataGridView1.Item(hInfo.ColumnIndex, hInfo.RowIndex).Value, String)) = MatchResult.GameStatus.Protested Then
+                    EventClassResult.MatchResults.GetGameStat(CType(DataGridView1.Item(hInfo.ColumnIndex, hInfo.RowIndex).Value, String)) = MatchResult.GameStatus.GameFinished OrElse
+                    EventClassResult.MatchResults.GetGameStat(CType(DataGridView1.Item(hInfo.ColumnIndex, hInfo.RowIndex).Value, String)) = MatchResult.GameStatus.Temporary Then
                     tsmiGameno.Text = "試合番号:" + CType(sourceCell.Value, String)
                     ' The menu Tag carries the source game number first and the target game number
                     ' second.
@@ -257,7 +257,7 @@ Partial Public Class ResultTimeTable
         End If
         ' This also runs when the court is unchanged. Umpires are rewritten only for matches not
         ' yet started that allow overwriting.
-        If EventClassResult.MatchResults(gameno).blUmpireOverwrite AndAlso EventClassResult.MatchResults.GetGameStat(gameno) = MatchResult.GameStatus.NotYet Then
+        If EventClassResult.MatchResults(gameno).blUmpireOverwrite AndAlso EventClassResult.MatchResults.GetGameStat(gameno) = MatchResult.GameStatus.NotStart Then
             Dim strUmpire() As String = New String() {"", ""}
             Dim strLinesman() As String = New String() {"", ""}
             ' Umpires come from the last match entered on the target court.
@@ -270,7 +270,7 @@ Partial Public Class ResultTimeTable
         End If
         ' Only the form named "サブ" notifies tablets of the table change.
         If CBool(ResultMain.Net.isEnable) AndAlso Me.Name = "サブ" Then
-            ResultMain.Net.SendMessage(DataType.CMD_UPDATETABLE, clsRemoteClient.ClientType.Tablet, "", CStr(2))
+            ResultMain.Net.SendMessage(DataType.CMD_UPDATETABLE, clsRemoteClient.ClientType.Gateway, "", CStr(2))
         End If
         Return ret
     End Function
@@ -297,9 +297,9 @@ Partial Public Class ResultTimeTable
         If strLinesman(1) = "" Then
             Dim Before = GetFinshedGameinCourt(iCourt)
             If Before.Count > 1 AndAlso Before(1).GameNo.Split("-"c).Length = 2 Then
-                If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Individual OrElse EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Roundrobin Then
+                If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Tornament OrElse EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.League Then
                     Dim UmpireTwice As Boolean
-                    If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Individual Then
+                    If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Tornament Then
                         UmpireTwice = EventClassResult.EventClasses(Before(1).ClassName).pm.UmpireTwice
                     Else
                         ' Round-robin classes read the setting from their first pm entry.

@@ -9,7 +9,7 @@ Partial Public Class ResultTimeTable
         For r As Integer = 0 To DataGridView1.RowCount - 1
             For c As Integer = 0 To DataGridView1.ColumnCount - 1
                 Dim dgcell As DataGridViewCheckBoxLabelCellEx = DataGridView1.Rows(r).Cells(c)
-                If dgcell.Tag = Court AndAlso dgcell.Value <> "" AndAlso MatchResults.GetGameStat(dgcell.Value) = MatchResult.GameStatus.試合中 Then
+                If dgcell.Tag = Court AndAlso dgcell.Value <> "" AndAlso MatchResults.GetGameStat(dgcell.Value) = MatchResult.GameStatus.OnGame Then
                     Return dgcell.Value.ToString
                 End If
             Next
@@ -24,7 +24,7 @@ Partial Public Class ResultTimeTable
         If RecheckGamenos.ContainsKey(gameno.ToString) Then
             RecheckGamenos(gameno.ToString).Dispose()
             RecheckGamenos.Remove(gameno.ToString)
-            If MatchResults.GetGameStat(gameno.ToString) = MatchResult.GameStatus.試合待機 Then
+            If MatchResults.GetGameStat(gameno.ToString) = MatchResult.GameStatus.NotStart Then
                 ' Blocks until no other automatic search holds the event. Every exit below must
                 ' call Set again, or later searches on this event wait indefinitely.
                 AutomodeSearchEvent.WaitOne()
@@ -87,7 +87,7 @@ Partial Public Class ResultTimeTable
                             ' False means the court was already in play. The game then keeps its
                             ' status and is only queued as that court's NextGame.
                             If SetCourtOnGame(dgc.Tag, True) Then
-                                MatchResults(gameno.ToString).GameStat = MatchResult.GameStatus.試合中
+                                MatchResults(gameno.ToString).GameStat = MatchResult.GameStatus.OnGame
                             End If
                             ' The sheet is printed once per game. The warning about players who
                             ' umpire is collected only when that first print succeeds.
@@ -116,13 +116,26 @@ Partial Public Class ResultTimeTable
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the text in the movable message, or adds it to the one already open, so that the
+    ''' close hint stays at its end (as UpdateScore does).
+    ''' </summary>
+    Private Sub ShowMovableMessage(ByVal text As String)
+        If frmMsg Is Nothing OrElse frmMsg.IsDisposed Then
+            frmMsg = New MovableMessage(text, New Point(0, 0)) With {.EnableDoubleClickClose = True, .StartPosition = FormStartPosition.CenterScreen, .BackColor = Color.LightBlue}
+            frmMsg.Show()
+        Else
+            frmMsg.LabelText = frmMsg.LabelText.Replace(vbCrLf & "ダブルクリックで閉じます", "") & text
+        End If
+    End Sub
+
     Public Function GetNextGame(iCourt As Integer) As String
         If cbAuto.Checked Then
             ' In auto mode a game already queued for the court is reused while it is 試合待機 or 試合中,
             ' so repeated calls return the same game.
-            Dim nextgame As String = DataGridView1.Columns.Item(iCourt - 1).NextGame
+            Dim nextgame As String = CType(DataGridView1.Columns.Item(iCourt - 1), DataGridViewCourtColumn).NextGame
             If nextgame <> "" Then
-                If MatchResults.GetGameStat(nextgame) = MatchResult.GameStatus.試合待機 OrElse MatchResults.GetGameStat(nextgame) = MatchResult.GameStatus.試合中 Then
+                If MatchResults.GetGameStat(nextgame) = MatchResult.GameStatus.NotStart OrElse MatchResults.GetGameStat(nextgame) = MatchResult.GameStatus.OnGame Then
                     Return nextgame
                 End If
             End If
@@ -149,8 +162,8 @@ Partial Public Class ResultTimeTable
     ''' </summary>
     Private Function GetFinshedGameinCourt(court As Integer) As List(Of MatchResult)
         Dim indb As KeyValuePair(Of String, Integer)() = DataGridView1.GetCellList(court)
-        Dim all As New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.終了))
-        all.AddRange(New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.終了待ち)))
+        Dim all As New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.GameFinished))
+        all.AddRange(New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.Temporary)))
         '検索を早くするため
         Dim [set] As New HashSet(Of String)
         For Each kv As KeyValuePair(Of String, Integer) In indb
@@ -183,13 +196,13 @@ Partial Public Class ResultTimeTable
                 For col As Integer = 0 To CourtNum - 1
                     If .Item(col, row).Value <> "" Then
                         '並行試合中がある
-                        If MatchResults.GetGameStat(.Item(col, row).Value) = MatchResult.GameStatus.試合中 Then
+                        If MatchResults.GetGameStat(.Item(col, row).Value) = MatchResult.GameStatus.OnGame Then
                             ' At most one 試合中 game is kept per court number (the cell Tag). The
                             ' scan goes row by row, so the game in the earliest row keeps its
                             ' status and later ones go back to 試合待機.
                             If hs.Contains(.Item(col, row).Tag) Then
                                 'すでに登録されているコートだった
-                                MatchResults(DataGridView1.Item(col, row).Value).GameStat = MatchResult.GameStatus.試合待機
+                                MatchResults(DataGridView1.Item(col, row).Value).GameStat = MatchResult.GameStatus.NotStart
                                 MatchResults.WriteResult(.Item(col, row).Value)
                                 UpdateCell(.Item(col, row))
                             Else
@@ -222,14 +235,14 @@ Partial Public Class ResultTimeTable
     End Property
 
     Public Sub SetCourttoTablet(iCourtNo As Integer, blOn As Boolean)
-        DataGridView1.Columns.Item(iCourtNo - 1).EnableTablet = blOn
+        CType(DataGridView1.Columns.Item(iCourtNo - 1), DataGridViewCourtColumn).EnableTablet = blOn
         ' A tablet court is excluded from automatic progression, so its in-play game returns to
         ' 試合待機 and the court is freed.
         If blOn Then
             Dim gameno As String = GetOngameCourt(iCourtNo)
             If gameno <> "" Then
                 If SetCourtOnGame(iCourtNo, False) Then
-                    MatchResults(gameno).GameStat = MatchResult.GameStatus.試合待機
+                    MatchResults(gameno).GameStat = MatchResult.GameStatus.NotStart
                     MatchResults.WriteResult(gameno)
                     UpdateCell(gameno)
                 End If
@@ -257,23 +270,23 @@ Partial Public Class ResultTimeTable
         Dim status As MatchResult.GameStatus = MatchResults.GetGameStat(startponit)
 
         Dim strTT As String = startponit
-        If EventClasses(MatchResults(startponit).ClassName).PlayMethod = EventClass.PMType.予選決勝 OrElse EventClasses(MatchResults(startponit).ClassName).PlayMethod = EventClass.PMType.決勝 Then
+        If EventClasses(MatchResults(startponit).ClassName).PlayMethod = EventClass.PMType.LeageTornament OrElse EventClasses(MatchResults(startponit).ClassName).PlayMethod = EventClass.PMType.Tornament Then
             ' A game with no game above it in the draw is marked as the final.
             If MatchResults.GetAboveGameno(startponit).Count = 0 Then
                 strTT &= "(決勝)"
             End If
         End If
         Select Case status
-            Case MatchResult.GameStatus.終了, MatchResult.GameStatus.棄権
+            Case MatchResult.GameStatus.GameFinished, MatchResult.GameStatus.DropOut
                 strTT &= "　終了"
-            Case MatchResult.GameStatus.試合待機
+            Case MatchResult.GameStatus.NotStart
                 strTT &= "　開始前"
-            Case MatchResult.GameStatus.試合中
+            Case MatchResult.GameStatus.OnGame
                 strTT &= "　試合中"
-            Case MatchResult.GameStatus.保留中
+            Case MatchResult.GameStatus.PostPone
                 strTT &= "　保留中"
             ' A game awaiting its score gets its own message and no player lines.
-            Case MatchResult.GameStatus.終了待ち
+            Case MatchResult.GameStatus.Temporary
                 Dim League As String = IIf(EventClasses.IsLeague(startponit), vbCrLf & "得点を入力するまでリーグ順位は確定しません", "")
                 ToolTip1.Show("試合は終了していますが得点が入力されていません" & League, DataGridView1, r.Right, r.Top + r.Height \ 2, 3500)
                 Return
@@ -282,7 +295,7 @@ Partial Public Class ResultTimeTable
         Try
             Dim plA As Integer = MatchResults.GetPlayers(startponit, 0, True)
             Dim plB As Integer = MatchResults.GetPlayers(startponit, 1, True)
-            If status = MatchResult.GameStatus.試合待機 Then
+            If status = MatchResult.GameStatus.NotStart Then
                 strTT &= Entrants(plA).LongName(1) & " " & GetPlayerStatus(plA, 1) & vbCrLf
                 If Entrants(plA).name2 <> "" Then
                     strTT &= Entrants(plA).LongName(2) & " " & GetPlayerStatus(plA, 2) & vbCrLf
@@ -342,7 +355,7 @@ Partial Public Class ResultTimeTable
 
     Private Function GetPlayerStatus(EntrantsNo As Long, position As Integer) As String
         Dim EntrantName As String = Entrants(EntrantsNo).LongName(position)
-        Dim matchs() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.試合中)
+        Dim matchs() As MatchResult = MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
         For i As Integer = 0 To matchs.Length - 1
             Dim iCourt As Integer = GetCourtNum(matchs(i).GameNo)
             ' Court 0 means the game is not on this grid, so it is reported as being on the other

@@ -5,9 +5,7 @@ Imports EventClassResult
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
 
-Imports EventManage.devDept.Eyedea.Print
 Imports System.Drawing.Printing
-Imports EventControls
 
 Partial Public Class ResultTimeTable
     Inherits System.Windows.Forms.Form
@@ -368,8 +366,8 @@ Partial Public Class ResultTimeTable
                 ' and that is reported in the title.
                 Dim tmp As String() = tb.Text.Split("-")
                 If tmp.Length = 2 Then
-                    If GamePair.Contains(tmp(0), PMType.East) Then
-                        Dim gp As GamePairLeague = CType(GamePair.GetList(tmp(0), PMType.East), GamePairLeague)
+                    If GamePair.Contains(tmp(0), EventClass.PMType.League) Then
+                        Dim gp As GamePairLeague = CType(GamePair.GetList(tmp(0), EventClass.PMType.League), GamePairLeague)
                         Try
                             Dim f As String = gp(tmp(1)).ToString
                             tb.Text = tb.Text & "-"
@@ -399,7 +397,7 @@ Partial Public Class ResultTimeTable
             For j As Integer = 0 To CourtNum - 1
                 Dim gn As String = DataGridView1(j, i).Value
                 If gn <> "" Then
-                    If MatchResults.GetGameStat(gn) = MatchResult.GameStatus.Finish OrElse MatchResults.GetGameStat(gn) = MatchResult.GameStatus.DropOut Then
+                    If MatchResults.GetGameStat(gn) = MatchResult.GameStatus.GameFinished OrElse MatchResults.GetGameStat(gn) = MatchResult.GameStatus.DropOut Then
                         gameno.Add(gn)
                     End If
                 End If

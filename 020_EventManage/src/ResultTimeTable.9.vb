@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 Imports EventClassResult
 Imports EventClass
 

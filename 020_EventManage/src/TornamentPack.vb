@@ -53,72 +53,76 @@ Friend Class TornamentPack
     End Sub
 
     Function AddSeedLine(ByVal left As Integer, ByVal top As Integer, ByVal right As Integer) As Microsoft.VisualBasic.PowerPacks.Shape()
-        AddSeedLine = New Microsoft.VisualBasic.PowerPacks.Shape(0) {}
+        Dim shp() As Microsoft.VisualBasic.PowerPacks.Shape = New Microsoft.VisualBasic.PowerPacks.Shape(0) {}
         MiddleHorizon = New Microsoft.VisualBasic.PowerPacks.LineShape(left, top, right, top)
         MiddleHorizon.BorderWidth = 2
         ' Tag False means the label goes beside a horizontal outgoing line. Only AddFilanLine sets
         ' True.
         MiddleHorizon.Tag = False
-        AddSeedLine(0) = MiddleHorizon
+        shp(0) = MiddleHorizon
+        Return shp
     End Function
 
     Function AddFirstLine(ByVal left As Integer, ByVal top As Integer, ByVal right As Integer, ByVal bottom As Integer, ByVal lbl As Label) As Microsoft.VisualBasic.PowerPacks.Shape()
-        AddFirstLine = New Microsoft.VisualBasic.PowerPacks.Shape(4) {}
+        Dim shp() As Microsoft.VisualBasic.PowerPacks.Shape = New Microsoft.VisualBasic.PowerPacks.Shape(4) {}
         ' Both horizontals end at left + PackWidth, where the vertical join is drawn.
         UpperHorizon = New Microsoft.VisualBasic.PowerPacks.LineShape(left, top, left + PackWidth, top)
         UpperHorizon.BorderWidth = 2
-        AddFirstLine(0) = UpperHorizon
+        shp(0) = UpperHorizon
         LowerHorizon = New Microsoft.VisualBasic.PowerPacks.LineShape(left, bottom, left + PackWidth, bottom)
         LowerHorizon.BorderWidth = 2
-        AddFirstLine(1) = LowerHorizon
+        shp(1) = LowerHorizon
         ' Integer assignment rounds half to even, so (11+14)/2 = 12.5 gives 12 but (12+15)/2 =
         ' 13.5 gives 14.
         Dim middle As Integer = (top + bottom) / 2
         UpperVertical = New Microsoft.VisualBasic.PowerPacks.LineShape(left + PackWidth, top, left + PackWidth, middle)
         UpperVertical.BorderWidth = 3
-        AddFirstLine(2) = UpperVertical
+        shp(2) = UpperVertical
         LowerVertical = New Microsoft.VisualBasic.PowerPacks.LineShape(left + PackWidth, middle, left + PackWidth, bottom)
         LowerVertical.BorderWidth = 3
-        AddFirstLine(3) = LowerVertical
+        shp(3) = LowerVertical
         MiddleHorizon = New Microsoft.VisualBasic.PowerPacks.LineShape(left + PackWidth, middle, right, middle)
         MiddleHorizon.BorderWidth = 2
         MiddleHorizon.Tag = False
-        AddFirstLine(4) = MiddleHorizon
+        shp(4) = MiddleHorizon
         Me.Number = lbl
+        Return shp
     End Function
 
     Function AddLine(ByVal left As Integer, ByVal top As Integer, ByVal right As Integer, ByVal bottom As Integer, ByVal lbl As Label) As Microsoft.VisualBasic.PowerPacks.Shape()
-        AddLine = New Microsoft.VisualBasic.PowerPacks.Shape(2) {}
+        Dim shp() As Microsoft.VisualBasic.PowerPacks.Shape = New Microsoft.VisualBasic.PowerPacks.Shape(2) {}
         Dim half As Integer = (top + bottom) / 2
         UpperVertical = New Microsoft.VisualBasic.PowerPacks.LineShape(left, top, left, half)
         UpperVertical.BorderWidth = 3
-        AddLine(0) = UpperVertical
+        shp(0) = UpperVertical
         LowerVertical = New Microsoft.VisualBasic.PowerPacks.LineShape(left, half, left, bottom)
         LowerVertical.BorderWidth = 3
-        AddLine(1) = LowerVertical
+        shp(1) = LowerVertical
         MiddleHorizon = New Microsoft.VisualBasic.PowerPacks.LineShape(left, half, right, half)
         MiddleHorizon.BorderWidth = 2
         MiddleHorizon.Tag = False
-        AddLine(2) = MiddleHorizon
+        shp(2) = MiddleHorizon
         Me.Number = lbl
+        Return shp
     End Function
 
     Function AddFilanLine(ByVal left As Integer, ByVal top As Integer, ByVal right As Integer, ByVal bottom As Integer, ByVal lbl As Label) As Microsoft.VisualBasic.PowerPacks.Shape()
-        AddFilanLine = New Microsoft.VisualBasic.PowerPacks.Shape(2) {}
+        Dim shp() As Microsoft.VisualBasic.PowerPacks.Shape = New Microsoft.VisualBasic.PowerPacks.Shape(2) {}
         Dim middle As Integer = (left + right) / 2
         UpperVertical = New Microsoft.VisualBasic.PowerPacks.LineShape(left, bottom, middle, bottom)
         UpperVertical.BorderWidth = 2
-        AddFilanLine(0) = UpperVertical
+        shp(0) = UpperVertical
         LowerVertical = New Microsoft.VisualBasic.PowerPacks.LineShape(middle, bottom, right, bottom)
         LowerVertical.BorderWidth = 2
-        AddFilanLine(1) = LowerVertical
+        shp(1) = LowerVertical
         ' In the final, MiddleHorizon is the vertical stem. Tag True makes lblResult_SizeChanged
         ' centre the label above it.
         MiddleHorizon = New Microsoft.VisualBasic.PowerPacks.LineShape(middle, top, middle, bottom)
         MiddleHorizon.BorderWidth = 3
         MiddleHorizon.Tag = True
-        AddFilanLine(2) = MiddleHorizon
+        shp(2) = MiddleHorizon
         Me.Number = lbl
+        Return shp
     End Function
 
     Sub SetPrevNode(ByVal e1 As TornamentPack, ByVal e2 As TornamentPack, Optional ByVal blFinal As Boolean = False)
@@ -136,7 +140,7 @@ Friend Class TornamentPack
     Private Sub Number_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Number.Click
         Dim ob As ResultManage = CType(tp.Parent.Parent, ResultManage)
         ' The event class key is the text before the first hyphen, so "A-3" looks up "A".
-        Dim ec As EventClass.EventClass = EventClassResult.EventClassResult.EventClasses.Item(strGameNo.Split("-")(0))
+        Dim ec As EventClass = EventClassResult.EventClassResult.EventClasses.Item(strGameNo.Split("-")(0))
         If ec.type = 0 Then
             Dim TeamInput As New ResultTeamInput(strGameNo)
             ' error_ is set by the dialog's constructor, and the dialog is not shown in that case.
@@ -247,7 +251,7 @@ Friend Class TornamentPack
             , .Font = IIf(blFontNormal, NormalFont, SmallFont), .TextAlign = ContentAlignment.TopLeft}
             ' An empty Tag can never equal s in length, so the next update always rebuilds this
             ' placeholder label.
-            If EventClassResult.EventClassResult.MatchResults.GetGameStat(strGameNo) = MatchResult.GameStatus.InputStand Then
+            If EventClassResult.EventClassResult.MatchResults.GetGameStat(strGameNo) = MatchResult.GameStatus.Temporary Then
                 lblResult.Tag = New String() {}
                 lblResult.Text = "得点" & vbNewLine & "入力" & vbNewLine & "待ち"
             Else

@@ -233,7 +233,7 @@ Public Class TornamentPanelControl
         tp.Left = x
     End Sub
     Public Sub SetContent()
-        Dim gp As GamePairTornament = EventClassResult.EventClassResult.GamePair.GetList(classname)
+        Dim gp As GamePairTornament = EventClassResult.EventClassResult.GamePair.GetList(classname, EventClass.PMType.Tornament)
         If gp IsNot Nothing Then
             Dim packs() As Object = PacksCollection.Item("1")
             For Each gpp In gp.Items
@@ -303,7 +303,7 @@ Public Class TornamentPanelControl
         Dim files() As String = str.Split("-")
         Dim pm As PM_Tornament = Nothing
         If files(0) = classname Then
-            If EventClassResult.EventClassResult.EventClasses.PMType(classname) = EventClass.PMType.Combination Then
+            If EventClassResult.EventClassResult.EventClasses.PMType(classname) = EventClass.PMType.LeageTornament Then
                 ' In a combination class, a key with more than two parts is treated as a league
                 ' match. Once that league is finished, the first-round names are reloaded.
                 If files.Length > 2 Then
@@ -317,7 +317,7 @@ Public Class TornamentPanelControl
                 pm = EventClassResult.EventClassResult.EventClasses.Item(classname).pm
             End If
             ' Passing the key limits the refresh to the semifinal that changed.
-            If pm IsNot Nothing AndAlso pm.type = PM_Tornament.TornamentType.Bronz Then
+            If pm IsNot Nothing AndAlso pm.type = PM_Tornament.TornamentType.Bronze Then
                 SetBronzText(False, str)
             End If
         End If
@@ -453,7 +453,7 @@ Public Class TornamentPanelControl
             Dim fBig As New Font(Common.PrintTitleFont.FontFamily, Common.PrintTitleFont.Size, FontStyle.Bold Or FontStyle.Underline)
             Dim fNormal As New Font(Common.PrintNormalFont.FontFamily, Common.PrintNormalFont.Size, FontStyle.Regular)
             Dim title As String = EventClassResult.EventClassResult.EventClasses.Item(classname).EventName & IIf(blTitlePage, " - " & CStr(iPage + 1), "")
-            If EventClassResult.EventClassResult.EventClasses.Item(classname).PlayMethod = EventClass.PMType.Combination Then title &= " 決勝トーナメント"
+            If EventClassResult.EventClassResult.EventClasses.Item(classname).PlayMethod = EventClass.PMType.LeageTornament Then title &= " 決勝トーナメント"
             If blDraw Then g.DrawString(title, fBig, Brushes.Black, x, y)
 
             Dim s As SizeF = g.MeasureString(title, fBig, 500)
@@ -848,7 +848,7 @@ Public Class TornamentPanelControl
 
             ' This print type gets a multiline box with a trailing line break, so the preferred
             ' height covers two lines.
-            If type = PrintType.DomoInShima Then
+            If type = 2 Then
                 MyBase.Multiline = True
                 MyBase.Text = MyBase.Text & vbCrLf
             End If

@@ -7,7 +7,7 @@ Public Class TornamentResult
 
     Sub New(cls As EventClass, pml As PM_League)
         ' Bracket size is the smaller of member count and finalist count.
-        MyBase.New(CInt(IIf(cls.MemberCount < pml.getFinalistCount(), cls.MemberCount, pml.getFinalistCount())), CBool(IIf(CType(cls.pm(0), PM_Tornament).type = PM_Tornament.TornamentType.DoubleElimination, True, False)))
+        MyBase.New(CInt(IIf(cls.MemberCount < pml.getFinalistCount(), cls.MemberCount, pml.getFinalistCount())), CBool(IIf(CType(cls.pm(0), PM_Tornament).type = PM_Tornament.TornamentType.Bronze, True, False)))
         lastfloor = 0
         ec = cls
         setnum = CType(cls.pm(0), PM_Tornament).games
@@ -18,7 +18,7 @@ Public Class TornamentResult
     End Sub
 
     Sub New(cls As EventClass)
-        MyBase.New(CInt(cls.MemberCount), CBool(IIf(CType(cls.pm, PM_Tornament).type = PM_Tornament.TornamentType.DoubleElimination, True, False)))
+        MyBase.New(CInt(cls.MemberCount), CBool(IIf(CType(cls.pm, PM_Tornament).type = PM_Tornament.TornamentType.Bronze, True, False)))
         lastfloor = 0
         ec = cls
         setnum = CType(cls.pm, PM_Tornament).games
@@ -76,14 +76,14 @@ Public Class TornamentResult
                 Return GetMatchResultType(CType(iEnt, PackResult).Entry1, oEnt)
             Else
                 oEnt = CType(iEnt, PackResult).GameNo
-                Return MatchResult.MatchResultType.MatchResult
+                Return MatchResult.MatchResultType.GameNo
             End If
         ElseIf IsNumeric(iEnt) Then
             oEnt = iEnt
-            Return MatchResult.MatchResultType.TeamStart
+            Return MatchResult.MatchResultType.Entrant
         Else
             oEnt = iEnt
-            Return MatchResult.MatchResultType.Freetext
+            Return MatchResult.MatchResultType.LeagueWinner
         End If
     End Function
 End Class

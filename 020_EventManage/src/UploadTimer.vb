@@ -63,7 +63,7 @@ Public Class UploadTimer
         ' fails or the sub folder is missing.
         Dim rc As Integer = 0
         If Common.setting.NetworkWeb Then
-            rc = EventClassResult.EventClassResult.CallUpload(UploadTypes.ResultUploadDownload)
+            rc = EventClassResult.EventClassResult.CallUpload(12)
             If rc = 0 AndAlso IO.Directory.Exists(Common.EventDir & "\sub") Then
                 Dim fnames As String() = IO.Directory.GetFiles(Common.EventDir & "\sub", "*")
                 Array.Sort(fnames)
