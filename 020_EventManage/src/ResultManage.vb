@@ -557,7 +557,8 @@ Public Class ResultManage
                 Else
                     pdMatchMake_PrintRsultPage(pdMatchMake, eBMPPrint)
                 End If
-                bms.Save(EventDir & "\" & pdMatchMake.PrintedPage & ".png", ImageFormat.Png)
+                ' The native image writer does not map "\" in paths (Mono), so the path is joined.
+                bms.Save(IO.Path.Combine(EventDir, pdMatchMake.PrintedPage & ".png"), ImageFormat.Png)
                 grs.Dispose()
                 bms.Dispose()
             Loop While eBMPPrint.HasMorePages
