@@ -255,9 +255,9 @@ Public Module Common
                             setting.AwardSinglesTemplate = temp(1)
                         Case "awardteamtemplate"
                             setting.AwardTeamTemplate = temp(1)
-                        Case "awardasamitemplate"
+                        Case "awardelravantemplate"
                             setting.AwardElravanTemplate = temp(1)
-                        Case "awardasamitemplateteam"
+                        Case "awardelravantemplateteam"
                             setting.AwardElravanTemplateTeam = temp(1)
                         Case "printaward"
                             If IsNumeric(temp(1)) Then setting.PrintAward = CLng(temp(1))
@@ -305,7 +305,7 @@ Public Module Common
                             temp = temp(1).Split(",")
                             If temp.Length = 4 Then
                                 If IsNumeric(temp(0)) AndAlso IsNumeric(temp(1)) AndAlso IsNumeric(temp(2)) AndAlso IsNumeric(temp(3)) Then
-                                    setting.PrintMargin = New System.Drawing.Printing.Margins(temp(0), temp(1), temp(2), temp(3))
+                                    setting.PrintMargin = New System.Drawing.Printing.Margins(temp(0), temp(2), temp(1), temp(3))
                                 End If
                             End If
                         Case "printposscore"
@@ -458,12 +458,12 @@ Public Module Common
     End Sub
 
     ''' <summary>
-    ''' With no backslash, LastIndexOf returns −1 and the whole string is returned. A Nothing path
+    ''' A path the runtime returned on Linux has "/": both separators count. With neither, the whole string is returned. A Nothing path
     ''' returns "" after the optional message box.
     ''' </summary>
     Public Function PathToName(ByVal path As String, Optional ByVal DisplayMessage As Boolean = True) As String
         Try
-            Return path.Substring(path.LastIndexOf("\") + 1)
+            Return path.Substring(path.LastIndexOfAny({"\"c, "/"c}) + 1)
         Catch ex As Exception
             If DisplayMessage Then MsgBox(ex.Message, , "ファイル名エラー")
             Return ""

@@ -74,13 +74,19 @@ Public Class AuthUser
                                     "処理を進めてもよろしいですか？", MsgBoxStyle.YesNo, Me.Text) = MsgBoxResult.No Then
             Exit Sub
         End If
-        Dim mo As New ManagementObjectSearcher
-        mo.Query.QueryString = "SELECT * FROM win32_computersystem"
-        Dim machine As ManagementObject = mo.Get().Cast(Of Object)().First()
-        Dim pcinfo As String = machine("Manufacturer").ToString() + " " + machine("Model").ToString()
-        mo.Query.QueryString = "SELECT * FROM SoftwareLicensingService"
-        machine = mo.Get().Cast(Of Object)().First()
-        Dim pcid As String = machine("OA3xOriginalProductKey").ToString()
+        Dim pcinfo As String = ""
+        Dim pcid As String = ""
+        Try
+            Dim mo As New ManagementObjectSearcher
+            mo.Query.QueryString = "SELECT * FROM win32_computersystem"
+            Dim machine As ManagementObject = mo.Get().Cast(Of Object)().First()
+            pcinfo = machine("Manufacturer").ToString() + " " + machine("Model").ToString()
+            mo.Query.QueryString = "SELECT * FROM SoftwareLicensingService"
+            machine = mo.Get().Cast(Of Object)().First()
+            pcid = machine("OA3xOriginalProductKey").ToString()
+        Catch ex As NotImplementedException
+            ' Mono has no WMI: the request is sent without the PC's maker, model and key.
+        End Try
         Dim send As String = "type=" & IIf(rbExtension.Checked, "a", "d") &
                                             "&mail=" & txtMail.Text &
                                             "&pass=" & txtPass.Text &
@@ -94,7 +100,8 @@ Public Class AuthUser
             }
             AddHandler client.DownloadStringCompleted, AddressOf client_DownloadStringCompleted
             onAuth = MessageDialog.Show(Me, "認証中です...")
-            client.DownloadStringAsync(New Uri("https://auth.example/user/auth.cgi?" + send))
+            ' The server address is the AuthServer setting of the program's .config file.
+            client.DownloadStringAsync(New Uri(System.Configuration.ConfigurationManager.AppSettings("AuthServer") + "?" + send))
         ElseIf cmbFile.SelectedIndex = 0 Then
             Dim sendPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) + "\send.ath"
             Try

@@ -152,7 +152,7 @@ Public Class ConfigClear
 
     Private Sub DeleteFolderFile(ByVal srtFolder As String, ByVal strClass As String)
         For Each FileName As String In System.IO.Directory.GetFiles(srtFolder)
-            If strClass = "" OrElse FileName.Substring(FileName.LastIndexOf("\") + 1).StartsWith(strClass) Then
+            If strClass = "" OrElse System.IO.Path.GetFileName(FileName).StartsWith(strClass) Then
                 System.IO.File.Delete(FileName)
             End If
         Next

@@ -26,12 +26,13 @@ Public Class ElravanSelect
         If Not System.IO.Directory.Exists(dir) Then
             dir = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments)
         End If
-        ' The first three characters are the drive root, such as "C:\", which is how the drive
-        ' list entries look.
-        ComboBox1.SelectedIndex = ComboBox1.FindStringExact(dir.Substring(0, 3))
+        ' The drive root, such as "C:\" ("/" on Linux), is how the drive list entries look.
+        Dim root As String = IO.Path.GetPathRoot(dir)
+        ComboBox1.SelectedIndex = ComboBox1.FindStringExact(root)
+        TreeView1.PathSeparator = IO.Path.DirectorySeparatorChar
 
-        Dim s As String = dir.Substring(3)
-        Dim i As Integer = s.IndexOf("\")
+        Dim s As String = dir.Substring(root.Length)
+        Dim i As Integer = s.IndexOf(IO.Path.DirectorySeparatorChar)
         Dim tnc As TreeNodeCollection = TreeView1.Nodes
         ' Expanding each ancestor in turn fills its children through BeforeExpand, so the next
         ' path segment can be found. Matching needs each node's FullPath to equal the path below
@@ -44,7 +45,7 @@ Public Class ElravanSelect
                     Exit For
                 End If
             Next
-            i = s.IndexOf("\", i + 1)
+            i = s.IndexOf(IO.Path.DirectorySeparatorChar, i + 1)
         End While
         ' Selecting the last folder fills the file list. If the start folder is a drive root, the
         ' remaining path is empty and no node is selected.
@@ -204,7 +205,7 @@ Public Class ElravanSelect
         End If
 
         ' The next time the dialog opens, it starts in the folder of the chosen file.
-        setting.lastpath = fname.Substring(0, fname.LastIndexOf("\"))
+        setting.lastpath = IO.Path.GetDirectoryName(fname)
         EventName = tmpn
         EventDate = tmpd
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -244,7 +245,7 @@ Public Class ElravanSelect
         EventClasses.Clear()
         If Not GetElravanData(strPath, False) Then Return False
 
-        setting.lastpath = strPath.Substring(0, strPath.LastIndexOf("\"))
+        setting.lastpath = IO.Path.GetDirectoryName(strPath)
         Return True
     End Function
 

@@ -14,7 +14,7 @@ Public Class EventCreate
 
         blUpdate = Update
 
-        DateTimePicker1.Text = Now.ToString()
+        DateTimePicker1.Value = Now
         If blUpdate = True Then
             '編集の場合は不要なコントロールを非表示にする
             txtEvent.Visible = False

@@ -10,7 +10,7 @@ Partial Public Class OptionInput
     ''' Copies every saved option into the controls, loads the venue list and fits the form to the
     ''' screen.
     ''' </summary>
-    Private Sub OptionInput_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub OptionInput_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim sEntryFile As String
         'プリンター
         Common.SetControlFont(Me, Nothing)
