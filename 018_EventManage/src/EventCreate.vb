@@ -243,6 +243,8 @@ Public Class EventCreate
 
     Private Sub DataGridView1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
         If e.RowIndex < 0 Then Exit Sub
+        ' Mono raises this event also while Rows.Add fills a new row, before its key is set.
+        If DataGridView1(ColumnNo.ShortName, e.RowIndex).Value Is Nothing OrElse (e.ColumnIndex = ColumnNo.ShortName AndAlso DataGridView1(e.ColumnIndex, e.RowIndex).Tag Is Nothing) Then Exit Sub
 
         If e.ColumnIndex = ColumnNo.LongName Then
             EventManageMain.EventClasses(DataGridView1(ColumnNo.ShortName, e.RowIndex).Value).EventName = DataGridView1(e.ColumnIndex, e.RowIndex).Value
