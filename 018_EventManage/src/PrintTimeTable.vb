@@ -660,7 +660,7 @@ Public Class PrintTimeTable
 
         ' The ProgID lookup returns Nothing when Excel isn't registered. The Excel button and the
         ' mode list are enabled only when it is found.
-        If Not Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
+        If Not GetExcelType() Is Nothing Then
 
         Else
             btnExcel.Enabled = False
@@ -701,7 +701,7 @@ Public Class PrintTimeTable
         Next
 
         'エクセルワーク
-        Dim excelFile As Type = Type.GetTypeFromProgID("Excel.Application")
+        Dim excelFile As Type = GetExcelType()
         Dim excelObj As Object = Nothing
         Dim books As Object = Nothing
         Dim sheet As Object
@@ -883,15 +883,32 @@ Public Class PrintTimeTable
         End Try
 
         ' COMオブジェクトの参照カウントを解放する.
-        If books IsNot Nothing Then
+        If books IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(books) Then
             Runtime.InteropServices.Marshal.ReleaseComObject(books)
         End If
-        If excelObj IsNot Nothing Then
+        If excelObj IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(excelObj) Then
             Runtime.InteropServices.Marshal.ReleaseComObject(excelObj)
         End If
         books = Nothing
         excelObj = Nothing
     End Sub
+
+    ''' <summary>
+    ''' Excel's type, or Nothing where Excel is missing. Mono has no COM registry, so
+    ''' GetTypeFromProgID throws there: then the class of the program that carries the ProgId
+    ''' stands in, as CreateObject finds it.
+    ''' </summary>
+    Private Function GetExcelType() As Type
+        Try
+            Return Type.GetTypeFromProgID("Excel.Application")
+        Catch ex As NotImplementedException
+            Try
+                Return CreateObject("Excel.Application").GetType()
+            Catch
+                Return Nothing
+            End Try
+        End Try
+    End Function
 
     Private Function ConvTbltoStr(dgv As ListDataGridView) As String(,)
         ' Cells holding Nothing become "", so callers can compare against "" without null checks.
