@@ -13,6 +13,18 @@ Public Module Utility
         Justify = 1
         JustifyWithSpace = 2
         Left = 3
+        ' Normal は Justify、Distributed は JustifyWithSpace と同じ割付け
+        Normal = 4
+        ' 全角一文字の幅を一文字分の枠として、枠の間を均等にあける
+        FontWidthFix = 5
+        Distributed = 6
+        ' 行の縦位置だけを割付け、各行は左詰め
+        JustifyHeightOnly = 7
+        ' 一行を左右中央に
+        HorizontalCenter = 8
+        ' 左詰め（StartAlignment も同じ）
+        LeftJustify = 9
+        StartAlignment = 10
     End Enum
 
     Public Structure TextAlignmentStyleInfo
@@ -29,6 +41,22 @@ Public Module Utility
         Dim y As Single = rect.Top
 
         Dim sz As SizeF = GetPrintSize(g, str, ft)
+        Select Case tas.Style
+            Case TextAlignmentStyle.Normal
+                tas.Style = TextAlignmentStyle.Justify
+            Case TextAlignmentStyle.Distributed
+                tas.Style = TextAlignmentStyle.JustifyWithSpace
+            Case TextAlignmentStyle.HorizontalCenter, TextAlignmentStyle.LeftJustify, TextAlignmentStyle.StartAlignment
+                Using sf As New StringFormat(StringFormatFlags.NoWrap)
+                    If tas.Style = TextAlignmentStyle.HorizontalCenter Then
+                        sf.Alignment = StringAlignment.Center
+                    ElseIf str.Length > 0 Then
+                        x -= CSng((g.MeasureString(CStr(str.Chars(0)), ft, 2000).Width - GetPrintWidth(g, CStr(str.Chars(0)), ft)) / 2)
+                    End If
+                    g.DrawString(str, ft, New SolidBrush(cl), New RectangleF(x, y, rect.Width + rect.Left - x, rect.Height), sf)
+                End Using
+                Exit Sub
+        End Select
         If tas.Style = TextAlignmentStyle.Left Then
             If sz.Width >= rect.Width OrElse sz.Height >= rect.Height Then
                 ' Offsets by half of MeasureString's padding so the first glyph's ink starts at
@@ -46,6 +74,25 @@ Public Module Utility
         Dim i As Integer
         For i = 0 To sa.Length - 1
             x = rect.Left
+            If tas.Style = TextAlignmentStyle.JustifyHeightOnly AndAlso sa(i).Length > 0 Then
+                Dim s0 As Single = CSng((g.MeasureString(CStr(sa(i).Chars(0)), ft, 2000).Width - GetPrintWidth(g, CStr(sa(i).Chars(0)), ft)) / 2)
+                g.DrawString(sa(i), ft, New SolidBrush(cl), x - s0, y)
+                y += prtHeight + GetPrintSize(g, sa(i), ft).Height
+                Continue For
+            ElseIf tas.Style = TextAlignmentStyle.FontWidthFix AndAlso sa(i).Length > 0 Then
+                ' 一文字の枠は全角一文字の幅。枠の間（一文字だけなら両端）を均等にあけ、文字は枠の中央に置く
+                Dim cw As Single = GetPrintWidth(g, "あ", ft)
+                Dim gaps As Integer = CInt(IIf(sa(i).Length = 1, 2, sa(i).Length - 1))
+                Dim pitch As Single = (rect.Width - cw * sa(i).Length) / gaps
+                If sa(i).Length = 1 Then x += pitch
+                For Each c As Char In sa(i)
+                    Dim s As Single = CSng((g.MeasureString(CStr(c), ft, 2000).Width - GetPrintWidth(g, CStr(c), ft)) / 2)
+                    g.DrawString(CStr(c), ft, New SolidBrush(cl), x - s + (cw - GetPrintWidth(g, CStr(c), ft)) / 2, y)
+                    x += cw + pitch
+                Next
+                y += prtHeight + GetPrintSize(g, sa(i), ft).Height
+                Continue For
+            End If
             ' Width 100, text width 40, five characters: Justify gives four gaps of 15;
             ' JustifyWithSpace gives six gaps of 10 including both ends.
             Dim strCnt As Integer = CInt(IIf(sa(i).Length = 1 OrElse tas.Style = TextAlignmentStyle.JustifyWithSpace, sa(i).Length + 1, sa(i).Length - 1))
