@@ -62,7 +62,7 @@ Public Class ResultDisplay
         Dim ev() As EventClass = ResultDisplayMain.EventClasses.Values(False, 0)
         For i = 0 To ev.Length - 1
             If ev(i).PlayMethod = EventClass.PMType.League Then
-                For Each lb As PM_League.PM_LeagueBlock In CType(ev(i).pm, PM_League).block.Values
+                For Each lb As PM_League.PM_LeagueBlock In CType(ev(i).pm, PM_League).block
                     Dim cn As String = ev(i).EventName
                     If CType(ev(i).pm, PM_League).blocks > 1 Then
                         cn += " " & lb.name & " ブロック"
@@ -73,7 +73,7 @@ Public Class ResultDisplay
                     End If
                     SetDataGridViewRow(dgvDisplay.Rows.Add, cn, ev(i).key, iRank)
                 Next
-            ElseIf ev(i).PlayMethod = EventClass.PMType.RoundRobin Then
+            ElseIf ev(i).PlayMethod = EventClass.PMType.LeagueLeague Then
                 Dim iRank()() As Integer = {}
                 If ResultDisplayMain.MatchResults.IsLeagueFinished(ev(i).key, "@") Then
                     iRank = ResultDisplayMain.MatchResults.LeagueRank(ev(i).key, "@")
@@ -99,6 +99,7 @@ Public Class ResultDisplay
                     c.DefaultCellStyle.BackColor = Color.AliceBlue
                 End If
             Next
+            RemoveHandler .ColumnWidthChanged, AddressOf GridWidthChange
             AddHandler .ColumnWidthChanged, AddressOf GridWidthChange
             GridWidthChange()
         End With
@@ -424,7 +425,12 @@ Public Class ResultDisplay
     ''' Word version 12 or later gets ".docm". Every older version gets ".doc".
     ''' </summary>
     Private Function GetDocExt() As String
-        Dim appVer As Object = CreateObject("Word.Application")
+        Dim appVer As Object = Nothing
+        ' Word が無い PC では CreateObject が例外になる
+        Try
+            appVer = CreateObject("Word.Application")
+        Catch ex As Exception
+        End Try
         If appVer Is Nothing Then
             Return ".docx"
         End If
@@ -833,6 +839,7 @@ Public Class ResultDisplay
                 Next
             Next
             c = Nothing
+            SR.Close()
             Process.Start(AppDir & "\PrintTeamGameList.exe", " """ & ConfigDir & "\PrintList.txt""")
         Catch ex As Exception
             SO = ex
@@ -990,8 +997,8 @@ Public Class ResultDisplay
         ' every 60 seconds.
         Static LastWriteTime As Date
         Dim EventInfo As New IO.DirectoryInfo(EventDir + "\result")
-        ' An empty result folder means nothing to refresh.
-        If EventInfo.EnumerateFiles.Count = 0 Then
+        ' A missing or empty result folder means nothing to refresh.
+        If Not EventInfo.Exists OrElse EventInfo.EnumerateFiles.Count = 0 Then
             Exit Sub
         End If
         Dim LastUpdateTime As Date = EventInfo.EnumerateFiles.OrderByDescending(Function(pred) pred.LastWriteTime).First.LastWriteTime
@@ -1012,7 +1019,10 @@ Public Class ResultDisplay
             Next
             Dim ec As EventClass = ResultDisplayMain.EventClasses(dgr.Cells(0).Tag)
             If ec.PlayMethod = EventClass.PMType.League Then
-                For Each lb As PM_League.PM_LeagueBlock In CType(ec.pm, PM_League).block.Values
+                ' The rows of a league's blocks follow each other in block order, so the row's
+                ' place among the rows of its class gives its block.
+                Dim bi As Integer = dgvDisplay.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Index < dgr.Index AndAlso r.Cells(0).Tag = dgr.Cells(0).Tag)
+                For Each lb As PM_League.PM_LeagueBlock In CType(ec.pm, PM_League).block.Skip(bi).Take(1)
                     Dim cn As String = ec.EventName
                     If CType(ec.pm, PM_League).blocks > 1 Then
                         cn += " " & lb.name & " ブロック"
@@ -1023,7 +1033,7 @@ Public Class ResultDisplay
                     End If
                     SetDataGridViewRow(dgr.Index, cn, ec.key, iRank)
                 Next
-            ElseIf ec.PlayMethod = EventClass.PMType.RoundRobin Then
+            ElseIf ec.PlayMethod = EventClass.PMType.LeagueLeague Then
                 Dim iRank()() As Integer = {}
                 If ResultDisplayMain.MatchResults.IsLeagueFinished(ec.key, "@") Then
                     iRank = ResultDisplayMain.MatchResults.LeagueRank(ec.key, "@")
@@ -1032,7 +1042,8 @@ Public Class ResultDisplay
             Else
                 SetDataGridViewRow(dgr.Index, ec.EventName, ec.key, ResultDisplayMain.MatchResults.TornamentRank(ec.key))
             End If
-
+            ' Each row takes back only its own awards; blocks of one league share the key.
+            AwardCollection.Clear()
         Next
         AwardCollection.Clear()
         With dgvDisplay
@@ -1048,6 +1059,7 @@ Public Class ResultDisplay
                     c.DefaultCellStyle.BackColor = Color.AliceBlue
                 End If
             Next
+            RemoveHandler .ColumnWidthChanged, AddressOf GridWidthChange
             AddHandler .ColumnWidthChanged, AddressOf GridWidthChange
             GridWidthChange()
         End With

@@ -58,6 +58,11 @@ Module ResultDisplayMain
             ' いけない.
             For Each para As Paragraph In wordDoc.MainDocumentPart.Document.Body.Elements(Of Paragraph)
                 If para.InnerText <> "" Then
+                    ' Runs without RunProperties mark the joined runs to delete below, and the
+                    ' replaced run copies them, so every run of the template gets one first.
+                    For Each r As Run In para.Elements(Of Run)
+                        If r.RunProperties Is Nothing Then r.RunProperties = New RunProperties
+                    Next
                     Dim HangLine As String = ""
                     Dim HangIndex As Integer = 0
                     With para.Elements(Of Run)
