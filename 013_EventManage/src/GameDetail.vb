@@ -12,7 +12,7 @@ Public Class GameDetail
     Public Sub Add(ByVal pd As PointDetail)
         Point.Add(pd)
     End Sub
-    Public ReadOnly Property Match(ByVal index As Integer) As Integer
+    Public Default ReadOnly Property Match(ByVal index As Integer) As Integer
         Get
             Dim nMath As Integer = 0
             Dim bMach As Boolean = True
@@ -81,7 +81,7 @@ Public Class PointDetail
             End Try
         End Get
     End Property
-    Public ReadOnly Property Sets(ByVal side As Integer) As Integer
+    Public Default ReadOnly Property Sets(ByVal side As Integer) As Integer
         Get
             Try
                 If Point Is Nothing OrElse Point(0) Is Nothing Then

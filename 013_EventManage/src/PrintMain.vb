@@ -38,7 +38,7 @@ Module PrintMain
                     Exit Sub
                 End If
 
-                EventClass.Common.GetConfig()
+                Common.GetConfig()
 
                 If Mode = 2 Then
                     ExcelOut()
@@ -65,7 +65,7 @@ Module PrintMain
 
                 '印刷向き、マージン設定
                 pd.DefaultPageSettings.Landscape = False
-                pd.DefaultPageSettings.Margins = EventClass.Common.setting.PrintMargin
+                pd.DefaultPageSettings.Margins = Common.setting.PrintMargin
 
                 AddHandler pd.PrintPage, New PrintPageEventHandler(AddressOf pd_PrintPage)
 

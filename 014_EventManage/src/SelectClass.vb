@@ -8,9 +8,9 @@ Public Class SelectClass
 
         Common.SetControlFont(Me, Nothing)
         ComboBox1.DisplayMember = "Key"
-        ComboBox1.Items.Add(New KeyValuePair(Of String, EventClass.EventClass)("全て", Nothing))
+        ComboBox1.Items.Add(New KeyValuePair(Of String, EventClass)("全て", Nothing))
         For Each cls In EventClasses.Values(True, 1)
-            ComboBox1.Items.Add(New KeyValuePair(Of String, EventClass.EventClass)(cls.EventName, cls))
+            ComboBox1.Items.Add(New KeyValuePair(Of String, EventClass)(cls.EventName, cls))
             If cls.key = Me.Tag Then
                 tagIdx = ComboBox1.Items.Count - 1
             End If
@@ -26,7 +26,7 @@ Public Class SelectClass
 
     End Sub
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
-        Dim cls As EventClass.EventClass
+        Dim cls As EventClass
 
         If ComboBox1.SelectedItem IsNot Nothing Then
             cls = ComboBox1.SelectedItem.Value
@@ -68,7 +68,7 @@ Public Class SelectClass
                 Next
             End If
         Else
-            For Each cls As EventClass.EventClass In EventClasses.Values(False, 0)
+            For Each cls As EventClass In EventClasses.Values(False, 0)
                 If rbOrderWhite.Checked = True Then
                     lstPrint.Add(New TeamNamePair(cls.EventName, 0, cls.key))
                 Else
