@@ -164,6 +164,17 @@ Public Class EventClass
         LeageTornament = 2
         LeagueLeague = 3
     End Enum
+
+    ''' <summary>試合形式の表示名</summary>
+    Shared Function PlayMethodString(ByVal t As PMType) As String
+        Select Case t
+            Case PMType.Tornament : Return "トーナメント"
+            Case PMType.League : Return "リーグ戦"
+            Case PMType.LeageTornament : Return "予選リーグ・決勝トーナメント"
+            Case PMType.LeagueLeague : Return "予選リーグ・決勝リーグ"
+        End Select
+        Return ""
+    End Function
 End Class
 
 

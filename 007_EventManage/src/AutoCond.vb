@@ -227,7 +227,7 @@ Friend Class AutoCond
                     ' The block-court options are enabled only when some class uses a double play
                     ' method; otherwise the method falls back to timetable order.
                     Select Case SettingCommon.EventClasses(lst.Items(ln).Key).PlayMethod
-                        Case EventClass.PMType.TournamentDouble, EventClass.PMType.LeagueDouble, EventClass.PMType.KnockOutDouble
+                        Case EventClass.PMType.League, EventClass.PMType.LeageTornament, EventClass.PMType.LeagueLeague
                             l = True
                     End Select
                 Next

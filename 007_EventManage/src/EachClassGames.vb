@@ -32,15 +32,15 @@ Public Class EachClassGames
         Dim pm As PM_League = Nothing
         Dim num As Integer = 0
         Select Case ec.PlayMethod
-            Case EventClass.PMType.トーナメント
+            Case EventClass.PMType.Tornament
                 Label3.Text = EventClass.PlayMethodString(ec.PlayMethod)
                 CheckBox1.Visible = False
                 ' A tournament has no block view, so the list moves up into the checkbox's place.
                 ListView1.Top = Label3.Bottom + 3
-            Case EventClass.PMType.リーグ戦
+            Case EventClass.PMType.League
                 Label3.Text = EventClass.PlayMethodString(ec.PlayMethod)
                 pm = DirectCast(ec.pm, PM_League)
-            Case EventClass.PMType.予選L決勝T
+            Case EventClass.PMType.LeageTornament
                 Label3.Text = EventClass.PlayMethodString(ec.PlayMethod)
                 pm = DirectCast(ec.pm(1), PM_League)
                 num = pm.MaxEntries
@@ -48,7 +48,7 @@ Public Class EachClassGames
                 ' games per round, plus one. For example, n=5 gives 10/2=5, so num=6, and turns
                 ' from 6 on are final rounds.
                 num = CInt(Math.Ceiling((num * num - num) / 2 / Math.Floor(num / 2)) + 1)
-            Case EventClass.PMType.予選L決勝L
+            Case EventClass.PMType.LeagueLeague
                 Label3.Text = EventClass.PlayMethodString(ec.PlayMethod)
                 pm = DirectCast(ec.pm(1), PM_League)
                 num = pm.MaxEntries
@@ -119,7 +119,7 @@ Public Class EachClassGames
                 Dim lvi As ListViewItem = ListView2.Items.Add("")
                 '
                 Dim bk As String = lb.name
-                Dim gp As GamePairLeague = TryCast(Common.setting.GamePair.GetList(ec.key, EventClass.PMType.リーグ戦), GamePairLeague)
+                Dim gp As GamePairLeague = TryCast(EventClassSetting.SettingCommon.GamePair.GetList(ec.key, EventClass.PMType.League), GamePairLeague)
                 lvi.SubItems.Add(bk & " ブロック")
                 Dim n As Integer = gp.NoHeld(bk).Count()
                 ' The block's matches are all league pairings minus the ones marked as not held.
@@ -129,7 +129,7 @@ Public Class EachClassGames
                 lvi.SubItems.Add(CStr(gp.BlockUmpire(bk))).Name = "check"
                 lvi.Tag = New String() {ec.key, "L", lb.name}
             Next
-            If ec.PlayMethod = EventClass.PMType.予選L決勝T Then
+            If ec.PlayMethod = EventClass.PMType.LeageTornament Then
                 ketsu = 1
                 Dim i As Integer = num
                 Do
@@ -144,13 +144,13 @@ Public Class EachClassGames
                     i += 1
                     ketsu += 1
                 Loop
-            ElseIf ec.PlayMethod = EventClass.PMType.予選L決勝L Then
+            ElseIf ec.PlayMethod = EventClass.PMType.LeagueLeague Then
                 pm = DirectCast(ec.pm(0), PM_League)
                 dicLBs = pm.block
                 For Each lb As PM_League.PM_LeagueBlock In dicLBs
                     ' The final league's pairings live under the class key with "-@" and block
                     ' "@".
-                    Dim gp As GamePairLeague = TryCast(Common.setting.GamePair.GetList(ec.key & "-@", EventClass.PMType.リーグ戦), GamePairLeague)
+                    Dim gp As GamePairLeague = TryCast(EventClassSetting.SettingCommon.GamePair.GetList(ec.key & "-@", EventClass.PMType.League), GamePairLeague)
                     Dim n As Integer = gp.NoHeld(CStr("@")).Count()
                     Dim lvi As ListViewItem = ListView2.Items.Add("")
                     lvi.SubItems.Add("決勝ブロック")
@@ -450,7 +450,7 @@ Public Class EachClassGames
                 h.SubItem.Text = CStr(Not CBool(h.SubItem.Text))
                 ' The "-@" suffix is added only when the row's block name is "@".
                 Dim key As String = CStr(ec.key & CType(IIf(h.Item.Tag(2) = "@", "-@", ""), String))
-                Dim gp As GamePairLeague = TryCast(Common.setting.GamePair.GetList(key, EventClass.PMType.リーグ戦), GamePairLeague)
+                Dim gp As GamePairLeague = TryCast(EventClassSetting.SettingCommon.GamePair.GetList(key, EventClass.PMType.League), GamePairLeague)
                 gp.BlockUmpire(h.Item.Tag(2)) = CBool(h.SubItem.Text)
             End If
         End If

@@ -39,7 +39,7 @@ Public Class TimeTableInfo
             Dim entries As Integer = 0
             Dim block As String = "なし"
             Select Case ec.PlayMethod
-                Case EventClass.PMType.LeagueAndTournament
+                Case EventClass.PMType.LeageTornament
                     method = "予選リーグ・決勝トーナメント"
                     entries = CType(ec.pm(1), PM_League).MaxEntries
                     ' Rounds needed for a round robin of n entries: n(n-1)/2 matches at floor(n/2)
@@ -47,15 +47,15 @@ Public Class TimeTableInfo
                     ' to 5 count as qualifying.
                     entries = Math.Ceiling((entries * entries - entries) / 2 / Math.Floor(entries / 2)) + 1
                     block = GetBlockString(CType(ec.pm(1), PM_League).block.ToList())
-                Case EventClass.PMType.LeagueAndLeague
+                Case EventClass.PMType.LeagueLeague
                     method = "予選リーグ・決勝リーグ"
                     entries = CType(ec.pm(1), PM_League).MaxEntries
                     entries = Math.Ceiling((entries * entries - entries) / 2 / Math.Floor(entries / 2)) + 1
                     block = GetBlockString(CType(ec.pm(1), PM_League).block.ToList())
-                Case EventClass.PMType.Leaugue
+                Case EventClass.PMType.League
                     method = "リーグ戦"
                     block = GetBlockString(CType(ec.pm, PM_League).block.ToList())
-                Case EventClass.PMType.Tournament
+                Case EventClass.PMType.Tornament
                     method = "トーナメント"
             End Select
             itm.SubItems.Add(method)

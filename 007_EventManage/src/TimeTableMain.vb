@@ -10,7 +10,7 @@ Public Class TornamentResult : Inherits TornamentBase(Of PackResult)
     Sub New(ByVal cls As EventClass, ByVal pml As PM_League)
         ' The bracket holds the smaller of member count and finalist count; the flag is set only
         ' for the rank_consolation type.
-        MyBase.New(IIf(cls.MemberCount < pml.getFinalistCount, cls.MemberCount, pml.getFinalistCount), IIf(CType(cls.pm(0), PM_Tornament).type = PM_Tornament.TornamentType.rank_consolation, True, False))
+        MyBase.New(IIf(cls.MemberCount < pml.getFinalistCount, cls.MemberCount, pml.getFinalistCount), IIf(CType(cls.pm(0), PM_Tornament).type = PM_Tornament.TornamentType.Bronze, True, False))
         ec = cls
         setnum = CType(cls.pm(0), PM_Tornament).games
         Dim maxEntries As Integer = pml.MaxEntries
@@ -20,7 +20,7 @@ Public Class TornamentResult : Inherits TornamentBase(Of PackResult)
         lastfloor = totalFloors
     End Sub
     Sub New(ByVal cls As EventClass)
-        MyBase.New(cls.MemberCount, IIf(CType(cls.pm, PM_Tornament).type = PM_Tornament.TornamentType.rank_consolation, True, False))
+        MyBase.New(cls.MemberCount, IIf(CType(cls.pm, PM_Tornament).type = PM_Tornament.TornamentType.Bronze, True, False))
         ec = cls
 
         setnum = CType(cls.pm, PM_Tornament).games
@@ -30,7 +30,7 @@ Public Class TornamentResult : Inherits TornamentBase(Of PackResult)
         Try
             ' Returns False when the class has no pair list, when any needed entry is missing, or
             ' on any exception.
-            Dim ip = CType(SettingCommon.GamePair.GetList(ec.key, EventClass.PMType.tornament), GamePairTornament)
+            Dim ip = CType(SettingCommon.GamePair.GetList(ec.key, EventClass.PMType.Tornament), GamePairTornament)
             If ip Is Nothing Then Return False
             Dim array = CType(PacksCollection("1"), Object())
             For Each item In ip.Items
@@ -94,13 +94,13 @@ Public Class TornamentResult : Inherits TornamentBase(Of PackResult)
                 Return GetMatchResultType(CType(iEnt, PackResult).Entry1, oEnt)
             End If
             oEnt = CType(iEnt, PackResult).GameNo
-            Return MatchResult.MatchResultType.result
+            Return MatchResult.MatchResultType.GameNo
         Else
             oEnt = iEnt
             If IsNumeric(iEnt) Then
-                Return MatchResult.MatchResultType.other
+                Return MatchResult.MatchResultType.Entrant
             Else
-                Return MatchResult.MatchResultType.unsetteled
+                Return MatchResult.MatchResultType.LeagueWinner
             End If
         End If
     End Function
@@ -303,7 +303,7 @@ Module TimeTableMain
 
                     End With
 
-                    If .PlayMethod = EventClass.PMType.league_league OrElse .PlayMethod = EventClass.PMType.league Then
+                    If .PlayMethod = EventClass.PMType.LeagueLeague OrElse .PlayMethod = EventClass.PMType.league Then
                         ' Two-part keys at floor 0 are the league part, taken as all or nothing.
                         With MatchResults.MatchResultInClass(.key, 0, False).Where(Function(pred) pred.Key.Split(New Char() {"-"c}).Length = 2)
                             Dim gitems = items.Where(Function(pred) pred.Key.Split(New Char() {"-"c}).Length = 2)
@@ -326,7 +326,7 @@ Module TimeTableMain
                     If Not countdelstr.Contains(.key) Then
                         classGameList(.key).block = True
                         If classGameList.ContainsKey(.key) Then
-                            If .PlayMethod = EventClass.PMType.tunarament_league AndAlso classGameList(.key).floor > 0 Then
+                            If .PlayMethod = EventClass.PMType.LeageTornament AndAlso classGameList(.key).floor > 0 Then
                                 Dim its = tlist(0).Where(Function(pred) pred.Key.Split(New Char() {"-"c})(0) = .key AndAlso pred.Key.Split(New Char() {"-"c}).Length = 2).Concat(tlist(1).Where(Function(pred) pred.Key.Split(New Char() {"-"c})(0) = .key AndAlso pred.Key.Split(New Char() {"-"c}).Length = 2))
                                 ' Offset is the distance from the class's earliest league-part
                                 ' entry to the floor found above; for floor 3 and earliest 1,
