@@ -8,4 +8,10 @@ Public Enum DataType
     OnGame = 3
     NextGame = 4
     TabletControl = 5
+    Network = 6
+    Detailput = 7
+    GetNextGame = 8
+    SetGameNumber = 9
+    SetGameStatus = 10
+    Resultput = 11
 End Enum

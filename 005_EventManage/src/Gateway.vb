@@ -73,13 +73,13 @@ Public Class Gateway
                 Exit Sub
             End Try
         End If
-        rcRemote.SetDelegate(AddressOf GetCourt, DataType.Court)
-        rcRemote.SetDelegate(AddressOf GetGame, DataType.Game)
-        rcRemote.SetDelegate(AddressOf GetNextGame, DataType.NextGame)
-        rcRemote.SetDelegate(AddressOf CancelGame, DataType.Cancel)
-        rcRemote.SetDelegate(AddressOf ProcessNone, DataType.None)
-        rcRemote.SetDelegate(AddressOf GetTimeTable, DataType.TimeTable)
-        rcRemote.GetData(DataType.Court, "")
+        rcRemote.SetDelegate(AddressOf GetCourt, DataType.Network)
+        rcRemote.SetDelegate(AddressOf GetGame, DataType.Detailput)
+        rcRemote.SetDelegate(AddressOf GetNextGame, DataType.GetNextGame)
+        rcRemote.SetDelegate(AddressOf CancelGame, DataType.SetGameNumber)
+        rcRemote.SetDelegate(AddressOf ProcessNone, DataType.Resultput)
+        rcRemote.SetDelegate(AddressOf GetTimeTable, DataType.SetGameStatus)
+        rcRemote.GetData(DataType.Network, "")
         tcUdp = New TabletClient
         System.Threading.Thread.Sleep(2000)
         If First = True Then
@@ -93,7 +93,7 @@ Public Class Gateway
         Dim cInfo As CourtInfo = dicCourt(court)
         cInfo.Enabled = False
         cInfo.Status() = ClientStatus.NotConnect
-        rcRemote.PutData(DataType.Court, court & ",0")
+        rcRemote.PutData(DataType.Network, court & ",0")
         tcUdp.SendData(court, "court" & vbNewLine & "0" & vbNewLine & "0", True)
     End Sub
     Default Public WriteOnly Property EnabledCourt(court As String) As Boolean
@@ -198,7 +198,7 @@ Public Class Gateway
                 tcUdp.SendData(lines(0), "game" & vbNewLine & String.Join(vbNewLine, lines, 1, lines.Length - 1), False)
                 If dicCourt(lines(0)).doOnGameInGetNextGame = True Then
                     lines = lines(1).Split(",")
-                    rcRemote.PutData(DataType.Cancel, lines(1) & "," & ClientStatus.StartWait)
+                    rcRemote.PutData(DataType.SetGameNumber, lines(1) & "," & ClientStatus.StartWait)
                 End If
             End If
         End If
@@ -216,11 +216,11 @@ Public Class Gateway
             If dicCourt(lines(0)).Status = ClientStatus.StartWait Then
                 dicCourt(lines(0)).Status = ClientStatus.Wait
                 tcUdp.SendData(lines(0), "cancel", False)
-                rcRemote.PutData(DataType.Cancel, lines(1) & "," & ClientStatus.Wait)
+                rcRemote.PutData(DataType.SetGameNumber, lines(1) & "," & ClientStatus.Wait)
             ElseIf dicCourt(lines(0)).Status = ClientStatus.OnGame Then
-                rcRemote.PutData(DataType.Cancel, lines(1) & "," & ClientStatus.PrintWait)
+                rcRemote.PutData(DataType.SetGameNumber, lines(1) & "," & ClientStatus.PrintWait)
             Else
-                rcRemote.PutData(DataType.Cancel, lines(1) & "," & ClientStatus.Wait)
+                rcRemote.PutData(DataType.SetGameNumber, lines(1) & "," & ClientStatus.Wait)
             End If
         End If
     End Sub
@@ -274,11 +274,10 @@ Public Class Gateway
         If message.Length < 5 Then
             Exit Sub
         End If
-        For i As Integer = message.Length - 1 To 0
+        For i As Integer = message.Length - 1 To 0 Step -1
             If message(i) = "" Then
                 Array.Resize(message, i)
-            End If
-            If message(i) <> "" Then
+            Else
                 Exit For
             End If
         Next
@@ -300,7 +299,7 @@ Public Class Gateway
                         cInfo.Status = ClientStatus.Wait
                         cInfo.SetBattery(message(message.Length - 1))
                         If message.Length = 5 Then
-                            rcRemote.PutData(DataType.Court, court & ",1")
+                            rcRemote.PutData(DataType.Network, court & ",1")
                         End If
                         Exit Sub
                     End If
@@ -314,7 +313,7 @@ Public Class Gateway
             Dim cInfo As CourtInfo = dicCourt(court)
             cInfo.TabNo = ""
             cInfo.Status() = ClientStatus.NotConnect
-            rcRemote.PutData(DataType.Court, court & ",0")
+            rcRemote.PutData(DataType.Network, court & ",0")
         End If
     End Sub
 
@@ -322,12 +321,12 @@ Public Class Gateway
         If message.Length < 2 OrElse dicCourt.ContainsKey(court) = False Then Exit Sub
         dicCourt(court).doOnGameInGetNextGame = (message(1) = "1")
         dicCourt(court).SetBattery(message(message.Length - 1))
-        rcRemote.GetData(DataType.NextGame, court)
+        rcRemote.GetData(DataType.GetNextGame, court)
     End Sub
 
     Private Sub tcUdp_Game(message() As String, ByRef cancel As String) Handles tcUdp.Game
         If message.Length > 3 AndAlso message(2) = password AndAlso IsNumeric(message(3)) Then
-            rcRemote.GetData(DataType.Game, message(1))
+            rcRemote.GetData(DataType.Detailput, message(1))
             cancel = False
         Else
             cancel = True
@@ -339,7 +338,7 @@ Public Class Gateway
         Dim cInfo As CourtInfo = dicCourt(court)
         cInfo.SetBattery(message(message.Length - 1))
         cInfo.Status = ClientStatus.Wait
-        rcRemote.PutData(DataType.Cancel, message(1) & "," & ClientStatus.Wait)
+        rcRemote.PutData(DataType.SetGameNumber, message(1) & "," & ClientStatus.Wait)
     End Sub
 
     Private Sub tcUdp_Result(message() As String, court As String) Handles tcUdp.Result
@@ -359,7 +358,7 @@ Public Class Gateway
         For i As Integer = 1 To message.Length - 2
             msg &= message(i) & vbNewLine
         Next
-        rcRemote.PutData(DataType.Game, msg)
+        rcRemote.PutData(DataType.Detailput, msg)
     End Sub
 
     Private Sub tcUdp_Print(message() As String, court As String) Handles tcUdp.Print
@@ -379,7 +378,7 @@ Public Class Gateway
             msg &= vbNewLine & message(i)
             If i = 1 Then msg &= "," & court
         Next
-        rcRemote.GetData(DataType.None, msg)
+        rcRemote.GetData(DataType.Resultput, msg)
     End Sub
 
     Private Sub tcUdp_TeamMember(message() As String, court As String) Handles tcUdp.TeamMember
@@ -400,7 +399,7 @@ Public Class Gateway
         For i As Integer = 1 To message.Length - 2
             msg &= message(i) & vbNewLine
         Next
-        rcRemote.PutData(DataType.None, msg)
+        rcRemote.PutData(DataType.Resultput, msg)
     End Sub
 
     Private Sub tcUdp_Progress(message() As String, court As String) Handles tcUdp.Progress
@@ -445,9 +444,9 @@ Public Class Gateway
 
     Private Sub tcUdp_TimeTable(arena As String, address As String) Handles tcUdp.TimeTable
         If arena = "3" Then
-            rcRemote.GetData(DataType.None, "1")
+            rcRemote.GetData(DataType.Resultput, "1")
         Else
-            rcRemote.GetData(DataType.TimeTable, arena & vbNewLine & address)
+            rcRemote.GetData(DataType.SetGameStatus, arena & vbNewLine & address)
         End If
     End Sub
     Public Sub ShowMessage(title As String, text As String)

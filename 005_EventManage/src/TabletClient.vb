@@ -156,7 +156,7 @@ Public Class TabletClient
     Private Sub UDPSender(ByVal msg() As String)
         Dim udp As UdpClient = Nothing
         Try
-            udp = New UdpClient(IIf(Common.setting.IPV6, AddressFamily.InterNetworkV6, AddressFamily.InterNetwork))
+            udp = New UdpClient(CType(IIf(Common.setting.IPV6, AddressFamily.InterNetworkV6, AddressFamily.InterNetwork), AddressFamily))
             udp.Client.SendTimeout = 5000
             Dim buf As Byte() = Encoding.UTF8.GetBytes(msg(0))
             Dim client As New IPEndPoint(dicClient.Item(msg(1)), dicPort.Item(dicClient.Item(msg(1))))
@@ -193,7 +193,7 @@ Public Class TabletClient
                 ipeTimeTable.Remove(msg(1))
             End If
             If Common.setting.Log Then Common.Log("UDP(send):" & client.Address.ToString & ":" & client.Port.ToString, "Gateway:UDPTimeTableSender", False, Nothing)
-            udp = New UdpClient(IIf(Common.setting.IPV6, AddressFamily.InterNetworkV6, AddressFamily.InterNetwork))
+            udp = New UdpClient(CType(IIf(Common.setting.IPV6, AddressFamily.InterNetworkV6, AddressFamily.InterNetwork), AddressFamily))
             udp.Client.SendTimeout = 5000
             Dim buf As Byte() = Encoding.UTF8.GetBytes(msg(0))
             udp.Send(buf, buf.Length, client)

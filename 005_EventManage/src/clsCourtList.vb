@@ -84,9 +84,11 @@ Public Module StatusModule
         Wait
         StartWait
         OnGame
+        PrintWait
+        Disconnected = NotConnect
     End Enum
     ''' <summary>
     ''' Listed in the same order as ClientStatus.
     ''' </summary>
-    Public StatusWord() As String = {"未接続", "待機", "開始前", "試合中"}
+    Public StatusWord() As String = {"未接続", "待機", "開始前", "試合中", "印刷待ち"}
 End Module
