@@ -6,14 +6,14 @@ Public Class CommunicateServer
 	Public result As DialogResult = DialogResult.None
 
 	Public Sub Open()
-		ResultClientMain.rcRemote = New RemoteClient(clsRemoteClient.ClientType.Udp)
+		ResultClientMain.rcRemote = New RemoteClient(clsRemoteClient.ClientType.ResultClient)
 		If Not ResultClientMain.rcRemote.Open(0) Then
 			result = DialogResult.No
 			Exit Sub
 		End If
 		' The handler is set before the request so the reply reaches SetList.
-		ResultClientMain.rcRemote.SetDelegate(New RemoteClient.SetTextDelegate(AddressOf SetList), DataType.Status)
-		ResultClientMain.rcRemote.GetData(DataType.Status, "2")
+		ResultClientMain.rcRemote.SetDelegate(New RemoteClient.SetTextDelegate(AddressOf SetList), DataType.SetGameStatus)
+		ResultClientMain.rcRemote.GetData(DataType.SetGameStatus, "2")
 	End Sub
 
 	Private Sub SetList(ByVal message As String)

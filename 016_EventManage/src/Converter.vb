@@ -177,7 +177,7 @@ Public Class ResultTeamClientInput
         snd &= Join(res.PointString(False, tgf.Point(no))) & vbCrLf
         snd &= res.tmGameStart & "," & res.tmGameEnd & "," & res.NumofShuttles.ToString & ","
         res = Nothing
-        ResultClientMain.rcRemote.PutData(DataType.Result, snd)
+        ResultClientMain.rcRemote.PutData(DataType.Detailput, snd)
 
     End Sub
     Private Sub GetPlayer(ByVal no As Integer, ByVal side As Integer, ByVal pos As Integer, ByVal mc As Boolean)
@@ -189,7 +189,7 @@ Public Class ResultTeamClientInput
         ElseIf side = 1 Then
             snd &= IIf(mc, mtr(no).MCPlayer1(pos).ToString, mtr(no).Player1(pos).ToString)
         End If
-        ResultClientMain.rcRemote.PutData(DataType.Players, snd)
+        ResultClientMain.rcRemote.PutData(DataType.Resultput, snd)
 
     End Sub
     Private Overloads Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click, btnForceClose.Click
@@ -234,18 +234,18 @@ Public Class ResultTeamClientInput
         res.SetResult(s)
         snd &= Join(res.PointString(True, 0)) & vbCrLf
         snd &= gst & "," & gen & "," & nos.ToString & "," & txtUmpire.Text
-        ResultClientMain.rcRemote.PutData(DataType.Result, snd)
+        ResultClientMain.rcRemote.PutData(DataType.Detailput, snd)
     End Sub
     Private Sub PrintTemp(ByVal umpire As String, ByVal gameno As String)
 
         ' The leading 3 marks a print request. PrintPara adds the game index after the umpire.
         Dim snd As String = "3" & vbCrLf & gameno & vbCrLf & umpire
-        ResultClientMain.rcRemote.PutData(DataType.Players, snd)
+        ResultClientMain.rcRemote.PutData(DataType.Resultput, snd)
     End Sub
 
     Private Sub PrintPara(ByVal umpire As String, ByVal gameno As String, ByVal no As Integer)
         Dim snd As String = "3" & vbCrLf & gameno & vbCrLf & umpire & "," & no.ToString
-        ResultClientMain.rcRemote.PutData(DataType.Players, snd)
+        ResultClientMain.rcRemote.PutData(DataType.Resultput, snd)
     End Sub
 
 End Class

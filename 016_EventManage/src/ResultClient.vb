@@ -27,10 +27,10 @@ Public Class ResultClient
         GetMouseClickSpeed()
 
         'リモート側のデータ受取デリゲート設定
-        rcRemote.SetDelegate(AddressOf DisplayInput, DataType.InputResult)
-        rcRemote.SetDelegate(AddressOf OngameDisplay, DataType.OnGame)
-        rcRemote.SetDelegate(AddressOf SetList, DataType.MainList)
-        rcRemote.SetDelegate(AddressOf GetChatStatus, DataType.ChatStatus)
+        rcRemote.SetDelegate(AddressOf DisplayInput, DataType.Detailput)
+        rcRemote.SetDelegate(AddressOf OngameDisplay, DataType.SetGameNumber)
+        rcRemote.SetDelegate(AddressOf SetList, DataType.SetGameStatus)
+        rcRemote.SetDelegate(AddressOf GetChatStatus, DataType.Resultput)
     End Sub
 
     ''' <summary>試合状況毎に表示する色</summary>
@@ -100,12 +100,12 @@ Public Class ResultClient
                     .Rows(r).Cells(i).Tag = TimeTableList.List(2)(c).Value
                     .Rows(r).Cells(i).Value = TimeTableList.List(2)(c).Key
                     Select Case GameStatusList.Item(CStr(TimeTableList.List(2)(c).Key))
-                        Case GameStatus.DropOut : .Rows(r).Cells(i).Style.BackColor = sc.DropOut
-                        Case GameStatus.Game_Finish : .Rows(r).Cells(i).Style.BackColor = sc.Finish
-                        Case GameStatus.None : .Rows(r).Cells(i).Style.BackColor = sc.None
-                        Case GameStatus.Game_Can_Input : .Rows(r).Cells(i).Style.BackColor = sc.CanInput
-                        Case GameStatus.Game_OnGame : .Rows(r).Cells(i).Style.BackColor = sc.OnGame
-                        Case GameStatus.Postpone : .Rows(r).Cells(i).Style.BackColor = sc.Postpone
+                        Case MatchResult.GameStatus.DropOut : .Rows(r).Cells(i).Style.BackColor = sc.DropOut
+                        Case MatchResult.GameStatus.GameFinished : .Rows(r).Cells(i).Style.BackColor = sc.Finish
+                        Case MatchResult.GameStatus.CantInput : .Rows(r).Cells(i).Style.BackColor = sc.None
+                        Case MatchResult.GameStatus.NotStart : .Rows(r).Cells(i).Style.BackColor = sc.CanInput
+                        Case MatchResult.GameStatus.OnGame : .Rows(r).Cells(i).Style.BackColor = sc.OnGame
+                        Case MatchResult.GameStatus.PostPone : .Rows(r).Cells(i).Style.BackColor = sc.Postpone
                         Case Else : .Rows(r).Cells(i).Style.BackColor = sc.None
                     End Select
                     ' Making the selection colour equal to the status colour keeps the status
@@ -207,12 +207,12 @@ Public Class ResultClient
                             .Rows(cnt).Cells(j).Tag = TimeTableList.List(2).Item(i).Value
                             GameStatusList.Item(key) = Stat.Item(key)
                             Select Case GameStatusList.Item(key)
-                                Case GameStatus.DropOut : .Rows(cnt).Cells(j).Style.BackColor = sc.DropOut
-                                Case GameStatus.Game_Finish : .Rows(cnt).Cells(j).Style.BackColor = sc.Finish
-                                Case GameStatus.None : .Rows(cnt).Cells(j).Style.BackColor = sc.None
-                                Case GameStatus.Game_Can_Input : .Rows(cnt).Cells(j).Style.BackColor = sc.CanInput
-                                Case GameStatus.Game_OnGame : .Rows(cnt).Cells(j).Style.BackColor = sc.OnGame
-                                Case GameStatus.Postpone : .Rows(cnt).Cells(j).Style.BackColor = sc.Postpone
+                                Case MatchResult.GameStatus.DropOut : .Rows(cnt).Cells(j).Style.BackColor = sc.DropOut
+                                Case MatchResult.GameStatus.GameFinished : .Rows(cnt).Cells(j).Style.BackColor = sc.Finish
+                                Case MatchResult.GameStatus.CantInput : .Rows(cnt).Cells(j).Style.BackColor = sc.None
+                                Case MatchResult.GameStatus.NotStart : .Rows(cnt).Cells(j).Style.BackColor = sc.CanInput
+                                Case MatchResult.GameStatus.OnGame : .Rows(cnt).Cells(j).Style.BackColor = sc.OnGame
+                                Case MatchResult.GameStatus.PostPone : .Rows(cnt).Cells(j).Style.BackColor = sc.Postpone
                                 Case Else : .Rows(cnt).Cells(j).Style.BackColor = sc.None
                             End Select
                             .Rows(cnt).Cells(j).Style.SelectionBackColor = .Rows(cnt).Cells(j).Style.BackColor
@@ -256,7 +256,7 @@ Public Class ResultClient
                 ' Without it, a double-click on the selected cell would both open result input and
                 ' switch the status.
                 Timer1.Stop()
-                rcRemote.GetData(DataType.InputResult, str)
+                rcRemote.GetData(DataType.Detailput, str)
             End If
         End If
     End Sub
@@ -289,11 +289,11 @@ Public Class ResultClient
 
 #Region " 試合中選手一覧 "
     Private Sub msOnGameQry_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msOnGameQry.Click
-        rcRemote.GetData(DataType.OnGame, "2")
+        rcRemote.GetData(DataType.SetGameNumber, "2")
     End Sub
 
     Private Sub OngameDisplay(ByVal message As String)
-        Dim ogq As New Remote.OnGameQryClient(message)
+        Dim ogq As New OnGameQryClient(message)
         ogq.Show(Me)
     End Sub
 #End Region
@@ -318,8 +318,8 @@ Public Class ResultClient
     Public Sub GetMouseClickSpeed()
         ' レジストリキーを開く
         Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Control Panel\\Mouse", True)
-        Dim RegMouseStat As String = regkey.GetValue("DoubleClickSpeed")
-        regkey.Close()
+        Dim RegMouseStat As String = Nothing
+        If regkey IsNot Nothing Then RegMouseStat = regkey.GetValue("DoubleClickSpeed") : regkey.Close()
         ' The timer waits one system double-click interval plus 100 ms. A registry value of 500
         ' gives 600 ms, and a missing or non-numeric value gives 1000 ms.
         Timer1.Interval = IIf(IsNumeric(RegMouseStat), RegMouseStat, 900) + 100
@@ -334,11 +334,11 @@ Public Class ResultClient
         ' Only OnGame and Can_Input swap with each other. Other statuses are ignored. The cell
         ' colour is not changed here; it changes only when SetList receives the new status.
         Select Case GameStatusList.Item(CStr(dgvc.Value))
-            Case GameStatus.Game_OnGame : nStat = GameStatus.Game_Can_Input
-            Case GameStatus.Game_Can_Input : nStat = GameStatus.Game_OnGame
+            Case MatchResult.GameStatus.OnGame : nStat = MatchResult.GameStatus.NotStart
+            Case MatchResult.GameStatus.NotStart : nStat = MatchResult.GameStatus.OnGame
             Case Else : Exit Sub
         End Select
-        rcRemote.PutData(DataType.OnGame, dgvc.Value & "," & nStat.ToString)
+        rcRemote.PutData(DataType.SetGameNumber, dgvc.Value & "," & nStat.ToString)
     End Sub
 #End Region
 
@@ -361,13 +361,13 @@ Public Class ResultClient
         End If
 
         '保留にできるかチェック
-        If GameStatusList.Item(CStr(cs.Value)) <> GameStatus.None AndAlso GameStatusList.Item(CStr(cs.Value)) <> GameStatus.Game_Can_Input AndAlso GameStatusList.Item(CStr(cs.Value)) <> GameStatus.Postpone Then
+        If GameStatusList.Item(CStr(cs.Value)) <> MatchResult.GameStatus.CantInput AndAlso GameStatusList.Item(CStr(cs.Value)) <> MatchResult.GameStatus.NotStart AndAlso GameStatusList.Item(CStr(cs.Value)) <> MatchResult.GameStatus.PostPone Then
             tsmiPostpone.Visible = False
         Else
             tsmiPostpone.Visible = True
         End If
 
-        If GameStatusList.Item(CStr(cs.Value)) = GameStatus.Postpone Then
+        If GameStatusList.Item(CStr(cs.Value)) = MatchResult.GameStatus.PostPone Then
             tsmiPostpone.Checked = True
         Else
             tsmiPostpone.Checked = False
@@ -381,23 +381,23 @@ Public Class ResultClient
         Dim tStat As Integer
         ' Releasing a postponement always goes to Can_Input, even if the match was None before.
         Select Case GameStatusList.Item(CStr(cs.Value))
-            Case GameStatus.Game_Can_Input
-                tStat = GameStatus.Postpone
-            Case GameStatus.Postpone
-                tStat = GameStatus.Game_Can_Input
-            Case GameStatus.None
-                tStat = GameStatus.Postpone
+            Case MatchResult.GameStatus.NotStart
+                tStat = MatchResult.GameStatus.PostPone
+            Case MatchResult.GameStatus.PostPone
+                tStat = MatchResult.GameStatus.NotStart
+            Case MatchResult.GameStatus.CantInput
+                tStat = MatchResult.GameStatus.PostPone
             Case Else
                 Exit Sub
         End Select
-        rcRemote.PutData(DataType.OnGame, cs.Value & "," & tStat.ToString)
+        rcRemote.PutData(DataType.SetGameNumber, cs.Value & "," & tStat.ToString)
     End Sub
 
     Private Sub tsmiPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsmiPrint.Click
         If MsgBox("スコアシートを印刷しますか？", MsgBoxStyle.YesNo, DataGridView1.SelectedCells(0).Value) = MsgBoxResult.Yes Then
             ' The reply with code 3 and the match number is handled in GetChatStatus, which starts
             ' the print.
-            rcRemote.PutData(DataType.ChatStatus, "3" & vbCrLf & DataGridView1.SelectedCells(0).Value)
+            rcRemote.PutData(DataType.Resultput, "3" & vbCrLf & DataGridView1.SelectedCells(0).Value)
         End If
     End Sub
 
@@ -418,7 +418,7 @@ Public Class ResultClient
                     ' half a second, even if printing is still going on.
                     Shell("PrintScoreSheet.exe """ & _
                                        strPrinter & """ """ & _
-                                       QuoteArgumentText(msgs(1)) & " """ & _
+                                       msgs(1) & " """ & _
                                         PrintScoresheetStr & """", AppWinStyle.MinimizedFocus, True, 500)
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "印刷できませんでした")
@@ -428,16 +428,6 @@ Public Class ResultClient
     End Sub
 
 
-    ''' <summary>
-    ''' 二重引用符で囲まれたコマンドライン引数の中に置く文字列の引用符と直前の円記号をエスケープする
-    ''' </summary>
-    Private Shared Function QuoteArgumentText(ByVal value As String) As String
-        If value Is Nothing Then Return ""
-        ' Each run of backslashes directly before a double quote is doubled, and the quote becomes
-        ' \", following the Windows command-line parsing rules. For example, a"b becomes a\"b, and
-        ' a\"b becomes a\\\"b.
-        Return Regex.Replace(value, "(\\*)""", "$1$1\""")
-    End Function
 
     Private Sub DataGridView1_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles DataGridView1.ItemDrag
         DataGridView1.DoDragDrop(e.Item, DragDropEffects.Move)
@@ -461,7 +451,7 @@ Public Class ResultClient
                 ' column gives ColumnIndex -1, and 0 is sent.
                 params = "5" & vbCrLf & fc.Value & "," & CStr(info.ColumnIndex + 1)
 
-                rcRemote.PutData(DataType.ChatStatus, params)
+                rcRemote.PutData(DataType.Resultput, params)
 
             End If
         End If

@@ -211,7 +211,7 @@ Public Class ResultClientInput
         ' Cancel is set only when both game counters are zero and the umpire text is unchanged;
         ' every other outcome is sent.
         If DialogResult <> DialogResult.Cancel Then
-            ResultClientMain.rcRemote.PutData(DataType.TxData, scores)
+            ResultClientMain.rcRemote.PutData(DataType.Detailput, scores)
         End If
 
         Close()
