@@ -685,7 +685,9 @@ EndResult:
 
         ' The pipe handle is inherited only by a process started without the shell.
         ps.StartInfo.UseShellExecute = False
-        ps.StartInfo.FileName = """" & EventManage.Common.AppDir & "\UploadFile.exe"""
+        ps.StartInfo.FileName = EventManage.Common.AppDir & "\UploadFile.exe"
+        ' Under Mono the child can't open the pipe and writes its message to the standard output.
+        ps.StartInfo.RedirectStandardOutput = True
 
         Using server As New System.IO.Pipes.AnonymousPipeServerStream(IO.Pipes.PipeDirection.In, IO.HandleInheritability.Inheritable)
             ps.StartInfo.Arguments = """" & EventManage.Common.EventDir & """ " & CStr(type) & " " & server.GetClientHandleAsString()
@@ -702,6 +704,7 @@ EndResult:
                     ' pipe without writing.
                     Message = sr.ReadLine()
                 End Using
+                If Message Is Nothing Then Message = ps.StandardOutput.ReadLine()
             Catch e As System.IO.IOException
                 EventManage.Common.Log("Pipe:" & e.Message, "CallUpload", False, Nothing)
             End Try

@@ -17,11 +17,12 @@ namespace EventManage
     [StandardModule]
     internal sealed class UploadFile
     {
-        private const string ResultUrl = "https://www.results.example/system/result.cgi";
+        // The setting ResultUrl in UploadFile.exe.config points the uploads at another server.
+        private static readonly string ResultUrl = System.Configuration.ConfigurationManager.AppSettings["ResultUrl"] ?? "https://www.results.example/system/result.cgi";
         private const string ResultSubDir = @"sub\";
         private static string[] cfgname = new string[10]
         {
-            "main.cfg", "event.cfg", "Entrant.cfg", "EventClass.cfg", "GamePairLeague.cfg", "GamePairLeague.cfg", "TimeTable.cfg", "MatchResult.cfg", "TeamGame.cfg",
+            "main.cfg", "event.cfg", "Entrant.cfg", "EventClass.cfg", "GamePairLeague.cfg", "GamePairTornament.cfg", "TimeTable.cfg", "MatchResult.cfg", "TeamGame.cfg",
             "TimeTableサブ.cfg"
         };
         private static string message = "";
@@ -76,7 +77,7 @@ namespace EventManage
                     {
                         ProjectData.SetProjectError(Ex);
                         Exception ex4 = Ex;
-                        Common.Log("Read: " + ex4.Message, "パスワードファイル", ErrDsp: true, ex4);
+                        Common.Log("Read: " + ex4.Message, "パスワードファイル", blMsgbox: true, ex4);
                         // Exit code 4 ends the process here, so the call after it never runs.
                         Environment.Exit(4);
                         ProjectData.ClearProjectError();
@@ -130,7 +131,7 @@ namespace EventManage
                     {
                         ProjectData.SetProjectError(Ex2);
                         Exception ex2 = Ex2;
-                        Common.Log("Read: " + ex2.Message, "パスワードファイル", ErrDsp: true, ex2);
+                        Common.Log("Read: " + ex2.Message, "パスワードファイル", blMsgbox: true, ex2);
                         Environment.Exit(4);
                         ProjectData.ClearProjectError();
                     }
@@ -252,9 +253,18 @@ namespace EventManage
             // under 20.
             if (Pattern < 20 && Environment.GetCommandLineArgs().Length == 4)
             {
-                using AnonymousPipeClientStream anonymousPipeClientStream = new AnonymousPipeClientStream(PipeDirection.Out, Environment.GetCommandLineArgs()[3]);
-                using StreamWriter streamWriter2 = new StreamWriter(anonymousPipeClientStream);
-                streamWriter2.WriteLine(message);
+                try
+                {
+                    using AnonymousPipeClientStream anonymousPipeClientStream = new AnonymousPipeClientStream(PipeDirection.Out, Environment.GetCommandLineArgs()[3]);
+                    using StreamWriter streamWriter2 = new StreamWriter(anonymousPipeClientStream);
+                    streamWriter2.WriteLine(message);
+                }
+                catch (UnauthorizedAccessException)
+                {
+                    // Mono does not hand the pipe handle to the child: the message goes to the
+                    // standard output, which the caller reads instead.
+                    Console.WriteLine(message);
+                }
             }
             // The exit code is Upload's result: 0 for success, 1 when the service cannot be
             // reached, 2 when the server's reply is not "OK", 3 when a save fails, 4 for other
@@ -520,7 +530,7 @@ namespace EventManage
                     {
                         ProjectData.SetProjectError(Ex2);
                         Exception ex2 = Ex2;
-                        Common.Log("ファイルの保存に失敗しました:ScoreSheet.xlsx", text3, ErrDsp: false, ex2);
+                        Common.Log("ファイルの保存に失敗しました:ScoreSheet.xlsx", text3, blMsgbox: false, ex2);
                         message = "スコアシートエクセルの保存ができませんでした";
                         ProjectData.ClearProjectError();
                         return 3;
@@ -544,7 +554,7 @@ namespace EventManage
             {
                 ProjectData.SetProjectError(Ex4);
                 Exception ex4 = Ex4;
-                Common.Log("インターネットへの接続に失敗しました\r\n" + ex4.Message, text3, ErrDsp: false, ex4);
+                Common.Log("インターネットへの接続に失敗しました\r\n" + ex4.Message, text3, blMsgbox: false, ex4);
                 message = "(インターネット接続エラー)" + ex4.Message;
                 ProjectData.ClearProjectError();
                 return 4;
