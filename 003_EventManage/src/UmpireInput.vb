@@ -641,8 +641,8 @@ Public Class UmpireInput
     End Function
 
     ''' <summary>
-    ''' Prints score sheets for the matches in the upper grid's columns that are in the NextMatch or
-    ''' NextMatchInComplete state. onPrinting and the temp file both block a second print run.
+    ''' Prints score sheets for the matches in the upper grid's columns that are ready to play (NotStart) or
+    ''' in play (OnGame). onPrinting and the temp file both block a second print run.
     ''' </summary>
     Private Sub btnPrint1Game_Click(sender As Object, e As EventArgs) Handles btnScore1.Click
         If onPrinting OrElse File.Exists(ConfigDir & "\ScoreSheet.tmp") Then
@@ -663,7 +663,7 @@ Public Class UmpireInput
                 Dim key As String = CType(DataGridView1.Rows(0).Cells(i).Value, String)
                 If key Is Nothing Then Continue For
                 Dim gst As MatchResult.GameStatus = EventClassResult.MatchResults.GetGameStat(key)
-                If gst = MatchResult.GameStatus.NextMatch OrElse gst = MatchResult.GameStatus.NextMatchInComplete Then
+                If gst = MatchResult.GameStatus.NotStart OrElse gst = MatchResult.GameStatus.OnGame Then
                     Dim s As String = EventClassResult.PrintScoreSheetStr(key, i + 1, ComboBox3.SelectedItem.ToString = "サブ")
                     If s <> "" Then
                         s = " """ & PrinterName & """ """ & s
@@ -718,7 +718,7 @@ Public Class UmpireInput
                 ' printed.
                 If EventClassResult.EventClasses(kv.Key.ToString.Split("-"c)(0)).type = 0 Then Continue For
                 Dim st As MatchResult.GameStatus = EventClassResult.MatchResults.GetGameStat(kv.Key)
-                If st <> MatchResult.GameStatus.NextMatch AndAlso st <> MatchResult.GameStatus.NextMatchInComplete Then Continue For
+                If st <> MatchResult.GameStatus.NotStart AndAlso st <> MatchResult.GameStatus.OnGame Then Continue For
 
                 Dim Player1 As Integer = EventClassResult.MatchResults.GetPlayers(kv.Key, 0, False)
                 Dim Player2 As Integer = EventClassResult.MatchResults.GetPlayers(kv.Key, 1, False)

@@ -2,6 +2,11 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 Imports EventClassResult
 
+''' <summary>The arena's index in TimeTableCollection.List (1 is the main arena).</summary>
+Public Enum ArenaLevel
+    Sub_Arena = 2
+End Enum
+
 Module UmpireSettingMain
     Public CourtMain As List(Of EventClassResult.CourtInfo) = Nothing
     Public CourtSub As List(Of EventClassResult.CourtInfo) = Nothing
