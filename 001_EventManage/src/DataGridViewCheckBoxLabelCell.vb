@@ -60,6 +60,14 @@ Public Class DataGridViewCheckBoxLabelCell
         Return c
     End Function
 
+    ''' <summary>最後のマウス押下がチェックボックスの上ならPressed</summary>
+    Public CheckBoxState As VisualStyles.PushButtonState = VisualStyles.PushButtonState.Normal
+
+    Protected Overrides Sub OnMouseDown(e As DataGridViewCellMouseEventArgs)
+        CheckBoxState = If(_text <> "" AndAlso _area.Contains(e.Location), VisualStyles.PushButtonState.Pressed, VisualStyles.PushButtonState.Normal)
+        MyBase.OnMouseDown(e)
+    End Sub
+
     Private Sub Redraw()
         If DataGridView IsNot Nothing AndAlso RowIndex >= 0 AndAlso ColumnIndex >= 0 Then DataGridView.InvalidateCell(Me)
     End Sub
