@@ -622,7 +622,7 @@ Module ResultMain
         Dim rc As New RectangleF(x + 4, y, width, height)
 
         Dim tat As New Utility.TextAlignmentStyleInfo
-        tat.Style = Utility.TextAlignmentStyle.Left
+        tat.Style = Utility.TextAlignmentStyle.StartAlignment
 
         ' Oversized text is fitted by scaling g. Rendering hint, pixel offset mode and transform
         ' changes are left on g afterwards, with the transform reset to identity.

@@ -309,6 +309,16 @@ Namespace Microsoft.VisualBasic.PowerPacks
             BackColor = Color.Transparent
         End Sub
 
+        ' The shapes are drawn on their parent: the container covers the whole parent and lies
+        ' behind the parent's other controls, so those stay visible over the shapes.
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If Parent IsNot Nothing Then
+                Dock = DockStyle.Fill
+                SendToBack()
+            End If
+        End Sub
+
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             For Each s In Shapes.Snapshot()
