@@ -567,8 +567,12 @@ Public Class ResultManage
             '印刷処理
             If blPDFPrint Then
                 'PDF文書を直接出力
-                pdMatchMake.PrinterSettings.PrinterName = "Microsoft Print to PDF"
-                pdMatchMake.PrinterSettings.PrintToFile = True
+                ' That PDF printer exists on Windows only (Mono throws on a printer that is not
+                ' installed); elsewhere the default printer, a PDF queue, makes the PDF.
+                If PrinterSettings.InstalledPrinters.Cast(Of String)().Contains("Microsoft Print to PDF") Then
+                    pdMatchMake.PrinterSettings.PrinterName = "Microsoft Print to PDF"
+                    pdMatchMake.PrinterSettings.PrintToFile = True
+                End If
                 Dim pdfFile As String
                 If PrintType > 2 Then
                     pdfFile = EventDir & "\0.pdf" '常に上書き
