@@ -50,4 +50,49 @@ Public Class ResultInputTests
         ResultEvent.NewManage().PrintGameContent("3")
         Assert.True(File.Exists(Path.Combine(dir, "1.png")))
     End Sub
+    <Fact>
+    Public Sub LeagueRanksAreConfirmedByTheCheckBox()
+        Dim dir As String = ResultEvent.Create()
+        Dim m As ResultManage = ResultEvent.NewManage()
+        m.GetType.GetMethod("ComboBox1_Initialize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, Nothing)
+        ResultEvent.Find(Of ComboBox)(m, "ComboBox1").SelectedIndex = 1
+        Dim lp As LeaguePanel = ResultEvent.Find(Of TabControl)(m, "TabControl1").TabPages(0).Tag
+        ' 5 beats 6, 6 beats 7, 7 beats 5 by the same scores, and all three beat 8: a tie for first,
+        ' so the block is not decided by the results alone.
+        Dim win As Integer()() = {New Integer() {21, 15}, New Integer() {21, 15}}
+        Dim lose As Integer()() = {New Integer() {15, 21}, New Integer() {15, 21}}
+        For Each g In {"WS-1", "WS-5", "WS-6", "WS-4", "WS-2"}
+            R.MatchResults.SetResult(g, win)
+        Next
+        R.MatchResults.SetResult("WS-3", lose)
+        Assert.False(R.MatchResults.IsLeagueFinished("WS", "A"))
+
+        Dim check As CheckBox = lp.Controls.OfType(Of CheckBox)().First()
+        check.Checked = True
+        ResultEvent.Load(dir)
+        Assert.True(R.MatchResults.IsLeagueFinished("WS", "A"))
+        Assert.Equal({"5:1", "6:1", "7:1", "8:4"}, R.MatchResults.GetLeagueDecision("WS", "A").Select(Function(d) d(0) & ":" & d(1)).OrderBy(Function(x) x))
+
+        check.Checked = False
+        ResultEvent.Load(dir)
+        Assert.False(R.MatchResults.IsLeagueFinished("WS", "A"))
+    End Sub
+
+    <Fact>
+    Public Sub NextGameOfACourtWaitsForPlayersInPlay()
+        ResultEvent.Create()
+        Dim m As ResultManage = ResultEvent.NewManage()
+        ' Opened for the first time, each timetable puts its first row in play: MS-1, MS-2 on the
+        ' main arena, WS-3 and WS-4 (all of WS's players) on the sub arena.
+        Dim tt As New ResultTimeTable("メイン", 2, m), ts As New ResultTimeTable("サブ", 2, m)
+        tt.Show() : ts.Show()
+        Try
+            Assert.StartsWith("error", tt.GetNextGame(1))
+            R.MatchResults.SetResult("WS-3", {New Integer() {21, 15}, New Integer() {21, 15}})
+            R.MatchResults.SetResult("WS-4", {New Integer() {21, 15}, New Integer() {21, 15}})
+            Assert.Equal("WS-1", tt.GetNextGame(1))
+        Finally
+            tt.CloseForm() : ts.CloseForm()
+        End Try
+    End Sub
 End Class
