@@ -370,7 +370,7 @@ EndResult:
 
         Dim ltmp As Integer = MatchResults.GetPlayers(strGameno, 0, True)
         Dim lrmp As Integer = MatchResults.GetPlayers(strGameno, 1, True)
-        If lrmp = 0 OrElse ltmp = 0 Then Return False
+        If lrmp = 0 OrElse ltmp = 0 Then Return ""
 
         ' Court 0, or PrintwithoutCourt, writes an empty quoted field instead of the number.
         Dim courtstr As String = IIf(iCourt = 0 OrElse Common.setting.PrintwithoutCourt = True, """""", iCourt.ToString)

@@ -84,6 +84,7 @@ Partial Public Class ResultTimeTable
             MatchResults(c.Value).strUmpire = {"", ""}
             MatchResults(c.Value).strLinesman = {"", ""}
             MatchResults(c.Value).blUmpireOverwrite = True
+            MatchResults.WriteResult(c.Value)
         End If
     End Sub
 
@@ -97,6 +98,7 @@ Partial Public Class ResultTimeTable
             MatchResults(gameno).GameStat = IIf(blPostPone, MatchResult.GameStatus.PostPone, MatchResult.GameStatus.NotStart)
             MatchResults.WriteResult(gameno)
             UpdateCell(c)
+            Return True
         End If
     End Function
     Private Sub LastGame_Click(sender As Object, e As EventArgs)

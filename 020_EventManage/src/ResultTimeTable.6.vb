@@ -31,7 +31,7 @@ Partial Public Class ResultTimeTable
                     wwstatus = "リーグはコートごと"
             End Select
         Else
-            If SuspendRowinAutoMode > 0 Then
+            If SuspendRowinAutoMode >= 0 Then
                 DataGridView1.Rows(SuspendRowinAutoMode).HeaderCell.Style.BackColor = DefaultBackColor
                 ' -1 marks that no row is suspended.
                 SuspendRowinAutoMode = -1
