@@ -57,8 +57,10 @@ Public Class ElravanSelect
         Next
     End Sub
 
+    ' The list is a DropDownList, so its text changes only with the selection; Mono raises no
+    ' TextChanged for that, hence the selection event.
     Private Sub ComboBox1_TextChanged(ByVal sender As Object,
-    ByVal e As System.EventArgs) Handles ComboBox1.TextChanged
+    ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
         TreeView1.Nodes.Clear()
         NodeSet(TreeView1, ComboBox1.Text)
     End Sub
