@@ -29,9 +29,11 @@ Module MemberEditMain
     Try
       Dim Dlg As New MemberEdit
 
-      ' Returns 1 without showing the dialog when its setup failed.
+      ' Without individual classes it returns 1 at once, and the menu goes on to MemberTeamEdit.
       If Not Dlg.blInz Then Return 1
       Dlg.ShowDialog()
+      ' The team classes of the event follow in MemberTeamEdit, which the menu starts on 1.
+      If EventClasses.Values(True, 1).Length > 0 Then Return 1
 
     Catch ex As Exception
       ' After logging, Main falls through and returns 0.
