@@ -207,7 +207,7 @@ Public Class MemberTeamEdit
         Dim rw As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
         Dim EnTry As Entrant
         Dim tmp As Integer
-        If Not IsNumeric(rw.Tag) AndAlso e.ColumnIndex = 2 Then
+        If Not IsNumeric(ListView1.SelectedItems(0).Tag) AndAlso e.ColumnIndex = 2 Then
             Dim gndr As String = ""
             If rw.Cells(e.ColumnIndex).Value = "男" Then
                 gndr = "M"
