@@ -191,6 +191,17 @@ Public Class EachClassGames
         DirectCast(sender, ListView).Items(e.Index).Selected = True
     End Sub
 
+    ''' <summary>
+    ''' Mono ignores the NewValue set in ItemCheck, so a refused change is undone here.
+    ''' </summary>
+    Private Sub ListView_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles ListView1.ItemChecked, ListView2.ItemChecked
+        If ListviewAllowCheck Then
+            ListviewAllowCheck = False
+            e.Item.Checked = Not e.Item.Checked
+            ListviewAllowCheck = True
+        End If
+    End Sub
+
     Private Sub ListView_ItemDrag(sender As Object, e As ItemDragEventArgs) Handles ListView1.ItemDrag, ListView2.ItemDrag
         SetTimeTable(DirectCast(sender, ListView), True)
     End Sub

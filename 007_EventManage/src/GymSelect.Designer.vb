@@ -46,11 +46,11 @@ Partial Class GymSelect
         Me.lvGym.TabIndex = 0
         Me.lvGym.View = System.Windows.Forms.View.Details
         Me.ColumnHeader1.Text = "体育館"
-        Me.ColumnHeader1.Width = 200
+        Me.ColumnHeader1.Width = 180
         Me.ColumnHeader2.Text = "メイン"
-        Me.ColumnHeader2.Width = 70
+        Me.ColumnHeader2.Width = 60
         Me.ColumnHeader3.Text = "サブ"
-        Me.ColumnHeader3.Width = 70
+        Me.ColumnHeader3.Width = 60
         '
         'Label1, txtName
         '
