@@ -57,8 +57,7 @@ Partial Class AutoCondWizard
         'AutoCondWizard
         '
         Me.CancelButton = Me.btnCancel
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(589, 304)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.Panel1, Me.btnBack, Me.btnNext, Me.btnCancel})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog

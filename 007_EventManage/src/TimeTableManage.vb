@@ -43,6 +43,8 @@ Public Class TimeTableManage
     End Sub
 
     Private Sub TimeTableManage_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        Info.StartPosition = FormStartPosition.Manual
+        Info.Location = New Point(0, Screen.PrimaryScreen.WorkingArea.Bottom - Info.Height)
         Info.Show(Me)
         ' 保存されていたタイムテーブルの設定済みの回戦を各種目に戻す
         For Each cg As ClassGames In ClassGameList
@@ -268,7 +270,8 @@ Public Class TimeTableManage
 
     Private Sub btnAuto_Click(sender As Object, e As EventArgs) Handles btnAuto.Click
         Dim ac As New AutoCond(TabControl1.SelectedTab.Text)
-        ac.Kind = ecgs.Where(Function(p) p.Value.LeftGames(1) > 0 AndAlso Not p.Value.CheckBox1.Checked).Select(Function(p) p.Key).ToList()
+        ' 一括設定は回戦ごとに行うので、ブロックごとの表示で設定済みの無い種目は回戦の表示に切り替えて対象にする
+        ac.Kind = ecgs.Where(Function(p) p.Value.LeftGames(1) > 0 AndAlso (Not p.Value.CheckBox1.Checked OrElse p.Value.LeftGames(2) = 0)).Select(Function(p) p.Key).ToList()
         If ac.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         AutoGrid = CurrentGrid
         AutoCourts = New List(Of Integer)(ac.Court)
@@ -276,6 +279,9 @@ Public Class TimeTableManage
         Dim prior As AutoCond.ClassPrior() = ac.Priority
         Dim pending As List(Of String) = ac.Kind.Where(Function(k) ecgs.ContainsKey(k)).OrderBy(Function(k) PriorIndex(k, prior)).ThenByDescending(Function(k) ecgs(k).LeftGames(0)).ToList()
         If AutoCourts.Count = 0 OrElse pending.Count = 0 Then Exit Sub
+        For Each k As String In pending
+            ecgs(k).CheckBox1.Checked = False
+        Next
         AutoBlockCourts = Nothing
         If ac.SetWay = 2 OrElse ac.SetWay = 3 Then
             ' リーグのブロックごとにコートを固定する(2:１ブロック１コート、3:コートが余ればブロックに複数)
