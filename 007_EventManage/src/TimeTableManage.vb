@@ -272,7 +272,11 @@ Public Class TimeTableManage
         Dim ac As New AutoCond(TabControl1.SelectedTab.Text)
         ' 一括設定は回戦ごとに行うので、ブロックごとの表示で設定済みの無い種目は回戦の表示に切り替えて対象にする
         ac.Kind = ecgs.Where(Function(p) p.Value.LeftGames(1) > 0 AndAlso (Not p.Value.CheckBox1.Checked OrElse p.Value.LeftGames(2) = 0)).Select(Function(p) p.Key).ToList()
-        If ac.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        If ac.ShowDialog(Me) = DialogResult.OK Then SetTimeTableBatch(ac)
+    End Sub
+
+    ''' <summary>一括設定の条件で、優先順位の順に各種目の次の回戦を一つずつ設定し、全回戦が終わるまで繰り返す</summary>
+    Friend Sub SetTimeTableBatch(ac As AutoCond)
         AutoGrid = CurrentGrid
         AutoCourts = New List(Of Integer)(ac.Court)
         AutoDecideOrder = ac.DecideOrder
@@ -306,7 +310,6 @@ Public Class TimeTableManage
                 End If
             Next
         End If
-        ' 優先順位の順に各種目の次の回戦を一つずつ設定し、全回戦が終わるまで繰り返す
         Dim done As New List(Of String)
         Do While pending.Count > 0
             For Each k As String In pending.ToList()
