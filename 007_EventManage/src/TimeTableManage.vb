@@ -365,7 +365,7 @@ Public Class TimeTableManage
         Info.Activate()
     End Sub
 
-    ''' <summary>TimeTable.cfgに保存する。残試合が無くなれば組合せ編集のロックを外す</summary>
+    ''' <summary>TimeTable.cfgと組合せ(ブロック内審判)を保存する。残試合が無くなれば組合せ編集のロックを外す</summary>
     Public Sub SaveTimeTable()
         With TimeTableMain.TimeTableList
             .MainList = TrimList(dgvMain)
@@ -375,6 +375,8 @@ Public Class TimeTableManage
             .LeftGame = Info.GetLeaveGames()
             .NoTimeTable = False
             .WriteConfig("")
+            ' ブロック内審判の設定(EachClassGamesの審判欄)は組合せのファイルに保存される
+            SettingCommon.GamePair.WriteConfig()
             If .LeftGame = 0 Then SettingCommon.GamePair.DeleteGamePairLock()
         End With
         blChanged = False
