@@ -84,11 +84,13 @@ Public Module StatusModule
         Wait
         StartWait
         OnGame
-        PrintWait
+        ''' <summary>Sent to the result server when a game already in play on the tablet can't be
+        ''' taken back: the server's "can't change" status (the same number as GameStatus.None).</summary>
+        PrintWait = MatchResult.GameStatus.None
         Disconnected = NotConnect
     End Enum
     ''' <summary>
-    ''' Listed in the same order as ClientStatus.
+    ''' Indexed by the ClientStatus value.
     ''' </summary>
-    Public StatusWord() As String = {"未接続", "待機", "開始前", "試合中", "印刷待ち"}
+    Public StatusWord() As String = {"未接続", "待機", "開始前", "試合中", "", "", "", "印刷待ち"}
 End Module

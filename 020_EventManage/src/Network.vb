@@ -365,7 +365,7 @@ Public Class Network
                     Else
                         Dim values() As MatchResult = EventClassResult.EventClassResult.MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
                         For n As Integer = 0 To values.Length - 1
-                            Dim c = ResultMain.Mainform.ttSub.GetCourtNum(values(n).GameNo)
+                            Dim c = IIf(parm = "1", ResultMain.Mainform.ttMain, ResultMain.Mainform.ttSub).GetCourtNum(values(n).GameNo)
                             Dim name = IIf(c = 0, IIf(parm = "1", "サブ", "メイン"), c.ToString)
                             For p = 0 To 1
                                 Dim index = EventClassResult.EventClassResult.MatchResults.GetPlayers(values(n).GameNo, p, False)

@@ -20,9 +20,9 @@ Partial Public Class ResultTimeTable
 					Dim strCourtToTablet As String = IIf(Me.Name = "メイン", "M/", "S/") & .Tag
 					Select Case MatchResults.GetGameStat(.Value)
 						Case MatchResult.GameStatus.NotStart
-							Net.SendMessage(DataType.SetCourtToTablet, clsRemoteClient.ClientType.Gateway, strCourtToTablet, .Value)
+							Net.SendMessage(DataType.GetNextGame, clsRemoteClient.ClientType.Gateway, strCourtToTablet, .Value)
 						Case MatchResult.GameStatus.OnGame
-							Net.SendMessage(DataType.ClearCourtToTablet, clsRemoteClient.ClientType.Gateway, strCourtToTablet, .Value)
+							Net.SendMessage(DataType.SetGameNumber, clsRemoteClient.ClientType.Gateway, strCourtToTablet, .Value)
 					End Select
 					Exit Sub
 				End If

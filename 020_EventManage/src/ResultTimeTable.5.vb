@@ -15,9 +15,9 @@ Partial Public Class ResultTimeTable
                     strID = IIf(Name = "メイン", "M/", "S/") & .Tag
                     Select Case MatchResults.GetGameStat(.Value)
                         Case 1 'On Game
-                            Net.SendMessage(DataType.OnGame, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
+                            Net.SendMessage(DataType.GetNextGame, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
                         Case 2 'Over
-                            Net.SendMessage(DataType.GameFin, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
+                            Net.SendMessage(DataType.SetGameNumber, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
                     End Select
                 Else
                     Select Case MatchResults.GetGameStat(.Value)
