@@ -712,6 +712,6 @@ Module ResultMain
     Sub ExecGateway()
         ' Both the current process id and the event folder are passed in quotes as the gateway's
         ' arguments.
-        Process.Start("""" & AppDir & "\" & ResultGateway & """", """" & Process.GetCurrentProcess.Id & """ """ & EventDir & """")
+        Process.Start(IO.Path.Combine(AppDir, ResultGateway), """" & Process.GetCurrentProcess.Id & """ """ & EventDir & """")
     End Sub
 End Module

@@ -33,11 +33,13 @@ Module TabletMain
         udp = New UdpClient(New IPEndPoint(IPAddress.Parse(args(0)), If(args.Length > 2, CInt(args(2)), 9061)))
         Dim th As New Thread(AddressOf Receive) With {.IsBackground = True}
         th.Start()
-        Dim line As String = Console.ReadLine()
+        Console.SetOut(New IO.StreamWriter(Console.OpenStandardOutput(), New UTF8Encoding(False)) With {.AutoFlush = True})
+        Dim stdin As New IO.StreamReader(Console.OpenStandardInput(), Encoding.UTF8)
+        Dim line As String = stdin.ReadLine()
         While line IsNot Nothing
             Dim w() As String = line.Trim.Split(New Char() {" "c}, 5, StringSplitOptions.RemoveEmptyEntries)
             If w.Length > 0 Then Command(w)
-            line = Console.ReadLine()
+            line = stdin.ReadLine()
         End While
         Thread.Sleep(500)
         Return 0
