@@ -113,8 +113,8 @@ Module ResultMain
                                 If Not isDoubleSheet OrElse Not isSingleSheet Then
                                     objBook.Close()
                                     objExcel.Quit()
-                                    Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
-                                    Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                                    If Runtime.InteropServices.Marshal.IsComObject(objBook) Then Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
+                                    If Runtime.InteropServices.Marshal.IsComObject(objExcel) Then Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                                     objBook = Nothing
                                     objExcel = Nothing
                                     MsgBox("スコアシートの形式が正しくありません", MsgBoxStyle.Critical, "結果入力")
@@ -146,11 +146,11 @@ Module ResultMain
                     Finally
                         If objBook IsNot Nothing Then
                             objBook.Close()
-                            Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
+                            If Runtime.InteropServices.Marshal.IsComObject(objBook) Then Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
                         End If
                         If objExcel IsNot Nothing Then
                             objExcel.Quit()
-                            Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                            If Runtime.InteropServices.Marshal.IsComObject(objExcel) Then Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                             Try
                                 ' If the temp copy cannot be deleted, the next start cannot save
                                 ' over it. The message asks for a restart instead.

@@ -316,6 +316,7 @@ Namespace Microsoft.VisualBasic.PowerPacks
             If Parent IsNot Nothing Then
                 Dock = DockStyle.Fill
                 SendToBack()
+                AddHandler Parent.ControlAdded, Sub() SendToBack()
             End If
         End Sub
 
