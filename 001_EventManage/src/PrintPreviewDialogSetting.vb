@@ -11,20 +11,28 @@ Public Class PrintPreviewDialogSetting
     ''' <summary>コンストラクタがそのまま使えないので作る</summary>
     Public Sub New()
         '印刷ボタン
-        Dim ts As ToolStrip = CType(Controls.Item(1), ToolStrip)
+        Dim ts As ToolStrip = TryCast(Controls.Item(1), ToolStrip)
         ' Controls.Item(1) is taken to be the preview toolbar. The new button reuses the image of
         ' its first item, so it must be built before that item is removed.
-        Dim PrintSetting As New ToolStripButton("印刷", ts.Items.Item(0).Image,
-                                                AddressOf print_start) With {
-                .DisplayStyle = ToolStripItemDisplayStyle.Image,
-                .ImageTransparentColor = Drawing.Color.Magenta,
-                .ToolTipText = "設定画面表示後印刷",
-                .Size = New System.Drawing.Size(23, 22)
-            }
-        ' The standard print button prints at once; replacing it routes printing through
-        ' print_start and its PrintDialog.
-        ts.Items.RemoveAt(0)
-        ts.Items.Insert(0, PrintSetting)
+        If ts IsNot Nothing Then
+            Dim PrintSetting As New ToolStripButton("印刷", ts.Items.Item(0).Image,
+                                                    AddressOf print_start) With {
+                    .DisplayStyle = ToolStripItemDisplayStyle.Image,
+                    .ImageTransparentColor = Drawing.Color.Magenta,
+                    .ToolTipText = "設定画面表示後印刷",
+                    .Size = New System.Drawing.Size(23, 22)
+                }
+            ' The standard print button prints at once; replacing it routes printing through
+            ' print_start and its PrintDialog.
+            ts.Items.RemoveAt(0)
+            ts.Items.Insert(0, PrintSetting)
+        Else
+            ' Mono's preview has a ToolBar there, whose first (print) button prints nothing: it
+            ' prints through print_start too.
+            Dim tb As ToolBar = Controls.OfType(Of ToolBar)().First()
+            tb.Buttons(0).ToolTipText = "設定画面表示後印刷"
+            AddHandler tb.ButtonClick, Sub(s, e) If e.Button Is tb.Buttons(0) Then print_start(s, e)
+        End If
 
         '印刷用紙に収まりきらない場合はプリンタの設定で調節してくださいのメッセージ
         Dim sb As New StatusBar() With {
@@ -37,7 +45,7 @@ Public Class PrintPreviewDialogSetting
     ''' <summary>表示時にフォントサイズ選択を追加する</summary>
     Public Sub Active() Handles Me.Shown
         'PrintPreviewDialogはフォームなのでShownイベントもある
-        If Document.GetType.Name = "CountPrintDocument" AndAlso CType(Document, CountPrintDocument).DrawFont IsNot Nothing Then
+        If Document.GetType.Name = "CountPrintDocument" AndAlso CType(Document, CountPrintDocument).DrawFont IsNot Nothing AndAlso TypeOf Controls.Item(1) Is ToolStrip Then
             'ToolStripSeparatorで区切ってフォントサイズ選択を追加
             Dim ts As ToolStrip = CType(Controls.Item(1), ToolStrip)
             ' Reached only for a CountPrintDocument with a DrawFont. Otherwise OriginalFont stays
@@ -88,6 +96,9 @@ Public Class PrintPreviewDialogSetting
         pdlg.UseEXDialog = True
         '印刷設定OKなら
         If pdlg.ShowDialog(Me) = DialogResult.OK Then
+            ' Mono's preview leaves its own controller on the document: printing would go back to
+            ' the preview.
+            If pdlg.Document.PrintController IsNot Nothing AndAlso pdlg.Document.PrintController.IsPreview Then pdlg.Document.PrintController = New Printing.StandardPrintController
             pdlg.Document.Print()
             Me.Close()
         End If
