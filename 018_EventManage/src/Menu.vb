@@ -16,11 +16,12 @@ Public Class Menu
 	Private Sub btnMemberEdit_Click(sender As System.Object, e As System.EventArgs) Handles btnMemberEdit.Click
 		' The menu is hidden while the child program runs and shown again once it exits. Exit code
 		' 1 from MemberEdit chains into MemberTeamEdit before the menu reappears.
-		Dim p As Process = Process.Start("""" & AppDir & "\MemberEdit.exe""", """" & EventDir & """")
+		' Program paths go unquoted: Mono takes the quotes as part of the file name.
+		Dim p As Process = Process.Start(IO.Path.Combine(AppDir, "MemberEdit.exe"), """" & EventDir & """")
 		Me.Visible = False
 		p.WaitForExit()
 		If p.ExitCode = 1 Then
-			p = Process.Start("""" & AppDir & "\MemberTeamEdit.exe""", """" & EventDir & """")
+			p = Process.Start(IO.Path.Combine(AppDir, "MemberTeamEdit.exe"), """" & EventDir & """")
 			p.WaitForExit()
 		End If
 		Me.Visible = True
@@ -57,7 +58,7 @@ Public Class Menu
 	Private Sub btnPrintGamePair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrintGamePair.Click
 		' This starts the same ResultInput program with an extra argument of 1. Unlike PgmCall, it
 		' neither hides the menu nor waits for the program to exit.
-		Dim p As Process = Process.Start("""" & AppDir & "\ResultInput.exe""", """" & EventDir & """ 1")
+		Dim p As Process = Process.Start(IO.Path.Combine(AppDir, "ResultInput.exe"), """" & EventDir & """ 1")
 	End Sub
 
 	'結果表示・印刷
@@ -71,9 +72,9 @@ Public Class Menu
 	End Sub
 
 	Private Function PgmCall(ByVal pgm As String)
-		' Both paths are wrapped in quotes so a space in AppDir or EventDir does not split the
-		' argument. The event folder is the only argument passed.
-		Dim p As Process = Process.Start("""" & AppDir & "\" & pgm & ".exe""", """" & EventDir & """")
+		' The event folder is wrapped in quotes so a space in it does not split the argument. It
+		' is the only argument passed.
+		Dim p As Process = Process.Start(IO.Path.Combine(AppDir, pgm & ".exe"), """" & EventDir & """")
 		Me.Visible = False
 		p.WaitForExit()
 		Me.Visible = True
@@ -160,7 +161,8 @@ Public Class Menu
 			sw = Nothing
 			If MsgBox(pname & " を作成しました" & vbNewLine & "今すぐ開きますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 				Dim prc As New Process
-				prc.StartInfo.FileName = EventDir & "\" & pname
+				' The shell opener of Linux takes "/" paths only.
+				prc.StartInfo.FileName = (EventDir & "\" & pname).Replace("\"c, IO.Path.DirectorySeparatorChar)
 				prc.Start()
 			End If
 		Catch ex As Exception
@@ -173,7 +175,7 @@ Public Class Menu
 	'めざせ全自動フォルダ
 	Private Sub btnUmpList_Click(sender As System.Object, e As System.EventArgs) Handles btnUmpList.Click
 		Dim prc As New Process
-		prc.StartInfo.FileName = setting.DataDir
+		prc.StartInfo.FileName = setting.DataDir.Replace("\"c, IO.Path.DirectorySeparatorChar)
 		prc.Start()
 	End Sub
 

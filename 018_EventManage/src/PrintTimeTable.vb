@@ -545,7 +545,7 @@ Public Class PrintTimeTable
             spreadsheetDocument.Dispose()
 
             '保存したファイルを開く
-            Dim th As New System.Threading.Thread(Sub() Process.Start(strFileName))
+            Dim th As New System.Threading.Thread(Sub() Process.Start(strFileName.Replace("\"c, IO.Path.DirectorySeparatorChar)))
             ' Dispose has already written and closed the package, so the file can be opened by its
             ' associated application.
             th.Start()
