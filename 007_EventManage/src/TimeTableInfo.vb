@@ -139,12 +139,26 @@ Public Class TimeTableInfo
         If DblClick = True Then
             e.NewValue = e.CurrentValue
             DblClick = False
+            RefusedCheck = e.Index
             Return
         End If
+        RefusedCheck = -1
 
         If ListView1.Items(e.Index).Tag IsNot Nothing Then
             CType(Owner, TimeTableManage).SetVisibleECG(ListView1.Items(e.Index).Tag, (e.NewValue = CheckState.Checked))
             Owner.Activate()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono ignores the NewValue set in ItemCheck, so the check change that a double-click made is
+    ''' undone here.
+    ''' </summary>
+    Private RefusedCheck As Integer = -1
+    Private Sub ListView1_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles ListView1.ItemChecked
+        If e.Item.Index = RefusedCheck Then
+            RefusedCheck = -1
+            e.Item.Checked = Not e.Item.Checked
         End If
     End Sub
 

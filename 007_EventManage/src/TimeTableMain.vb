@@ -178,7 +178,9 @@ Module TimeTableMain
             Dim g As New GymSelect
             If g.ShowDialog() <> DialogResult.OK Then Exit Sub
             Dim t As New TimeTableManage
-            t.ShowDialog()
+            ' Run rather than ShowDialog: under Mono a modal form refuses input to the class window
+            ' (TimeTableInfo) that it owns.
+            Windows.Forms.Application.Run(t)
         Catch ex As Exception
             ' Errors from the dialogs are logged instead of shown.
             [Log]("Error: " & ex.Message, PathToName(Windows.Forms.Application.ExecutablePath, True), True, ex)

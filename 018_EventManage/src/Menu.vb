@@ -71,9 +71,10 @@ Public Class Menu
 	End Sub
 
 	Private Function PgmCall(ByVal pgm As String)
-		' Both paths are wrapped in quotes so a space in AppDir or EventDir does not split the
-		' argument. The event folder is the only argument passed.
-		Dim p As Process = Process.Start("""" & AppDir & "\" & pgm & ".exe""", """" & EventDir & """")
+		' The event folder is wrapped in quotes so a space in it does not split the argument; the
+		' program's path is given bare (Mono does not strip quotes from a file name). The event
+		' folder is the only argument passed.
+		Dim p As Process = Process.Start(IO.Path.Combine(AppDir, pgm & ".exe"), """" & EventDir & """")
 		Me.Visible = False
 		p.WaitForExit()
 		Me.Visible = True
