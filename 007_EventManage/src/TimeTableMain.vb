@@ -305,7 +305,7 @@ Module TimeTableMain
 
                     End With
 
-                    If .PlayMethod = EventClass.PMType.LeagueLeague OrElse .PlayMethod = EventClass.PMType.league Then
+                    If .PlayMethod = EventClass.PMType.LeagueLeague OrElse .PlayMethod = EventClass.PMType.League Then
                         ' Two-part keys at floor 0 are the league part, taken as all or nothing.
                         With MatchResults.MatchResultInClass(.key, 0, False).Where(Function(pred) pred.Key.Split(New Char() {"-"c}).Length = 2)
                             Dim gitems = items.Where(Function(pred) pred.Key.Split(New Char() {"-"c}).Length = 2)
