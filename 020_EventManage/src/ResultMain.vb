@@ -622,7 +622,7 @@ Module ResultMain
         Dim rc As New RectangleF(x + 4, y, width, height)
 
         Dim tat As New Utility.TextAlignmentStyleInfo
-        tat.Style = Utility.TextAlignmentStyle.Left
+        tat.Style = Utility.TextAlignmentStyle.StartAlignment
 
         ' Oversized text is fitted by scaling g. Rendering hint, pixel offset mode and transform
         ' changes are left on g afterwards, with the transform reset to identity.
@@ -712,6 +712,6 @@ Module ResultMain
     Sub ExecGateway()
         ' Both the current process id and the event folder are passed in quotes as the gateway's
         ' arguments.
-        Process.Start("""" & AppDir & "\" & ResultGateway & """", """" & Process.GetCurrentProcess.Id & """ """ & EventDir & """")
+        Process.Start(IO.Path.Combine(AppDir, ResultGateway), """" & Process.GetCurrentProcess.Id & """ """ & EventDir & """")
     End Sub
 End Module
