@@ -102,6 +102,23 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
+    Public Sub GymChosenFromTheGymListSetsTheCourts()
+        Assert.True(LoadEvent())
+        Common.ConfigDir = Common.EventDir
+        File.WriteAllText(Path.Combine(Common.EventDir, Common.GymFileName), "#体育館,メイン,サブ" & NL & "市民体育館,8,2" & NL & "県立体育館,4" & NL)
+        Using g As New GymSelect
+            g.Show()
+            Dim lv As ListView = Member(g, "lvGym")
+            Assert.Equal(2, lv.Items.Count)
+            lv.Items(1).Selected = True
+            Invoke(g, "btnOK_Click", Nothing, EventArgs.Empty)
+        End Using
+        Assert.Equal("県立体育館", TimeTableList.GymName)
+        Assert.Equal(4L, TimeTableList.MainArenaCourt)
+        Assert.Equal(0L, TimeTableList.SubArenaCourt)
+    End Sub
+
+    <Fact>
     Public Sub MissingFinalTournamentPairsAreReportedAsType1()
         Assert.True(LoadEvent())
         SettingCommon.GamePair.Remove("GS", EventClass.PMType.Tornament)
