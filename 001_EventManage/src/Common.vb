@@ -458,8 +458,8 @@ Public Module Common
     End Sub
 
     ''' <summary>
-    ''' A path the runtime returned on Linux has "/": both separators count. With neither, the whole string is returned. A Nothing path
-    ''' returns "" after the optional message box.
+    ''' A path the runtime returned on Linux has "/", so both separators count. With neither, the
+    ''' whole string is returned. A Nothing path returns "" after the optional message box.
     ''' </summary>
     Public Function PathToName(ByVal path As String, Optional ByVal DisplayMessage As Boolean = True) As String
         Try
