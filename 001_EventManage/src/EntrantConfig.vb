@@ -186,7 +186,8 @@ Public Class EntrantCollection
                 File.Move(EventDir + "\" + FileName, EventDir + "\" + FileName + ".bk")
             End If
             sw = New StreamWriter(EventDir + "\" + FileName, False, Common.ste)
-            For Each cell As Entrant In Items.Values
+            ' Individuals come first: ReadConfig takes every line after a "Team=" line as a member.
+            For Each cell As Entrant In Items.Values.OrderBy(Function(c) c.TeamName <> "")
                 If cell.TeamName = "" Then
                     sw.WriteLine(Common.Join(New String() {CStr(cell.no), cell.name1, cell.kana1, cell.team1, cell.name2, cell.kana2, cell.team2}))
                 Else

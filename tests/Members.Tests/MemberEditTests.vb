@@ -53,7 +53,8 @@ Public Class MemberEditTests
 
     <Fact>
     Public Sub IndividualEntrantsAddedChangedAndDeletedAreWritten()
-        Dim dir As String = NewEvent(ENTRANTS, SINGLES & DOUBLES)
+        ' A team read before the new entrants: they must not be read back as its members.
+        Dim dir As String = NewEvent(ENTRANTS & "Team=東京クラブ,3" & NL & "1,選手一,せんしゅいち,M" & NL, SINGLES & DOUBLES & TEAM.Replace(NL & NL, NL & "3," & NL))
         LoadEvent(dir, GetType(MemberEdit), "MemberEditMain")
         Using f As New MemberEdit
             f.Show()
@@ -81,6 +82,7 @@ Public Class MemberEditTests
         Assert.Equal(2, wd.Member.Count)
         Assert.Equal("小野", w.Item1(wd.Member(1)).name1)
         Assert.Equal("森", w.Item1(wd.Member(1)).name2)
+        Assert.Equal(1, w.Item1(3).Count)
     End Sub
 
     <Fact>
