@@ -16,11 +16,12 @@ Public Class Menu
 	Private Sub btnMemberEdit_Click(sender As System.Object, e As System.EventArgs) Handles btnMemberEdit.Click
 		' The menu is hidden while the child program runs and shown again once it exits. Exit code
 		' 1 from MemberEdit chains into MemberTeamEdit before the menu reappears.
-		Dim p As Process = Process.Start("""" & AppDir & "\MemberEdit.exe""", """" & EventDir & """")
+		' The program's path is given bare, as in PgmCall (Mono does not strip quotes from a file name).
+		Dim p As Process = Process.Start(IO.Path.Combine(AppDir, "MemberEdit.exe"), """" & EventDir & """")
 		Me.Visible = False
 		p.WaitForExit()
 		If p.ExitCode = 1 Then
-			p = Process.Start("""" & AppDir & "\MemberTeamEdit.exe""", """" & EventDir & """")
+			p = Process.Start(IO.Path.Combine(AppDir, "MemberTeamEdit.exe"), """" & EventDir & """")
 			p.WaitForExit()
 		End If
 		Me.Visible = True
