@@ -44,6 +44,8 @@ Public Class Manage
             rows(0).Cells.Add(New DataGridViewCheckBoxCell(False))
             rows(0).Cells(i).Value = courts(i).Enabled
             rows(0).Cells(i).Tag = courts(i).Enabled
+            ' Only CellClick toggles it: a read-only box is not also toggled by the grid itself (Mono).
+            rows(0).Cells(i).ReadOnly = True
 
             rows(1).Cells.Add(New DataGridViewTextBoxCell())
             rows(1).Cells(i).ReadOnly = True
