@@ -14,7 +14,7 @@ Public Class GatewayTests
 
     Private Sub Put(client As String, type As DataType, parm As String)
         SyncLock puts
-            puts.Add(client & "|" & type.ToString & "|" & parm)
+            puts.Add(client & "|" & CInt(type) & "|" & parm)
         End SyncLock
     End Sub
 
@@ -50,8 +50,8 @@ Public Class GatewayTests
                 Thread.Sleep(20)
             End While
             Assert.Equal("M/1", court)
-            Assert.Contains("Gateway|Network|M/1,1", puts)
-            Assert.Contains("Gateway|Detailput|A-1-1" & vbCrLf & "21:15,19:21,21:10" & vbCrLf & "10:00,10:40,4,審判" & vbCrLf, puts)
+            Assert.Contains("Gateway|" & CInt(DataType.Network) & "|M/1,1", puts)
+            Assert.Contains("Gateway|" & CInt(DataType.Detailput) & "|A-1-1" & vbCrLf & "21:15,19:21,21:10" & vbCrLf & "10:00,10:40,4,審判" & vbCrLf, puts)
         Finally
             AppDomain.Unload(domain)
             sv.Close()
