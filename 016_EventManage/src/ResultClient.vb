@@ -263,10 +263,11 @@ Public Class ResultClient
 
 
     Private Sub DisplayInput(ByVal message As String)
-        ' The message must contain a comma. A leading "0" selects team input, and anything else
-        ' selects individual input.
+        ' A leading "0" selects team input, and anything else selects individual input. The
+        ' server's "error" reply (e.g. players not decided yet) has no comma.
         Dim p As Integer = message.IndexOf(",")
-        If message.Substring(0, p) = "0" Then
+        If p < 0 Then
+        ElseIf message.Substring(0, p) = "0" Then
             '団体戦の結果入力の場合
             Dim rtc As New ResultTeamClientInput(message.Split(","c)(1), message.Substring(p + 1))
 
@@ -282,7 +283,7 @@ Public Class ResultClient
                 Exit Sub
             End If
         End If
-        ' This is reached only when the input form reports error_.
+        ' This is reached when the server answers with an error or the input form reports error_.
         MsgBox("大会運営システムとの通信でエラーが発生しました", MsgBoxStyle.Critical, "通信エラー")
     End Sub
 #End Region

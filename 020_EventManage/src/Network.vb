@@ -44,7 +44,7 @@ Public Class Network
             If ResultMain.Mainform.ttSub IsNot Nothing Then
                 SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, "")
             End If
-            If setting.Log Then Common.Log("RemoteServer.Close()", MyClass.GetType.Assembly.GetName.Name & ":Network")
+            If setting.Log Then Common.Log("RemoteServer.Close()", MyClass.GetType.Assembly.GetName.Name & ":Network", False)
             sv.Close()
         End If
     End Sub
@@ -52,7 +52,7 @@ Public Class Network
         Dim values() As String = message.Split(New String() {vbCrLf}, StringSplitOptions.None)
 
         If setting.Log Then Common.Log(ClientType & ":" & type.ToString & vbCrLf & message, _
-                                       MyClass.GetType.Assembly.GetName.Name & ":SetGameResult")
+                                       MyClass.GetType.Assembly.GetName.Name & ":SetGameResult", False)
         Try
             Select Case type
                 Case DataType.Resultput
@@ -239,7 +239,7 @@ Public Class Network
 
     Public Function ReturnText(ByVal type As DataType, ByVal parm As String) As String
         Dim ret As String = ""
-        If setting.Log Then Common.Log(type.ToString() & vbCrLf & parm, MyClass.GetType.Assembly.GetName.Name & ":ReturnText")
+        If setting.Log Then Common.Log(type.ToString() & vbCrLf & parm, MyClass.GetType.Assembly.GetName.Name & ":ReturnText", False)
         Try
             Select Case type
                 Case DataType.Detailput
