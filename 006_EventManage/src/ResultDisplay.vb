@@ -94,6 +94,8 @@ Public Class ResultDisplay
                 .AutoResizeColumn(d.Index, DataGridViewAutoSizeColumnMode.AllCells)
             Next
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            ' Mono does not re-measure the rows when cell values change, even in AllCells mode.
+            .AutoResizeRows()
             For Each c As DataGridViewRow In .Rows
                 If c.Index Mod 2 = 1 Then
                     c.DefaultCellStyle.BackColor = Color.AliceBlue
@@ -417,7 +419,8 @@ Public Class ResultDisplay
             PrintProcess = Process.Start(ConfigDir & "\賞状" & msopt)
         ElseIf setting.PrintAward = 2 Then
             Dim templatefile As String = IIf(dgvDisplay.Rows(dgvDisplay.SelectedCells(0).RowIndex).Tag = 0, AwardElravanTemplateTeam, AwardElravanTemplate)
-            PrintProcess = Process.Start(AppDir & "\PrintAward.exe", """" & templatefile & """")
+            ' Path.Combine: under Mono a "\" in the exe path hides its folder, and its DLLs are not found.
+            PrintProcess = Process.Start(Path.Combine(AppDir, "PrintAward.exe"), """" & templatefile & """")
         End If
         Return strPrinter
     End Function
@@ -840,7 +843,7 @@ Public Class ResultDisplay
             Next
             c = Nothing
             SR.Close()
-            Process.Start(AppDir & "\PrintTeamGameList.exe", " """ & ConfigDir & "\PrintList.txt""")
+            Process.Start(Path.Combine(AppDir, "PrintTeamGameList.exe"), " """ & ConfigDir & "\PrintList.txt""")
         Catch ex As Exception
             SO = ex
             Common.Log("Write:" & SO.Message, "PrintList.txt", True, SO)
@@ -987,7 +990,7 @@ Public Class ResultDisplay
 
     Private Sub btnPrintResultDetail_Click(sender As Object, e As EventArgs) Handles btnPrintResult.Click
         ' Starts ResultInput.exe with the event folder, in quotes, and mode 2.
-        Dim tp As String = """" & AppDir & "\ResultInput.exe"
+        Dim tp As String = """" & Path.Combine(AppDir, "ResultInput.exe")
         Process.Start(tp & """", """" & EventDir & """ 2")
     End Sub
 
@@ -1054,6 +1057,8 @@ Public Class ResultDisplay
                 .AutoResizeColumn(d.Index, DataGridViewAutoSizeColumnMode.AllCells)
             Next
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            ' Mono does not re-measure the rows when cell values change, even in AllCells mode.
+            .AutoResizeRows()
             For Each c As DataGridViewRow In .Rows
                 If c.Index Mod 2 = 1 Then
                     c.DefaultCellStyle.BackColor = Color.AliceBlue

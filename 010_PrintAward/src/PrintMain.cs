@@ -30,6 +30,8 @@ namespace PrintAward
         /// </summary>
         private static int CfgVersion = 1;
         private static Dictionary<string, List<string>> dAutoArrayTable = new Dictionary<string, List<string>>();
+        /// <summary>The page's own transform, put back after each stretched string.</summary>
+        private static Matrix pageTransform;
 
         [STAThread]
         public static void Main()
@@ -166,6 +168,14 @@ namespace PrintAward
         {
             // Every layout coordinate, size and offset below is in millimetres.
             e.Graphics.PageUnit = GraphicsUnit.Millimeter;
+            // Mono (libgdiplus) places and measures text in points whatever the page unit, so there
+            // a world scale from millimetres to points stands in for the unit.
+            if (Type.GetType("Mono.Runtime") != null)
+            {
+                e.Graphics.PageUnit = GraphicsUnit.Point;
+                e.Graphics.ScaleTransform(72f / 25.4f, 72f / 25.4f);
+            }
+            PrintMain.pageTransform = e.Graphics.Transform;
             StreamReader streamReader = (StreamReader)null;
             try
             {
@@ -364,10 +374,9 @@ namespace PrintAward
                 num2 += term;
                 checked { ++startIndex; }
             }
-            // The transform is reset only when one was applied. The reset also clears any other
-            // transform on the Graphics.
+            // The page's transform is put back only when a stretch was applied.
             if ((double)width != (double)height)
-                g.ResetTransform();
+                g.Transform = PrintMain.pageTransform;
             font.Dispose();
         }
 
@@ -413,7 +422,7 @@ namespace PrintAward
             textAlignmentStyleInfo.Style = (Utility.TextAlignmentStyle)Conversions.ToInteger(Interaction.IIf(PrintMain.CfgVersion > 1, (object)Utility.TextAlignmentStyle.FontWidthFix, (object)Utility.TextAlignmentStyle.Normal));
             Utility.DrawJapaneseString(g, str, font, Color.Black, (RectangleF)rectangle, textAlignmentStyleInfo);
             if ((double)width != (double)height)
-                g.ResetTransform();
+                g.Transform = PrintMain.pageTransform;
             font.Dispose();
         }
 
@@ -456,7 +465,7 @@ namespace PrintAward
             textAlignmentStyleInfo.Style = Utility.TextAlignmentStyle.Distributed;
             Utility.DrawJapaneseString(g, str, font, Color.Black, (RectangleF)rectangle, textAlignmentStyleInfo);
             if ((double)width != (double)height)
-                g.ResetTransform();
+                g.Transform = PrintMain.pageTransform;
             font.Dispose();
         }
 
