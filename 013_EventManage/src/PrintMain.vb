@@ -67,7 +67,7 @@ Module PrintMain
                 pd.DefaultPageSettings.Landscape = False
                 pd.DefaultPageSettings.Margins = Common.setting.PrintMargin
 
-                AddHandler pd.PrintPage, New PrintPageEventHandler(AddressOf pd_PrintPage)
+                AddHandler pd.PrintPage, MonoPrint.PageHandler(AddressOf pd_PrintPage)
 
                 If Mode = 1 Then
                     ' Fonts shrink by integer division before printing, e.g. 21 → 7, 24 → 8, 27 →

@@ -70,11 +70,11 @@ Module PrintMain
             }
             If sc.ShowDialog = DialogResult.Cancel Then Exit Sub
             If sc.rbMember.Checked Then
-                AddHandler pd.PrintPage, AddressOf PrintMember
+                AddHandler pd.PrintPage, MonoPrint.PageHandler(AddressOf PrintMember)
             ElseIf sc.rbOrder.Checked Then
-                AddHandler pd.PrintPage, AddressOf PrintOrder
+                AddHandler pd.PrintPage, MonoPrint.PageHandler(AddressOf PrintOrder)
             ElseIf sc.rbOrderWhite.Checked Then
-                AddHandler pd.PrintPage, AddressOf PrintOrderWhite
+                AddHandler pd.PrintPage, MonoPrint.PageHandler(AddressOf PrintOrderWhite)
             End If
 
             Dim pdialog As New PrintDialog

@@ -109,7 +109,7 @@ Module PrintMain
                 pd.PrintController = New System.Drawing.Printing.StandardPrintController()
                 pd.DefaultPageSettings.Landscape = True
 
-                AddHandler pd.PrintPage, AddressOf pd_PrintPage
+                AddHandler pd.PrintPage, MonoPrint.PageHandler(AddressOf pd_PrintPage)
                 ' If the named printer is not installed, or the name is empty, the user picks one
                 ' in the dialog.
                 For Each printer As String In System.Drawing.Printing.PrinterSettings.InstalledPrinters

@@ -1,0 +1,30 @@
+Imports System.Drawing.Printing
+
+''' <summary>
+''' Mono の印刷の補い。libgdiplus はプリンタのページで文字の位置だけを単位に関係なくポイントで
+''' 置くので、1/100 インチ単位で描く文字と罫線がずれる。Mono ではページをいったん 1/100 インチ
+''' 1 画素（3 倍に拡大して描く）のビットマップに描き、それをページに貼る。Windows では何もしない。
+''' </summary>
+Public Module MonoPrint
+    Private Const Zoom As Integer = 3
+
+    ''' <summary>AddHandler pd.PrintPage, MonoPrint.PageHandler(AddressOf 印刷メソッド) として使う</summary>
+    Public Function PageHandler(ByVal handler As PrintPageEventHandler) As PrintPageEventHandler
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return handler
+        Return Sub(sender As Object, e As PrintPageEventArgs)
+                   Dim pb As Rectangle = e.PageBounds
+                   Using bmp As New Bitmap(pb.Width * Zoom, pb.Height * Zoom)
+                       bmp.SetResolution(100, 100)
+                       Using g As Graphics = Graphics.FromImage(bmp)
+                           g.Clear(Color.White)
+                           g.ScaleTransform(Zoom, Zoom)
+                           Dim pe As New PrintPageEventArgs(g, e.MarginBounds, pb, e.PageSettings)
+                           handler(sender, pe)
+                           e.HasMorePages = pe.HasMorePages
+                           e.Cancel = pe.Cancel
+                       End Using
+                       e.Graphics.DrawImage(bmp, New Rectangle(0, 0, pb.Width, pb.Height))
+                   End Using
+               End Sub
+    End Function
+End Module
