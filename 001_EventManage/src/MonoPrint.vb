@@ -13,6 +13,8 @@ Public Module MonoPrint
         If Type.GetType("Mono.Runtime") Is Nothing Then Return handler
         Return Sub(sender As Object, e As PrintPageEventArgs)
                    Dim pb As Rectangle = e.PageBounds
+                   ' Mono の PageBounds は横向きでも縦向きの大きさのまま
+                   If e.PageSettings.Landscape AndAlso pb.Width < pb.Height Then pb = New Rectangle(pb.X, pb.Y, pb.Height, pb.Width)
                    Using bmp As New Bitmap(pb.Width * Zoom, pb.Height * Zoom)
                        bmp.SetResolution(100, 100)
                        Using g As Graphics = Graphics.FromImage(bmp)

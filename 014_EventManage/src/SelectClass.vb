@@ -49,7 +49,7 @@ Public Class SelectClass
         ' passes, stored orders are printed as they stand.
         Dim err As Boolean = (Not (New MatchResultCollection()).CheckResult())
 
-        ' Index 0 is "全て" and queues every event and member; ticks are ignored.
+        ' Index 0 is "全て" and queues every team event and member; ticks are ignored.
         If ComboBox1.SelectedIndex > 0 Then
             ' The one-team check also applies to blank forms, which ignore the ticks.
             If ListView1.CheckedItems.Count = 0 Then
@@ -68,7 +68,7 @@ Public Class SelectClass
                 Next
             End If
         Else
-            For Each cls As EventClass In EventClasses.Values(False, 0)
+            For Each cls As EventClass In EventClasses.Values(False, 1)
                 If rbOrderWhite.Checked = True Then
                     lstPrint.Add(New TeamNamePair(cls.EventName, 0, cls.key))
                 Else
