@@ -364,9 +364,10 @@ Public Class UmpireInput
         End With
     End Sub
     ''' <summary>
-    ''' A typed value is saved straight to the match result.
+    ''' A typed value is saved straight to the match result. The virtual-mode grid hands it over
+    ''' in CellValuePushed (Mono raises no CellParsing).
     ''' </summary>
-    Private Sub DataGridView_CellParsing(sender As Object, e As DataGridViewCellParsingEventArgs) Handles DataGridView1.CellParsing
+    Private Sub DataGridView_CellValuePushed(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValuePushed
         SetCellData(e.RowIndex, e.ColumnIndex, e.Value)
     End Sub
     ''' <summary>
