@@ -178,7 +178,9 @@ Module TimeTableMain
             Dim g As New GymSelect
             If g.ShowDialog() <> DialogResult.OK Then Exit Sub
             Dim t As New TimeTableManage
-            t.ShowDialog()
+            ' Run rather than ShowDialog: under Mono a modal form refuses input to the class window
+            ' (TimeTableInfo) that it owns.
+            Windows.Forms.Application.Run(t)
         Catch ex As Exception
             ' Errors from the dialogs are logged instead of shown.
             [Log]("Error: " & ex.Message, PathToName(Windows.Forms.Application.ExecutablePath, True), True, ex)
@@ -303,7 +305,7 @@ Module TimeTableMain
 
                     End With
 
-                    If .PlayMethod = EventClass.PMType.LeagueLeague OrElse .PlayMethod = EventClass.PMType.league Then
+                    If .PlayMethod = EventClass.PMType.LeagueLeague OrElse .PlayMethod = EventClass.PMType.League Then
                         ' Two-part keys at floor 0 are the league part, taken as all or nothing.
                         With MatchResults.MatchResultInClass(.key, 0, False).Where(Function(pred) pred.Key.Split(New Char() {"-"c}).Length = 2)
                             Dim gitems = items.Where(Function(pred) pred.Key.Split(New Char() {"-"c}).Length = 2)
