@@ -1,0 +1,98 @@
+Imports System.IO
+Imports EventManage
+Imports Xunit
+Imports R = EventClassResult.EventClassResult
+
+''' <summary>
+''' ResultInput.exe's jobs on the event of ResultEvent. One class, so the tests (which share the
+''' program's module state) run one after the other.
+''' </summary>
+Public Class ResultInputTests
+
+    <Fact>
+    Public Sub ResultEnteredInTheDialogIsSaved()
+        Dim dir As String = ResultEvent.Create()
+        Dim m As ResultManage = ResultEvent.NewManage()
+        m.GetType.GetField("ttMain", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(m, New ResultTimeTable("メイン", 2, m))
+        Dim f As New ResultInput("WS-1")
+        Assert.False(f.error_)
+        f.Show()
+        Dim lb As ListView = ResultEvent.Find(Of ListView)(f, "lbLeft")
+        ' Row 16 of the left list is 21-15, row 11 is 21-10: the left side wins both games.
+        For Each row As Integer In {16, 11}
+            lb.Items(row).Selected = True
+            ResultEvent.Raise(lb, "OnDoubleClick")
+        Next
+        f.AcceptButton.PerformClick()
+
+        Assert.Contains("Point=21:15,21:10", File.ReadAllLines(Path.Combine(dir, "result", "WS-1")))
+        ResultEvent.Load(dir)
+        Assert.Equal(0, R.MatchResults("WS-1").winner)
+        Assert.Equal(MatchResult.GameStatus.GameFinished, R.MatchResults.GetGameStat("WS-1"))
+    End Sub
+
+    <Fact>
+    Public Sub BracketWinnersMeetInTheNextRound()
+        ResultEvent.Create()
+        R.MatchResults.Clear()
+        Dim t As New TornamentResult(R.EventClasses("MS"))
+        Assert.True(t.SetTornament())
+        t.CreateMatchResult()
+        R.MatchResults.SetResult("MS-1", {New Integer() {21, 10}, New Integer() {21, 12}})
+        R.MatchResults.SetResult("MS-2", {New Integer() {15, 21}, New Integer() {21, 19}, New Integer() {18, 21}})
+        Assert.Equal(1L, R.MatchResults.GetPlayers("MS-3", 0, True))
+        Assert.Equal(4L, R.MatchResults.GetPlayers("MS-3", 1, True))
+    End Sub
+
+    <Fact>
+    Public Sub PrintMode3WritesPngPages()
+        Dim dir As String = ResultEvent.Create()
+        ResultEvent.NewManage().PrintGameContent("3")
+        Assert.True(File.Exists(Path.Combine(dir, "1.png")))
+    End Sub
+    <Fact>
+    Public Sub LeagueRanksAreConfirmedByTheCheckBox()
+        Dim dir As String = ResultEvent.Create()
+        Dim m As ResultManage = ResultEvent.NewManage()
+        m.GetType.GetMethod("ComboBox1_Initialize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m, Nothing)
+        ResultEvent.Find(Of ComboBox)(m, "ComboBox1").SelectedIndex = 1
+        Dim lp As LeaguePanel = ResultEvent.Find(Of TabControl)(m, "TabControl1").TabPages(0).Tag
+        ' 5 beats 6, 6 beats 7, 7 beats 5 by the same scores, and all three beat 8: a tie for first,
+        ' so the block is not decided by the results alone.
+        Dim win As Integer()() = {New Integer() {21, 15}, New Integer() {21, 15}}
+        Dim lose As Integer()() = {New Integer() {15, 21}, New Integer() {15, 21}}
+        For Each g In {"WS-1", "WS-5", "WS-6", "WS-4", "WS-2"}
+            R.MatchResults.SetResult(g, win)
+        Next
+        R.MatchResults.SetResult("WS-3", lose)
+        Assert.False(R.MatchResults.IsLeagueFinished("WS", "A"))
+
+        Dim check As CheckBox = lp.Controls.OfType(Of CheckBox)().First()
+        check.Checked = True
+        ResultEvent.Load(dir)
+        Assert.True(R.MatchResults.IsLeagueFinished("WS", "A"))
+        Assert.Equal({"5:1", "6:1", "7:1", "8:4"}, R.MatchResults.GetLeagueDecision("WS", "A").Select(Function(d) d(0) & ":" & d(1)).OrderBy(Function(x) x))
+
+        check.Checked = False
+        ResultEvent.Load(dir)
+        Assert.False(R.MatchResults.IsLeagueFinished("WS", "A"))
+    End Sub
+
+    <Fact>
+    Public Sub NextGameOfACourtWaitsForPlayersInPlay()
+        ResultEvent.Create()
+        Dim m As ResultManage = ResultEvent.NewManage()
+        ' Opened for the first time, each timetable puts its first row in play: MS-1, MS-2 on the
+        ' main arena, WS-3 and WS-4 (all of WS's players) on the sub arena.
+        Dim tt As New ResultTimeTable("メイン", 2, m), ts As New ResultTimeTable("サブ", 2, m)
+        tt.Show() : ts.Show()
+        Try
+            Assert.StartsWith("error", tt.GetNextGame(1))
+            R.MatchResults.SetResult("WS-3", {New Integer() {21, 15}, New Integer() {21, 15}})
+            R.MatchResults.SetResult("WS-4", {New Integer() {21, 15}, New Integer() {21, 15}})
+            Assert.Equal("WS-1", tt.GetNextGame(1))
+        Finally
+            tt.CloseForm() : ts.CloseForm()
+        End Try
+    End Sub
+End Class
