@@ -1,3 +1,4 @@
+Imports System.IO
 Imports EventManage
 Imports System.Windows.Forms
 
@@ -363,6 +364,84 @@ EndResult:
             Return x.CourtID - y.CourtID
         End Function
     End Class
+
+    Public Sub PrintTeamTemp(ByVal umpire As String, ByVal gameno As String)
+        ' Both sides must resolve to entrant numbers above 0, otherwise nothing is printed.
+        Dim no0 As Integer = CInt(MatchResults.GetPlayers(gameno, 0, True))
+        Dim no1 As Integer = CInt(MatchResults.GetPlayers(gameno, 1, True))
+
+        If no0 > 0 AndAlso no1 > 0 Then
+            Dim stw As StreamWriter = Nothing
+            Try
+                Dim outfile As String = ConfigDir & "\ScoreSheet.tmp"
+                ' An existing ScoreSheet.tmp is treated as a print still in progress. This method
+                ' writes the file but never deletes it.
+                If File.Exists(outfile) Then
+                    MsgBox("印刷中です")
+                    Return
+                End If
+                stw = New StreamWriter(outfile, False, ste)
+                ' File layout: the first line is the printer name, then one tab-separated line for
+                ' each sub-game of the team match.
+                stw.WriteLine(setting.MainPrinter)
+
+                Dim tg As TeamGameFormat = EventClasses(MatchResults(gameno).ClassName).TeamGame
+                For cnt As Integer = 0 To tg.Count - 1
+                    Dim team As MatchTeamResultDetail = MatchResults(gameno).TeamResult.Items(cnt)
+                    Dim point As String = CStr(IIf(setting.PrintPointSetting, tg.GetPointStr(cnt), ""))
+
+                    Dim name0 As String = Entrants(no0).Value(team.LPlayer1)(0)
+                    Dim name1 As String = Entrants(no1).Value(team.RPlayer1)(0)
+                    ' For game type 2, an empty second-player name becomes a single space, so the
+                    ' field is never empty.
+                    If tg.GameType(cnt) = 2 Then
+                        If name0 = "" Then
+                            name0 = " "
+                        End If
+                        If name1 = "" Then
+                            name1 = " "
+                        End If
+                    End If
+
+                    Dim w As String = setting.AssociationName & vbTab & EventName & vbTab & tg.GameName(cnt) & vbTab & vbTab & _
+                                        EventDate & vbTab & EventClasses(MatchResults(gameno).ClassName).EventName & vbTab & _
+                                        Entrants(no0).Value(team.LPlayer0)(1) & vbTab & Entrants(no0).Value(team.LPlayer0)(0) & vbTab & _
+                                        Entrants(no0).Value(team.LPlayer1)(1) & vbTab & name0 & vbTab & _
+                                        Entrants(no1).Value(team.RPlayer0)(1) & vbTab & Entrants(no1).Value(team.RPlayer0)(0) & vbTab & _
+                                        Entrants(no1).Value(team.RPlayer1)(1) & vbTab & name1 & vbTab & _
+                                        Entrants(no0).TeamName & vbTab & Entrants(no1).TeamName & vbTab & _
+                                        umpire & vbTab & gameno & " " & (cnt + 1).ToString & vbTab & vbTab & vbTab & _
+                                        point
+                    stw.WriteLine(w)
+                Next
+
+                If stw IsNot Nothing Then stw.Close()
+                stw = Nothing
+
+                ' The call waits up to 5000 ms for PrintScoreSheet.exe before continuing.
+                Shell("PrintScoreSheet.exe """ & outfile & """", AppWinStyle.MinimizedFocus, True, 5000)
+            Catch fex As Exception
+                If stw IsNot Nothing Then stw.Close()
+                MsgBox(fex.Message & vbCrLf & "再度印刷して下さい", MsgBoxStyle.Exclamation, "印刷エラー")
+                Log("ResultMain.vb: " & vbCrLf & fex.Message, "PrintScoreSheet(" & gameno & ")", True, fex)
+            End Try
+        End If
+    End Sub
+
+    Public Function PrintTeamPara(ByVal umpire As String, ByVal gameno As String, ByVal no As Integer) As Boolean
+        Dim str As String = PrintTeamParaStr(umpire, gameno, no)
+        ' An empty parameter string means there is nothing to print, and False is returned without
+        ' starting the printing tool.
+        If str = "" Then Return False
+
+        Try
+            Shell("PrintScoreSheet.exe """ & setting.MainPrinter & """ """ & str, AppWinStyle.MinimizedFocus, True, 500)
+        Catch fex As Exception
+            Log("ResultMain.vb:PrintTeamPara: " & str & vbCrLf & fex.Message, "PrintScoreSheet(" & gameno & ")", True, fex)
+            Return False
+        End Try
+        Return True
+    End Function
 
     Public Function PrintScoreSheetStr(strGameno As String, ByVal iCourt As Integer, blSubarene As Boolean) As String
         ' Team events give no line. The class is the part of the game number before the first "-".

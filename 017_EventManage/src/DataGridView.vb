@@ -60,7 +60,7 @@ Public Class DataGridViewCourtColumnEx : Inherits DataGridViewTextBoxColumn
 	''' The list holds no duplicates. Reading gives the latest game added, and add False removes
 	''' one. Re-adding an existing game does not move it to the end.
 	''' </summary>
-	Public Property LastInputGame(Optional add As Boolean = True) As String
+	Default Public Property LastInputGame(add As Boolean) As String
 		Get		' ゲーム終了Ｅをしていない種目
 			Return If(cLastInputGame.Count = 0, "", cLastInputGame(cLastInputGame.Count - 1))
 		End Get

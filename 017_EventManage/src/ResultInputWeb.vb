@@ -103,7 +103,7 @@ Public Class ResultInputWeb
             Dim sScore() As String = EventClassResult.MatchResults(txtGameNo.Text).PointString(True, TextBox1.Value)
 
             ' Scores are not loaded for a retired game.
-            If EventClassResult.MatchResults.GetGameStat(v_GameNo) <> MatchResult.GameStatus.RETIRED Then
+            If EventClassResult.MatchResults.GetGameStat(v_GameNo) <> MatchResult.GameStatus.DropOut Then
                 For i As Integer = 0 To sScore.Length - 1
                     If Not sScore(i) Is Nothing Then
                         Dim s2() As String = sScore(i).Split(CType(":", Char))
@@ -186,7 +186,7 @@ Public Class ResultInputWeb
                 Next
             End If
             EventClassResult.MatchResults.SetResult(txtGameNo.Text, iResult, False)
-        ElseIf EventClassResult.MatchResults.GetGameStat(txtGameNo.Text) <> MatchResult.GameStatus.RETIRED Then
+        ElseIf EventClassResult.MatchResults.GetGameStat(txtGameNo.Text) <> MatchResult.GameStatus.DropOut Then
             If EventClassResult.MatchResults(txtGameNo.Text).PointString(True, TextBox1.Value)(0) IsNot Nothing Then
                 EventClassResult.MatchResults.SetResult(txtGameNo.Text, Nothing, False)
             End If

@@ -37,8 +37,8 @@ Public Class ResultTeamInputWeb
             txtUmpire.Text = ""
         End Try
         pi = New EventClassResult.PrinterInfo(txtUmpire.Text)   'V4.2
-        pi.PrintTemp = AddressOf ResultMain.PrintTeamTemp
-        pi.PrintPara = AddressOf ResultMain.PrintTeamPara
+        pi.PrintTemp = AddressOf EventClassResult.EventClassResult.PrintTeamTemp
+        pi.PrintPara = AddressOf EventClassResult.EventClassResult.PrintTeamPara
 
         Dim rp As EventClassResult.ResultTextPanel
         For i As Integer = 0 To game.Count - 1
@@ -97,7 +97,7 @@ Public Class ResultTeamInputWeb
             Next
             EventClassResult.MatchResults.SetResult(gameno, rs)
             'V2.9.0
-            EventClassResult.MatchResults.SetGameInfo(gameno, stime, etime, nos, New String() {txtUmpire.Text, ""})   'V4.8
+            EventClassResult.MatchResults.SetGameInfo(gameno, stime, etime, nos, New String() {txtUmpire.Text, ""}, Nothing)   'V4.8
             EventClassResult.MatchResults.WriteResult(gameno)
         End If
     End Sub
@@ -132,19 +132,19 @@ Public Class ResultTeamInputWeb
                         If .LPlayer0 > 0 Then
                             p0 = EventClassResult.Entrants(gp(0)).Values(.LPlayer0)(0)
                         End If
-                        If game.GameType(i) = TeamGameType.Doubles Then p0 &= ","
+                        If game.GameType(i) = 2 Then p0 &= ","
                         If .LPlayer1 > 0 Then
                             p0 &= EventClassResult.Entrants(gp(0)).Values(.LPlayer1)(0)
                         End If
                         If .RPlayer0 > 0 Then
                             p1 = EventClassResult.Entrants(gp(1)).Values(.RPlayer0)(0)
                         End If
-                        If game.GameType(i) = TeamGameType.Doubles Then p1 &= ","
+                        If game.GameType(i) = 2 Then p1 &= ","
                         If .RPlayer1 > 0 Then
                             p1 &= EventClassResult.Entrants(gp(1)).Values(.RPlayer1)(0)
                         End If
-                        For j As Integer = 0 To .PointString.Length - 1
-                            pts(j) = .PointString()(j)
+                        For j As Integer = 0 To .PointString(False).Length - 1
+                            pts(j) = .PointString(False)(j)
                         Next
                     End With
                 End If

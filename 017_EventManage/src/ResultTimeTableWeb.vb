@@ -116,7 +116,7 @@ Public Class ResultTimeTableWeb
                     ' court already marked in play is set back to CanInput and saved.
                     If MatchResults.GetGameStat(Cell.Value) = MatchResult.GameStatus.OnGame Then
                         If SetCourtOnGame(Cell.Court, True) = False Then
-                            MatchResults(Cell.Value).GameStat = MatchResult.GameStatus.CanInput
+                            MatchResults(Cell.Value).GameStat = MatchResult.GameStatus.NotStart
                             MatchResults.WriteResult(Cell.Value)
                         End If
                     End If
@@ -254,7 +254,7 @@ Public Class ResultTimeTableWeb
         With Cell
             If MatchResults.GetGameStat(.Value) = MatchResult.GameStatus.Postpone Then Exit Sub
             Select Case MatchResults.GetGameStat(.Value)
-                Case MatchResult.GameStatus.CanInput
+                Case MatchResult.GameStatus.NotStart
                     ' Sets the in-play status only after SetCourtOnGame succeeds, so a court never
                     ' ends up with two in-play matches.
                     If SetCourtOnGame(.Court, True) = True Then
@@ -267,7 +267,7 @@ Public Class ResultTimeTableWeb
                     End If
                 Case MatchResult.GameStatus.OnGame
                     If SetCourtOnGame(.Court, False) = True Then
-                        MatchResults(.Value).GameStat = MatchResult.GameStatus.CanInput
+                        MatchResults(.Value).GameStat = MatchResult.GameStatus.NotStart
                         MatchResults.WriteResult(.Value)
                         UpdateCell(Cell)
                     End If
@@ -299,8 +299,8 @@ Public Class ResultTimeTableWeb
             If Cell.Style.BackColor = Me.sc.OnGame Then SetCourtOnGame(Cell.Court, False)
             Dim col As DataGridViewCourtColumnEx = Me.DataGridView1.Columns(Cell.Court - 1)
             Select Case MatchResults.GetGameStat(strGameNo)
-                Case MatchResult.GameStatus.Finished : col(True) = strGameNo
-                Case MatchResult.GameStatus.CanInput : col(False) = strGameNo
+                Case MatchResult.GameStatus.GameFinished : col(True) = strGameNo
+                Case MatchResult.GameStatus.NotStart : col(False) = strGameNo
             End Select
             UpdateCell(Cell)
             Dim ClassName As String = strGameNo.Split("-")(0)
@@ -338,9 +338,9 @@ Public Class ResultTimeTableWeb
             Else
                 Select Case MatchResults.GetGameStat(.Value)
                     Case MatchResult.GameStatus.DropOut : .Style.BackColor = Me.sc.DropOut
-                    Case MatchResult.GameStatus.Finished : .Style.BackColor = Me.sc.Finish
+                    Case MatchResult.GameStatus.GameFinished : .Style.BackColor = Me.sc.Finish
                     Case MatchResult.GameStatus.None : .Style.BackColor = Me.sc.None
-                    Case MatchResult.GameStatus.CanInput : .Style.BackColor = Me.sc.CanInput
+                    Case MatchResult.GameStatus.NotStart : .Style.BackColor = Me.sc.CanInput
                     Case MatchResult.GameStatus.OnGame : .Style.BackColor = Me.sc.OnGame
                     Case MatchResult.GameStatus.Postpone : .Style.BackColor = Me.sc.Postpone
                 End Select
@@ -436,7 +436,7 @@ Public Class ResultTimeTableWeb
 
         With Cell
             Select Case MatchResults.GetGameStat(.Value)
-                Case MatchResult.GameStatus.CanInput
+                Case MatchResult.GameStatus.NotStart
                     If SetCourtOnGame(.Court, True) = True Then
                         MatchResults(.Value).GameStat = MatchResult.GameStatus.OnGame
                         If MatchResults(.Value).tmGameStart = "" Then
@@ -447,7 +447,7 @@ Public Class ResultTimeTableWeb
                     End If
                 Case MatchResult.GameStatus.OnGame
                     If SetCourtOnGame(.Court, False) = True Then
-                        MatchResults(.Value).GameStat = MatchResult.GameStatus.CanInput
+                        MatchResults(.Value).GameStat = MatchResult.GameStatus.NotStart
                         MatchResults.WriteResult(.Value)
                         UpdateCell(Cell)
                     End If
@@ -465,10 +465,10 @@ Public Class ResultTimeTableWeb
         If Cell Is Nothing OrElse Cell.Value = "" Then Exit Sub
         With Cell
             Select Case MatchResults.GetGameStat(.Value)
-                Case MatchResult.GameStatus.CanInput
+                Case MatchResult.GameStatus.NotStart
                     MatchResults(.Value).GameStat = MatchResult.GameStatus.Postpone
                 Case MatchResult.GameStatus.Postpone
-                    MatchResults(.Value).GameStat = MatchResult.GameStatus.CanInput
+                    MatchResults(.Value).GameStat = MatchResult.GameStatus.NotStart
                     BlanketPostpone.RemovePostPoneFlag(.Value)
                 Case MatchResult.GameStatus.None
                     MatchResults(.Value).GameStat = MatchResult.GameStatus.Postpone
@@ -492,7 +492,7 @@ Public Class ResultTimeTableWeb
     Private Sub BlanketPostpone_PostPoneGame(ByVal gameno As String, ByVal blPostPone As Boolean) Handles BlanketPostpone.PostPoneGame
         Dim Cell As DataGridViewTextBoxCellEx = DataGridView1.FindCell(gameno)
         If Cell IsNot Nothing AndAlso Cell.Value = "" = False Then
-            MatchResults(gameno).GameStat = IIf(blPostPone = True, MatchResult.GameStatus.Postpone, MatchResult.GameStatus.CanInput)
+            MatchResults(gameno).GameStat = IIf(blPostPone = True, MatchResult.GameStatus.Postpone, MatchResult.GameStatus.NotStart)
             MatchResults.WriteResult(gameno)
             UpdateCell(Cell)
         End If
@@ -525,7 +525,7 @@ Public Class ResultTimeTableWeb
                     Me.ContextMenuStrip1.Items.Insert(0, mi)
                 End If
                 st = MatchResults.GetGameStat(.Value)
-                If st = MatchResult.GameStatus.CanInput OrElse st = MatchResult.GameStatus.OnGame Then
+                If st = MatchResult.GameStatus.NotStart OrElse st = MatchResult.GameStatus.OnGame Then
                     '試合中
                     mi = New System.Windows.Forms.ToolStripMenuItem("試合中")
                     mi.CheckOnClick = True
@@ -556,7 +556,7 @@ Public Class ResultTimeTableWeb
                     mi.DropDownItems.AddRange(lstmi.ToArray)
                     Me.ContextMenuStrip1.Items.Add(mi)
                 End If
-                If st = MatchResult.GameStatus.CanInput OrElse st = MatchResult.GameStatus.Postpone OrElse st = MatchResult.GameStatus.None Then
+                If st = MatchResult.GameStatus.NotStart OrElse st = MatchResult.GameStatus.Postpone OrElse st = MatchResult.GameStatus.None Then
                     miPostpone = New System.Windows.Forms.ToolStripMenuItem("保留")
                     miPostpone.CheckOnClick = True
                     miPostpone.DisplayStyle = ToolStripItemDisplayStyle.Text
@@ -691,7 +691,7 @@ Public Class ResultTimeTableWeb
         ' New umpires are assigned only when overwriting is allowed and the match has not started.
         ' The assignment is saved even when a clash is reported.
         If MatchResults(gameno).blUmpireOverwrite AndAlso
-           MatchResults.GetGameStat(gameno) = MatchResult.GameStatus.CanInput Then
+           MatchResults.GetGameStat(gameno) = MatchResult.GameStatus.NotStart Then
             '主線審の上書きを許可する
             Dim strUmpire() As String = {"", ""}
             Dim strLinesman() As String = {"", ""}
@@ -702,7 +702,7 @@ Public Class ResultTimeTableWeb
                 Dim i As Integer
                 For i = Me.DataGridView1.RowCount - 1 To 0 Step -1
                     Select Case MatchResults.GetGameStat(Me.DataGridView1(no - 1, i).Value)
-                        Case MatchResult.GameStatus.Finished, MatchResult.GameStatus.DropOut
+                        Case MatchResult.GameStatus.GameFinished, MatchResult.GameStatus.DropOut
                             ongameGameno = Me.DataGridView1(no - 1, i).Value
                             Exit For
                     End Select
@@ -743,9 +743,9 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
         If strLinesman(1) = "" Then
             Dim fg As List(Of MatchResult) = GetFinshedGameinCourt(iCourt)
             If fg.Count > 1 AndAlso fg(1).GameNo.Split("-").Length = 2 Then
-                If EventClasses.Item(fg(1).ClassName).PlayMethod = EventClass.PMType.RoundRobin OrElse EventClasses.Item(fg(1).ClassName).PlayMethod = EventClass.PMType.Swiss Then
+                If EventClasses.Item(fg(1).ClassName).PlayMethod = EventClass.PMType.Tornament OrElse EventClasses.Item(fg(1).ClassName).PlayMethod = EventClass.PMType.LeageTornament Then
                     Dim Twice As Boolean
-                    If EventClasses.Item(fg(1).ClassName).PlayMethod = EventClass.PMType.RoundRobin Then
+                    If EventClasses.Item(fg(1).ClassName).PlayMethod = EventClass.PMType.Tornament Then
                         Twice = EventClasses.Item(fg(1).ClassName).pm.UmpireTwice
                     Else
                         Twice = EventClasses.Item(fg(1).ClassName).pm(0).UmpireTwice
@@ -795,7 +795,7 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
     Private Function GetFinshedGameinCourt(ByVal court As Integer) As List(Of MatchResult)
         'ブロックリーグ表示のため
         Dim lstCell() As KeyValuePair(Of String, Integer) = Me.DataGridView1.GetCellList(court)
-        Dim cg As List(Of MatchResult) = New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.Finished))
+        Dim cg As List(Of MatchResult) = New List(Of MatchResult)(MatchResults.GetMatchByStat(MatchResult.GameStatus.GameFinished))
         Dim listGame As HashSet(Of String)
         listGame = New HashSet(Of String)
         For Each val As KeyValuePair(Of String, Integer) In lstCell
@@ -836,7 +836,7 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
                 If Cell.Value <> "" Then
                     If MatchResults.GetGameStat(Cell.Value) = MatchResult.GameStatus.OnGame Then
                         If OnGameCourt.Contains(Cell.Court) Then
-                            MatchResults(Cell.Value).GameStat = MatchResult.GameStatus.CanInput
+                            MatchResults(Cell.Value).GameStat = MatchResult.GameStatus.NotStart
                             MatchResults.WriteResult(Cell.Value)
                             UpdateCell(Cell)
                         End If
@@ -870,13 +870,13 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
             DataGridView1.ShowCellToolTips = False
             Dim st As MatchResult.GameStatus = MatchResults.GetGameStat(gid)
             Dim str As String = gid
-            If EventClasses.Item(MatchResults(gid).ClassName).PlayMethod = EventClass.PMType.Swiss OrElse
-                EventClasses.Item(MatchResults(gid).ClassName).PlayMethod = EventClass.PMType.RoundRobin Then
+            If EventClasses.Item(MatchResults(gid).ClassName).PlayMethod = EventClass.PMType.LeageTornament OrElse
+                EventClasses.Item(MatchResults(gid).ClassName).PlayMethod = EventClass.PMType.Tornament Then
                 If (MatchResults.GetAboveGameno(gid).Count = 0) Then str &= "(決勝)"
             End If
             Select Case st
-                Case MatchResult.GameStatus.Finished : str &= "　終了"
-                Case MatchResult.GameStatus.CanInput : str &= "　開始前"
+                Case MatchResult.GameStatus.GameFinished : str &= "　終了"
+                Case MatchResult.GameStatus.NotStart : str &= "　開始前"
                 Case MatchResult.GameStatus.OnGame : str &= "　試合中"
                 Case MatchResult.GameStatus.Postpone : str &= "　保留中"
             End Select
@@ -886,7 +886,7 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
                 Dim p2 As Integer = MatchResults.GetPlayers(gid, 1, True)
                 ' Before play, each player's availability is listed and shown for 5 s. Otherwise
                 ' names and scores are shown for 3.5 s.
-                If st = MatchResult.GameStatus.CanInput Then
+                If st = MatchResult.GameStatus.NotStart Then
                     str &= Entrants(p1).LongName(1) + " " + GetPlayerStatus(p1, 1) + vbCrLf
                     If Entrants(p1).name2 <> "" Then str &= Entrants(p1).LongName(2) + " " + GetPlayerStatus(p1, 2) + vbCrLf
                     str &= vbTab + Entrants(p2).LongName(1) + " " + GetPlayerStatus(p2, 1)
@@ -995,7 +995,7 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
                     Dim Val As String = .Item(c, r).Value
                     If Val <> "" Then
                         If MatchResults.GetGameStat(Val) = MatchResult.GameStatus.DropOut OrElse
-                           MatchResults.GetGameStat(Val) = MatchResult.GameStatus.Finished Then
+                           MatchResults.GetGameStat(Val) = MatchResult.GameStatus.GameFinished Then
                             flist.Add(Val)
                             If MatchResults(Val).TeamResult IsNot Nothing Then flist.Add(Val + "-t")
                         End If
@@ -1097,7 +1097,7 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
     End Sub
 
     Private Sub tsmiNameChange_Click(sender As Object, e As EventArgs) Handles tsmiNameChange.Click
-        Dim dlg As New NameChangeWeb
+        Dim dlg As New NameChange
         dlg.ShowDialog()
     End Sub
 
@@ -1173,8 +1173,8 @@ Entrants(MatchResults.GetPlayers(strGameNo, MatchResults(strGameNo).winner, Fals
 
                 ElseIf .Text.EndsWith("-") = False Then
                     Dim gameCode() As String = .Text.Split("-")
-                    If gameCode.Length = 2 AndAlso GamePair.Contains(gameCode(0), EventClass.PMType.Block) Then
-                        Dim PairLeague As GamePairLeague = GamePair.GetList(gameCode(0), EventClass.PMType.Block)
+                    If gameCode.Length = 2 AndAlso GamePair.Contains(gameCode(0), EventClass.PMType.League) Then
+                        Dim PairLeague As GamePairLeague = GamePair.GetList(gameCode(0), EventClass.PMType.League)
                         Try
                             Dim init As String = PairLeague(gameCode(1)).ToString
                             .Text += "-"

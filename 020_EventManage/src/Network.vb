@@ -438,7 +438,7 @@ Public Class Network
                                 End If
                                 If index = -1 Then
                                     For i As Integer = 0 To EventClassResult.EventClassResult.EventClasses.Item(EventClassResult.EventClassResult.MatchResults.Item(gameno).ClassName).TeamGame.Count - 1
-                                        values = ResultMain.PrintTeamPara(Umpire, gameno, i)
+                                        values = EventClassResult.EventClassResult.PrintTeamPara(Umpire, gameno, i)
                                         If i = 0 Then
                                             ret2 = IIf(values, 1, 0)
                                         ElseIf ret2 = 0 AndAlso values = True OrElse ret2 = 1 AndAlso values = False Then
@@ -446,7 +446,7 @@ Public Class Network
                                         End If
                                     Next
                                 Else
-                                    ret2 = IIf(ResultMain.PrintTeamPara(Umpire, gameno, index), 1, 0)
+                                    ret2 = IIf(EventClassResult.EventClassResult.PrintTeamPara(Umpire, gameno, index), 1, 0)
                                 End If
                             End If
                             If ret2 = 0 Then

@@ -2,7 +2,8 @@
 ' multipart posts of UploadFile.exe over plain HTTP on this machine and answers each type:
 '   1-4 timetable files, 11 event settings, 22 result files: stored by event key, answer OK;
 '   10 mail and password: OK or an error text; 12: the stored results (each handed out once);
-'   21: the stored settings; 23: the stored score sheet (a file body, not text/html).
+'   21: the stored settings (with another account's key or none: the event this account uploaded
+'   last, and the sub arena PC clears its folder first); 23: the stored score sheet (a file body).
 ' Accounts are the lines "mail<TAB>password" of users.txt in the data folder.
 ' Start: ResultWebServer.exe [port (8088)] [data folder (ResultWeb beside the exe)]
 Module ResultWebServer
@@ -77,16 +78,24 @@ Module ResultWebServer
 
     ''' <summary>Does the work of one type; gives a file body (type 23) or writes the text answer.</summary>
     Private Function Reply(type As Integer, key As String, mail As String, pass As String, files As List(Of Part), answer As StringBuilder) As Byte()
-        If key = "" OrElse key.IndexOfAny(Path.GetInvalidFileNameChars) >= 0 OrElse key.StartsWith(".") Then
+        If (key = "" AndAlso type <> 21) OrElse key.IndexOfAny(Path.GetInvalidFileNameChars) >= 0 OrElse key.StartsWith(".") Then
             answer.Append("イベントキーが正しくありません")
             Return Nothing
         End If
-        Dim dir As String = Path.Combine(DataDir, key)
         If (type = 10 OrElse type = 11 OrElse type = 21) AndAlso Not IsUser(mail, pass) Then
             answer.Append("メールアドレスまたはパスワードが正しくありません")
             Return Nothing
         End If
-        If type >= 20 AndAlso Not Directory.Exists(Path.Combine(dir, "setting")) Then
+        ' 21 with a key of another account, or none yet: the event this account uploaded last,
+        ' and the flag that has the sub arena PC clear its folder first.
+        Dim clear As Boolean = False
+        If type = 21 AndAlso Owner(key) <> mail Then
+            key = Directory.GetDirectories(DataDir).Where(Function(d) Owner(Path.GetFileName(d)) = mail).
+                OrderBy(Function(d) Directory.GetLastWriteTime(Path.Combine(d, "setting"))).Select(Function(d) Path.GetFileName(d)).LastOrDefault
+            clear = True
+        End If
+        Dim dir As String = Path.Combine(DataDir, If(key, ""))
+        If type >= 20 AndAlso (key Is Nothing OrElse Not Directory.Exists(Path.Combine(dir, "setting"))) Then
             answer.Append("このイベントの設定は登録されていません")
             Return Nothing
         End If
@@ -96,6 +105,7 @@ Module ResultWebServer
             Case 11
                 If Directory.Exists(Path.Combine(dir, "setting")) Then Directory.Delete(Path.Combine(dir, "setting"), True)
                 Store(Path.Combine(dir, "setting"), files, False)
+                IO.File.WriteAllText(Path.Combine(dir, "owner.txt"), mail, enc)
             Case 22
                 Store(Path.Combine(dir, "result"), files, True)
             Case 23
@@ -118,8 +128,7 @@ Module ResultWebServer
                 IO.File.Delete(f)
             Next
         ElseIf type = 21 Then
-            ' Neither "clear the event folder" nor "closed" is asked of the sub arena PC.
-            answer.Append("0 0" & vbCrLf)
+            answer.Append(If(clear, "1", "0") & " 0" & vbCrLf)
             For i As Integer = 0 To 9
                 Dim f As String = Path.Combine(dir, "setting", i & ".cfg")
                 If Not IO.File.Exists(f) Then Continue For
@@ -154,6 +163,12 @@ Module ResultWebServer
             IO.File.WriteAllBytes(Path.Combine(dir, name), body)
         Next
     End Sub
+
+    ''' <summary>The account that uploaded the event's settings (type 11).</summary>
+    Private Function Owner(key As String) As String
+        Dim f As String = Path.Combine(DataDir, key, "owner.txt")
+        Return If(key <> "" AndAlso IO.File.Exists(f), IO.File.ReadAllText(f, enc), "")
+    End Function
 
     Private Function IsUser(mail As String, pass As String) As Boolean
         Dim users As String = Path.Combine(DataDir, "users.txt")

@@ -1,5 +1,6 @@
+Imports EventManage
 ''' <summary>
-''' Help list of operations; double-clicking a row asks the owning ResultClient to run it.
+''' Help list of operations; double-clicking a row asks the owning timetable to run it.
 ''' </summary>
 Public Class AutoHelpSub
 	Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -69,9 +70,10 @@ Public Class AutoHelpSub
 	  Handles ListView1.MouseDoubleClick
 
 		If ListView1.SelectedItems.Count > 0 Then
-			Dim RCS As ResultClient = CType(Me.Owner, ResultClient)
+			Dim RCS As Object = Me.Owner
 
-			' The owner must be a ResultClient; the first column text picks the operation.
+			' The owner is the timetable that opened the list (ResultClient or ResultInputWeb's);
+			' the first column text picks the operation.
 			RCS.HelpCall(ListView1.SelectedItems(0).Text)
 		End If
 	End Sub

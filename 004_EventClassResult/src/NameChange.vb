@@ -1,3 +1,4 @@
+Imports EventManage
 Imports EventClassResult
 ''' <summary>
 ''' 参加者一覧（参加者変更）: lists every entrant's players, one row per player, and saves the
