@@ -770,8 +770,9 @@ EndResult:
 
         ' The pipe handle is inherited only by a process started without the shell.
         ps.StartInfo.UseShellExecute = False
-        ps.StartInfo.FileName = EventManage.Common.AppDir & "\UploadFile.exe"
-        ' Under Mono the child can't open the pipe and writes its message to the standard output.
+        ' Under Mono the path needs its real separator (the child looks for its libraries beside
+        ' it), and the child can't open the pipe and writes its message to the standard output.
+        ps.StartInfo.FileName = System.IO.Path.Combine(EventManage.Common.AppDir, "UploadFile.exe")
         ps.StartInfo.RedirectStandardOutput = True
 
         Using server As New System.IO.Pipes.AnonymousPipeServerStream(IO.Pipes.PipeDirection.In, IO.HandleInheritability.Inheritable)

@@ -94,6 +94,7 @@ Partial Class clsResultInput
         'btnInput
         '
         Me.btnInput.BackColor = System.Drawing.Color.LightSteelBlue
+        Me.btnInput.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnInput.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btnInput.Location = New System.Drawing.Point(284, 12)
         Me.btnInput.Name = "btnInput"

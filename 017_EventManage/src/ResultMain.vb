@@ -64,7 +64,7 @@ Module ResultMain
     Public Sub UploadResult(ByVal gameno As Object)
         Dim ps As New Process
         ps.StartInfo.UseShellExecute = False
-        ps.StartInfo.FileName = AppDir & "\UploadFile.exe"
+        ps.StartInfo.FileName = Path.Combine(AppDir, "UploadFile.exe")
         ps.StartInfo.Arguments = """" & EventDir & """ 22" & IIf(CStr(gameno) = "", "", " """ & CStr(gameno) & """")
         ps.Start()
         ps.WaitForExit()

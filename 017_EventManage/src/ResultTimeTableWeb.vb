@@ -279,8 +279,9 @@ Public Class ResultTimeTableWeb
         'マウスのダブルクリックの速度を読み込む
         '(オプション)マウスのプロパティのボタンの設定タブのダブルクリックの速度
         Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Control Panel\\Mouse", True)
-        Dim data As String = regkey.GetValue("DoubleClickSpeed")
-        regkey.Close()
+        ' Where the key does not exist (Mono), the system's double-click time is used.
+        Dim data As String = If(regkey Is Nothing, SystemInformation.DoubleClickTime.ToString, regkey.GetValue("DoubleClickSpeed"))
+        If regkey IsNot Nothing Then regkey.Close()
 
         ' The timer must outlast the system double-click time, or a double-click would also toggle
         ' the match. The value is the registry value plus 50 ms, e.g. 500 gives 550. A non-numeric

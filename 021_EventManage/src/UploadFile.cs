@@ -567,12 +567,13 @@ namespace EventManage
             try
             {
                 string root = Path.GetFullPath(baseDir);
-                if (!root.EndsWith("\\"))
+                // Under Mono (MONO_IOMAP) GetFullPath gives the path with "/".
+                if (!root.EndsWith("\\") && !root.EndsWith("/"))
                 {
                     root += "\\";
                 }
                 string full = Path.GetFullPath(path);
-                // The root always ends in a backslash, so a sibling such as "sub2" does not count
+                // The root always ends in a separator, so a sibling such as "sub2" does not count
                 // as inside "sub". The length test also excludes the root itself.
                 return full.Length > root.Length && full.StartsWith(root, StringComparison.OrdinalIgnoreCase);
             }
