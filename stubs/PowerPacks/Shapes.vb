@@ -309,16 +309,6 @@ Namespace Microsoft.VisualBasic.PowerPacks
             BackColor = Color.Transparent
         End Sub
 
-        ' The shapes are drawn on their parent: the container covers the whole parent and lies
-        ' behind the parent's other controls, so those stay visible over the shapes.
-        Protected Overrides Sub OnParentChanged(e As EventArgs)
-            MyBase.OnParentChanged(e)
-            If Parent IsNot Nothing Then
-                Dock = DockStyle.Fill
-                SendToBack()
-            End If
-        End Sub
-
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             For Each s In Shapes.Snapshot()
@@ -352,14 +342,19 @@ Namespace Microsoft.VisualBasic.PowerPacks
             If s IsNot Nothing Then s.OnDoubleClick(e)
         End Sub
 
-        ' The shapes lie beneath the other controls of the same parent, also those added later
-        ' (such as the bracket's name boxes), since a sibling drawn under this container is hidden.
+        ' The shapes are drawn on their parent: the container covers the whole parent and lies
+        ' beneath the parent's other controls, also those added later (such as the bracket's name
+        ' boxes), since a sibling drawn under this container is hidden.
         Private _host As Control
         Protected Overrides Sub OnParentChanged(e As EventArgs)
             MyBase.OnParentChanged(e)
             If _host IsNot Nothing Then RemoveHandler _host.ControlAdded, AddressOf SiblingAdded
             _host = Parent
-            If _host IsNot Nothing Then AddHandler _host.ControlAdded, AddressOf SiblingAdded : SendToBack()
+            If _host IsNot Nothing Then
+                AddHandler _host.ControlAdded, AddressOf SiblingAdded
+                Dock = DockStyle.Fill
+                SendToBack()
+            End If
         End Sub
         Private Sub SiblingAdded(sender As Object, e As ControlEventArgs)
             SendToBack()
