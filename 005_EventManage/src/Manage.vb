@@ -85,6 +85,8 @@ Public Class Manage
                 fSize.Width += (col.Width)
             Next
             fSize.Width += (.RowHeadersWidth + .Margin.Left + .Margin.Right)
+            ' Wide enough for the whole menu: Mono's menu strip shows no overflow button.
+            fSize.Width = Math.Max(fSize.Width, MenuStrip1.PreferredSize.Width)
             ' Only the width is limited to the working area.
             If Screen.PrimaryScreen.WorkingArea.Width < fSize.Width Then
                 fSize.Width = Screen.PrimaryScreen.WorkingArea.Width

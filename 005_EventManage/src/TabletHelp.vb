@@ -9,12 +9,13 @@ Public Class TabletHelp
     Public Sub New()
         Me.Text = "タブレットＰＣの運用について"
         Me.ClientSize = New Size(520, 360)
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         Me.ShowInTaskbar = False
         txtHelp.Multiline = True
         txtHelp.ReadOnly = True
         txtHelp.ScrollBars = ScrollBars.Vertical
         txtHelp.Dock = DockStyle.Fill
+        txtHelp.TabStop = False
         txtHelp.Text = String.Join(vbCrLf, New String() {
             "１．タブレットＰＣは結果入力と同じネットワークに接続し、タブレットのアプリから接続します。",
             "　　接続にはこの画面のタイトルに表示されているパスワードを入力してください。",
