@@ -552,7 +552,7 @@ Public Class ListDataGridView
 
         Try
             Dim pdTimeTable As New CountPrintDocument
-            AddHandler pdTimeTable.PrintPage, AddressOf Me.pdTimeTable_PrintPage
+            AddHandler pdTimeTable.PrintPage, MonoPrint.PageHandler(AddressOf Me.pdTimeTable_PrintPage)
             pdTimeTable.DefaultPageSettings.Margins = Common.setting.PrintMargin
             pdTimeTable.DefaultPageSettings.Landscape = True
             pdTimeTable.DocumentName = IIf(type = 1, "メインアリーナ", "サブアリーナ")
