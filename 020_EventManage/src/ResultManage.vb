@@ -468,9 +468,9 @@ Public Class ResultManage
 
         'キーとコマンドボタンの選択状態よりページ設定を行う
         If blStartPrint Then
-            AddHandler pdMatchMake.PrintPage, AddressOf pdMatchMake_PrintPage
+            AddHandler pdMatchMake.PrintPage, MonoPrint.PageHandler(AddressOf pdMatchMake_PrintPage)
         Else
-            AddHandler pdMatchMake.PrintPage, AddressOf pdMatchMake_PrintRsultPage
+            AddHandler pdMatchMake.PrintPage, MonoPrint.PageHandler(AddressOf pdMatchMake_PrintRsultPage)
         End If
         PrintCollection = New Collection
         For Each row As DataGridViewRow In frmOrderPrint.lstOrder.Rows
