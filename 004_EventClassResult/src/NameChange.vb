@@ -9,7 +9,8 @@ Public Class NameChange
     Private Sub NameChange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SetControlFont(Me, Nothing)
         For Each ent As Entrant In Entrants.Values
-            Dim cls As String = If(EventClasses.Contains(ent.Classname), EventClasses(ent.Classname).EventName, ent.Classname)
+            ' The classes the entrant plays in.
+            Dim cls As String = String.Join("・", EventClasses.Values(True).Where(Function(ec) ec.Member.Contains(ent.no)).Select(Function(ec) ec.EventName))
             For Each m As KeyValuePair(Of Integer, String()) In ent.Values
                 Dim i As Integer = DataGridView1.Rows.Add(ent.no, cls, ent.TeamName, m.Value(0), m.Value(1), m.Value(2))
                 ' The tag keeps the entrant and the player's position in it.
