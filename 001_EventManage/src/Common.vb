@@ -98,6 +98,13 @@ Public Module Common
         ''' </summary>
         Public DataDir As String = Common.ConfigDir
         Public IPV6 As Boolean = False
+        ''' <summary>
+        ''' VoiceChat: the microphone level (dB) that starts and stops a call by voice, the seconds it
+        ''' must last to start, and the seconds of quiet that end it; 0 seconds turns this off.
+        ''' </summary>
+        Public VoiceChat_Volume As Integer = 0
+        Public VoiceChat_Ontime As Integer = 0
+        Public VoiceChat_Offtime As Integer = 0
         Public InTrial As Boolean = True
         Friend LimitDate As String
         Public UserLimitDate As String
@@ -357,6 +364,12 @@ Public Module Common
                             setting.Log = (temp(1) = "1")
                         Case "ipv6"
                             setting.IPV6 = (temp(1) = "1")
+                        Case "voicechat_volume"
+                            If IsNumeric(temp(1)) Then setting.VoiceChat_Volume = CInt(temp(1))
+                        Case "voicechat_ontime"
+                            If IsNumeric(temp(1)) Then setting.VoiceChat_Ontime = CInt(temp(1))
+                        Case "voicechat_offtime"
+                            If IsNumeric(temp(1)) Then setting.VoiceChat_Offtime = CInt(temp(1))
                         Case "limitdate"
                             ' Take everything after the first "=" rather than temp(1), because
                             ' Base64 text can end in "=" padding, which the Split on "=" would cut
@@ -444,6 +457,9 @@ Public Module Common
             writer.WriteLine("TabPassword=" & setting.TabletPassword)
             writer.WriteLine("Log=" & IIf(setting.Log, "1", "0"))
             writer.WriteLine("IPV6=" & IIf(setting.IPV6, "1", "0"))
+            writer.WriteLine("VoiceChat_Volume=" & setting.VoiceChat_Volume.ToString)
+            writer.WriteLine("VoiceChat_Ontime=" & setting.VoiceChat_Ontime.ToString)
+            writer.WriteLine("VoiceChat_Offtime=" & setting.VoiceChat_Offtime.ToString)
             ' The LimitDate line is left out when the check failed or never ran, so an invalid
             ' value is not written back.
             If setting.LimitDate <> "" Then writer.WriteLine("LimitDate=" & setting.LimitDate)

@@ -35,7 +35,7 @@ Public Class VoiceChat
             CheckTime = Now
         End If
     End Sub
-    Sub StartPlay(ByVal level As Integer, ByVal offtime As Integer)
+    Sub StartPlay(ByVal level As Integer, Optional ByVal offtime As Integer = 0)
         If Communicating Then Exit Sub
 
         Communicating = True
@@ -261,6 +261,8 @@ Module VoiceChatMain
             Microsoft.Win32.Registry.LocalMachine.OpenSubKey( _
             "SOFTWARE\Microsoft\NET Framework Setup\NDP\", _
             False)
+            ' No such key where the runtime is not Windows' own (Mono): its version tells instead.
+            If reg1 Is Nothing Then Return Environment.Version.Major >= 4
 
             For Each sName As String In reg1.GetSubKeyNames
                 If sName.StartsWith("v4") Then
@@ -334,13 +336,13 @@ Public Class VoiceControl
                         bin = Encoding.UTF8.GetBytes("ok")
                         RemoteIP = ""
                         RemotePort = 0
-                    ElseIf ary(0).ToLower = "intercept" AndAlso RemoteIP = Remote.Address.ToString Then
+                    ElseIf ary(0).ToLower = "intercept" AndAlso RemoteIP <> Remote.Address.ToString Then
                         RaiseEvent RemoteStatusChanged(True, ary(1), "")
-                    ElseIf ary(0).ToLower = "release" AndAlso RemoteIP = Remote.Address.ToString Then
+                    ElseIf ary(0).ToLower = "release" AndAlso RemoteIP <> Remote.Address.ToString Then
                         Dim tmp As String = ""
                         If ary.Length > 2 Then tmp = ary(2)
                         RaiseEvent RemoteStatusChanged(False, ary(1), tmp)
-                    ElseIf ary(0).ToLower = "pgmend" AndAlso RemoteIP = Remote.Address.ToString Then
+                    ElseIf ary(0).ToLower = "pgmend" AndAlso RemoteIP <> Remote.Address.ToString Then
                         RaiseEvent RemoteEnd()
                     Else
                         '{ゲームの起動　ローカルから

@@ -39,7 +39,6 @@ Public Class VoiceIcon
         Me.ServerID = id
         Me.RemoteIP = ip
         Me.RemotePort = port
-        AddHandler control.EndPoint, AddressOf control_EndPoint
     End Sub
 
     ''' <summary>
@@ -76,6 +75,7 @@ Public Class VoiceIcon
             End If
 
             control = New VoiceControl(9071, RemotePort)
+            AddHandler control.EndPoint, AddressOf control_EndPoint
             ' Reading Handle creates the window handle of this never-shown form, so Invoke and
             ' BeginInvoke from the network and audio threads have a target.
             Dim hwnd As IntPtr = Me.Handle
@@ -148,7 +148,7 @@ Public Class VoiceIcon
             ' and True is still returned.
             If gsStatus = net.Stop Then
                 chat.StartRecord()
-                voice.StartConect(RemoteIP, RemotePort)
+                voice.StartConect(address, port)
                 chat.StartPlay(-1)
             ElseIf (gsStatus = net.PC OrElse gsStatus = net.Connecting) Then
                 voice.ChangeSend(address, port)
@@ -173,6 +173,21 @@ Public Class VoiceIcon
         If gsStatus = net.Stop OrElse gsStatus = net.PC Then Return
         Me.BeginInvoke(New ChatCloseDelegate(AddressOf ChatClose), _
                        New Object() {"タブレットの要求により"})
+    End Sub
+
+    ''' <summary>
+    ''' A second start of VoiceChat hands its partner's address over the loopback: later calls go there.
+    ''' </summary>
+    Private Sub control_EndPoint(ByVal address As String, ByVal port As Integer)
+        Me.BeginInvoke(New NoparaDelegate(Sub() ControlEndPoint(address, port)))
+    End Sub
+
+    Private Sub ControlEndPoint(ByVal address As String, ByVal port As Integer)
+        RemoteIP = address
+        RemotePort = port
+        voice.SetDefaultAddr(RemoteIP, RemotePort)
+        chat.StartRecord()
+        tsmiControl.Available = True
     End Sub
 
     Private Sub control_RemoteEnd() Handles control.RemoteEnd
