@@ -190,7 +190,9 @@ Module VoiceChatMain
         End If
         Dim id As Integer = 0, ip As String = "", port As Integer = 9070
         Dim mutex As New Threading.Mutex(False, "VoiceChat")
-        If Not mutex.WaitOne(0, False) Then
+        ' Mono's named mutex is seen by its own process only: a taken control port also tells of a first copy.
+        Dim running As Boolean = Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveUdpListeners().Any(Function(ep) ep.Port = ControlPort)
+        If Not mutex.WaitOne(0, False) OrElse running Then
             If Environment.GetCommandLineArgs.Length > 2 Then
                 ip = Environment.GetCommandLineArgs(2)
                 If Environment.GetCommandLineArgs.Length > 3 AndAlso IsNumeric(Environment.GetCommandLineArgs(3)) Then port = Environment.GetCommandLineArgs(3)

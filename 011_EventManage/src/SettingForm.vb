@@ -23,13 +23,19 @@ Public Class SettingForm
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-        Common.setting.VoiceChat_Volume = CInt(nudVolume.Value)
-        Common.setting.VoiceChat_Ontime = CInt(nudOntime.Value)
-        Common.setting.VoiceChat_Offtime = CInt(nudOfftime.Value)
+        Common.setting.VoiceChat_Volume = Number(nudVolume)
+        Common.setting.VoiceChat_Ontime = Number(nudOntime)
+        Common.setting.VoiceChat_Offtime = Number(nudOfftime)
         Common.SetConfig()
         chat.UpdateNoticeLevel()
         Close()
     End Sub
+
+    Private Function Number(ByVal box As NumericUpDown) As Integer
+        ' The typed text counts even where the box has not yet taken it as its value (Mono does so
+        ' only when the focus leaves it).
+        Return CInt(Math.Max(box.Minimum, Math.Min(box.Maximum, CDec(Val(box.Text)))))
+    End Function
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         Close()

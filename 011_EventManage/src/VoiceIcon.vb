@@ -93,8 +93,12 @@ Public Class VoiceIcon
     Private Sub WaitExit(ByVal id As Integer)
         Try
             Dim proc As Process = Process.GetProcessById(id)
-            proc.WaitForExit()
-            Quit()
+            ' Mono's WaitForExit returns at once for a process that this one did not start.
+            Do Until proc.HasExited
+                System.Threading.Thread.Sleep(1000)
+            Loop
+            ' Quit ends the message loop, which runs on the form's thread.
+            Me.BeginInvoke(New NoparaDelegate(AddressOf Quit))
         Catch ex As Exception
             ' If the process cannot be found or waited on, the End item comes back so the user can
             ' still quit.
