@@ -43,6 +43,8 @@ Public Class TimeTableManage
     End Sub
 
     Private Sub TimeTableManage_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        Info.StartPosition = FormStartPosition.Manual
+        Info.Location = New Point(0, Screen.PrimaryScreen.WorkingArea.Bottom - Info.Height)
         Info.Show(Me)
         ' 保存されていたタイムテーブルの設定済みの回戦を各種目に戻す
         For Each cg As ClassGames In ClassGameList
@@ -268,14 +270,22 @@ Public Class TimeTableManage
 
     Private Sub btnAuto_Click(sender As Object, e As EventArgs) Handles btnAuto.Click
         Dim ac As New AutoCond(TabControl1.SelectedTab.Text)
-        ac.Kind = ecgs.Where(Function(p) p.Value.LeftGames(1) > 0 AndAlso Not p.Value.CheckBox1.Checked).Select(Function(p) p.Key).ToList()
-        If ac.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        ' 一括設定は回戦ごとに行うので、ブロックごとの表示で設定済みの無い種目は回戦の表示に切り替えて対象にする
+        ac.Kind = ecgs.Where(Function(p) p.Value.LeftGames(1) > 0 AndAlso (Not p.Value.CheckBox1.Checked OrElse p.Value.LeftGames(2) = 0)).Select(Function(p) p.Key).ToList()
+        If ac.ShowDialog(Me) = DialogResult.OK Then SetTimeTableBatch(ac)
+    End Sub
+
+    ''' <summary>一括設定の条件で、優先順位の順に各種目の次の回戦を一つずつ設定し、全回戦が終わるまで繰り返す</summary>
+    Friend Sub SetTimeTableBatch(ac As AutoCond)
         AutoGrid = CurrentGrid
         AutoCourts = New List(Of Integer)(ac.Court)
         AutoDecideOrder = ac.DecideOrder
         Dim prior As AutoCond.ClassPrior() = ac.Priority
         Dim pending As List(Of String) = ac.Kind.Where(Function(k) ecgs.ContainsKey(k)).OrderBy(Function(k) PriorIndex(k, prior)).ThenByDescending(Function(k) ecgs(k).LeftGames(0)).ToList()
         If AutoCourts.Count = 0 OrElse pending.Count = 0 Then Exit Sub
+        For Each k As String In pending
+            ecgs(k).CheckBox1.Checked = False
+        Next
         AutoBlockCourts = Nothing
         If ac.SetWay = 2 OrElse ac.SetWay = 3 Then
             ' リーグのブロックごとにコートを固定する(2:１ブロック１コート、3:コートが余ればブロックに複数)
@@ -300,7 +310,6 @@ Public Class TimeTableManage
                 End If
             Next
         End If
-        ' 優先順位の順に各種目の次の回戦を一つずつ設定し、全回戦が終わるまで繰り返す
         Dim done As New List(Of String)
         Do While pending.Count > 0
             For Each k As String In pending.ToList()
@@ -356,7 +365,7 @@ Public Class TimeTableManage
         Info.Activate()
     End Sub
 
-    ''' <summary>TimeTable.cfgに保存する。残試合が無くなれば組合せ編集のロックを外す</summary>
+    ''' <summary>TimeTable.cfgと組合せ(ブロック内審判)を保存する。残試合が無くなれば組合せ編集のロックを外す</summary>
     Public Sub SaveTimeTable()
         With TimeTableMain.TimeTableList
             .MainList = TrimList(dgvMain)
@@ -366,6 +375,8 @@ Public Class TimeTableManage
             .LeftGame = Info.GetLeaveGames()
             .NoTimeTable = False
             .WriteConfig("")
+            ' ブロック内審判の設定(EachClassGamesの審判欄)は組合せのファイルに保存される
+            SettingCommon.GamePair.WriteConfig()
             If .LeftGame = 0 Then SettingCommon.GamePair.DeleteGamePairLock()
         End With
         blChanged = False
