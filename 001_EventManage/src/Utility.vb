@@ -47,14 +47,11 @@ Public Module Utility
             Case TextAlignmentStyle.Distributed
                 tas.Style = TextAlignmentStyle.JustifyWithSpace
             Case TextAlignmentStyle.HorizontalCenter, TextAlignmentStyle.LeftJustify, TextAlignmentStyle.StartAlignment
-                Using sf As New StringFormat(StringFormatFlags.NoWrap)
-                    If tas.Style = TextAlignmentStyle.HorizontalCenter Then
-                        sf.Alignment = StringAlignment.Center
-                    ElseIf str.Length > 0 Then
-                        x -= CSng((g.MeasureString(CStr(str.Chars(0)), ft, 2000).Width - GetPrintWidth(g, CStr(str.Chars(0)), ft)) / 2)
-                    End If
-                    g.DrawString(str, ft, New SolidBrush(cl), New RectangleF(x, y, rect.Width + rect.Left - x, rect.Height), sf)
-                End Using
+                ' 一行をそのまま描く。HorizontalCenter は rect の左右中央に置く
+                If str.Length = 0 Then Exit Sub
+                If tas.Style = TextAlignmentStyle.HorizontalCenter Then x += (rect.Width - sz.Width) / 2
+                x -= CSng((g.MeasureString(CStr(str.Chars(0)), ft, 2000).Width - GetPrintWidth(g, CStr(str.Chars(0)), ft)) / 2)
+                g.DrawString(str, ft, New SolidBrush(cl), x, y)
                 Exit Sub
         End Select
         If tas.Style = TextAlignmentStyle.Left Then

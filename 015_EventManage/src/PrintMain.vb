@@ -258,7 +258,7 @@ PrintEnd:
 
             ' 時間・シャトル数
             DrawTitle(e, "開始時刻", 876, intTopMargin + 30, 82, 20)
-            DrawStr(e, ":", 962, 40)
+            DrawStr(e, ":", 962, intTopMargin + 30)
             DrawTitle(e, "終了時刻", 876, intTopMargin + 53, 82, 20)
             DrawStr(e, ":", 962, intTopMargin + 54)
             DrawTitle(e, "試合時間", 876, intTopMargin + 78, 82, 20)
@@ -623,6 +623,8 @@ PrintEnd:
                 ' three parts or a non-number throws and is swallowed by the catch.
                 Dim nums As String() = fld(20).Split(CChar("/"))
                 games = New Integer() {CInt(nums(0)), CInt(nums(1)), CInt(nums(2))}
+            Else
+                games = Nothing
             End If
             If (fld.Length > 21 AndAlso fld(21).Contains("/")) Then
                 ' For example, "10/20/95" gives offsets 10 and 20 with scale 0.95.
