@@ -44,7 +44,7 @@ Public Class Network
             If ResultMain.Mainform.ttSub IsNot Nothing Then
                 SendMessage(DataType.Resultput, clsRemoteClient.ClientType.ResultClient, "")
             End If
-            If setting.Log Then Common.Log("RemoteServer.Close()", MyClass.GetType.Assembly.GetName.Name & ":Network")
+            If setting.Log Then Common.Log("RemoteServer.Close()", MyClass.GetType.Assembly.GetName.Name & ":Network", False)
             sv.Close()
         End If
     End Sub
@@ -52,7 +52,7 @@ Public Class Network
         Dim values() As String = message.Split(New String() {vbCrLf}, StringSplitOptions.None)
 
         If setting.Log Then Common.Log(ClientType & ":" & type.ToString & vbCrLf & message, _
-                                       MyClass.GetType.Assembly.GetName.Name & ":SetGameResult")
+                                       MyClass.GetType.Assembly.GetName.Name & ":SetGameResult", False)
         Try
             Select Case type
                 Case DataType.Resultput
@@ -239,7 +239,7 @@ Public Class Network
 
     Public Function ReturnText(ByVal type As DataType, ByVal parm As String) As String
         Dim ret As String = ""
-        If setting.Log Then Common.Log(type.ToString() & vbCrLf & parm, MyClass.GetType.Assembly.GetName.Name & ":ReturnText")
+        If setting.Log Then Common.Log(type.ToString() & vbCrLf & parm, MyClass.GetType.Assembly.GetName.Name & ":ReturnText", False)
         Try
             Select Case type
                 Case DataType.Detailput
@@ -365,7 +365,7 @@ Public Class Network
                     Else
                         Dim values() As MatchResult = EventClassResult.EventClassResult.MatchResults.GetMatchByStat(MatchResult.GameStatus.OnGame)
                         For n As Integer = 0 To values.Length - 1
-                            Dim c = ResultMain.Mainform.ttSub.GetCourtNum(values(n).GameNo)
+                            Dim c = IIf(parm = "1", ResultMain.Mainform.ttMain, ResultMain.Mainform.ttSub).GetCourtNum(values(n).GameNo)
                             Dim name = IIf(c = 0, IIf(parm = "1", "サブ", "メイン"), c.ToString)
                             For p = 0 To 1
                                 Dim index = EventClassResult.EventClassResult.MatchResults.GetPlayers(values(n).GameNo, p, False)
@@ -438,7 +438,7 @@ Public Class Network
                                 End If
                                 If index = -1 Then
                                     For i As Integer = 0 To EventClassResult.EventClassResult.EventClasses.Item(EventClassResult.EventClassResult.MatchResults.Item(gameno).ClassName).TeamGame.Count - 1
-                                        values = ResultMain.PrintTeamPara(Umpire, gameno, i)
+                                        values = EventClassResult.EventClassResult.PrintTeamPara(Umpire, gameno, i)
                                         If i = 0 Then
                                             ret2 = IIf(values, 1, 0)
                                         ElseIf ret2 = 0 AndAlso values = True OrElse ret2 = 1 AndAlso values = False Then
@@ -446,7 +446,7 @@ Public Class Network
                                         End If
                                     Next
                                 Else
-                                    ret2 = IIf(ResultMain.PrintTeamPara(Umpire, gameno, index), 1, 0)
+                                    ret2 = IIf(EventClassResult.EventClassResult.PrintTeamPara(Umpire, gameno, index), 1, 0)
                                 End If
                             End If
                             If ret2 = 0 Then

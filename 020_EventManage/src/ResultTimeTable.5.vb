@@ -15,9 +15,9 @@ Partial Public Class ResultTimeTable
                     strID = IIf(Name = "メイン", "M/", "S/") & .Tag
                     Select Case MatchResults.GetGameStat(.Value)
                         Case 1 'On Game
-                            Net.SendMessage(DataType.OnGame, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
+                            Net.SendMessage(DataType.GetNextGame, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
                         Case 2 'Over
-                            Net.SendMessage(DataType.GameFin, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
+                            Net.SendMessage(DataType.SetGameNumber, clsRemoteClient.ClientType.Gateway, strID, .Value.ToString)
                     End Select
                 Else
                     Select Case MatchResults.GetGameStat(.Value)
@@ -84,6 +84,7 @@ Partial Public Class ResultTimeTable
             MatchResults(c.Value).strUmpire = {"", ""}
             MatchResults(c.Value).strLinesman = {"", ""}
             MatchResults(c.Value).blUmpireOverwrite = True
+            MatchResults.WriteResult(c.Value)
         End If
     End Sub
 
@@ -97,6 +98,7 @@ Partial Public Class ResultTimeTable
             MatchResults(gameno).GameStat = IIf(blPostPone, MatchResult.GameStatus.PostPone, MatchResult.GameStatus.NotStart)
             MatchResults.WriteResult(gameno)
             UpdateCell(c)
+            Return True
         End If
     End Function
     Private Sub LastGame_Click(sender As Object, e As EventArgs)

@@ -341,5 +341,23 @@ Namespace Microsoft.VisualBasic.PowerPacks
             Dim s = ShapeAt(e.Location)
             If s IsNot Nothing Then s.OnDoubleClick(e)
         End Sub
+
+        ' The shapes are drawn on their parent: the container covers the whole parent and lies
+        ' beneath the parent's other controls, also those added later (such as the bracket's name
+        ' boxes), since a sibling drawn under this container is hidden.
+        Private _host As Control
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If _host IsNot Nothing Then RemoveHandler _host.ControlAdded, AddressOf SiblingAdded
+            _host = Parent
+            If _host IsNot Nothing Then
+                AddHandler _host.ControlAdded, AddressOf SiblingAdded
+                Dock = DockStyle.Fill
+                SendToBack()
+            End If
+        End Sub
+        Private Sub SiblingAdded(sender As Object, e As ControlEventArgs)
+            SendToBack()
+        End Sub
     End Class
 End Namespace
