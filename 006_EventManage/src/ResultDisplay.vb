@@ -739,7 +739,8 @@ Public Class ResultDisplay
                     .Filter = "Word文書|*.doc;*.docx"
                     .DefaultExt = "doc"
                 ElseIf setting.PrintAward = 2 Then
-                    .Filter = "賞状設定ファイル|*.cfg"
+                    ' Both cases: Mono's file dialog matches the pattern case-sensitively.
+                    .Filter = "賞状設定ファイル|*.cfg;*.CFG"
                     .DefaultExt = "cfg"
                 End If
                 .Title = "ファイル選択"
