@@ -990,9 +990,10 @@ Public Class ResultDisplay
     End Sub
 
     Private Sub btnPrintResultDetail_Click(sender As Object, e As EventArgs) Handles btnPrintResult.Click
-        ' Starts ResultInput.exe with the event folder, in quotes, and mode 2.
-        Dim tp As String = """" & Path.Combine(AppDir, "ResultInput.exe")
-        Process.Start(tp & """", """" & EventDir & """ 2")
+        ' Starts ResultInput.exe with the event folder, in quotes, and mode 2. The program path
+        ' goes unquoted: Mono does not find a quoted file name.
+        Dim tp As String = Path.Combine(AppDir, "ResultInput.exe")
+        Process.Start(tp, """" & EventDir & """ 2")
     End Sub
 
     Private Sub tmUpdate_Tick(sender As Object, e As EventArgs) Handles tmUpdate.Tick
