@@ -172,3 +172,30 @@ Public Class PrintProgramTests
         SetFld(pm, Nothing, "fs", Nothing)
     End Sub
 End Class
+
+Public Class AlignmentTests
+    ''' <summary>Left and right ends of the ink in a bitmap row band.</summary>
+    Private Function InkSpan(draw As Action(Of Graphics)) As Tuple(Of Integer, Integer)
+        Using bmp As New Bitmap(400, 60), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(System.Drawing.Color.White)
+            draw(g)
+            Dim xs = Enumerable.Range(0, 400).Where(Function(x) Enumerable.Range(0, 60).Any(Function(y) bmp.GetPixel(x, y).R < 128)).ToList
+            Return Tuple.Create(xs.First, xs.Last)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub FontWidthFixGivesEachCharacterAFullWidthSlotAndHorizontalCenterCentres()
+        Dim ft As New System.Drawing.Font("ＭＳ 明朝", 20)
+        Dim st As New Utility.TextAlignmentStyleInfo With {.Style = Utility.TextAlignmentStyle.FontWidthFix}
+        ' Every character gets a full-width slot: a narrow last one sits in the middle of its slot,
+        ' where Justify would push it to the right end.
+        Dim wide = InkSpan(Sub(g) Utility.DrawJapaneseString(g, "あい", ft, System.Drawing.Color.Black, New RectangleF(10, 10, 300, 40), st))
+        Dim narrow = InkSpan(Sub(g) Utility.DrawJapaneseString(g, "あ1", ft, System.Drawing.Color.Black, New RectangleF(10, 10, 300, 40), st))
+        Assert.True(wide.Item2 > 280)
+        Assert.InRange(wide.Item2 - narrow.Item2, 4, 20)
+        st.Style = Utility.TextAlignmentStyle.HorizontalCenter
+        Dim c = InkSpan(Sub(g) Utility.DrawJapaneseString(g, "メンバー", ft, System.Drawing.Color.Black, New RectangleF(50, 10, 300, 40), st))
+        Assert.InRange((c.Item1 + c.Item2) \ 2, 190, 210)
+    End Sub
+End Class
