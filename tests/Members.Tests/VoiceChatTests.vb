@@ -29,6 +29,11 @@ Public Class VoiceChatTests
     <Fact>
     Public Sub ControlWordsAreAnsweredAsWritten()
         Dim control As New VoiceControl(19071, 19070)
+        ' Its thread opens the port: wait for it, or the first word is lost.
+        For i As Integer = 1 To 50
+            If NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveUdpListeners().Any(Function(ep) ep.Port = 19071) Then Exit For
+            Thread.Sleep(100)
+        Next
         Dim events As New Concurrent.BlockingCollection(Of String)
         AddHandler control.Connect, Sub(address As String, port As Integer, id As String, ByRef ok As Boolean) events.Add("connect " & address & " " & port & " " & id)
         AddHandler control.RemoteStatusChanged, Sub(intercept As Boolean, opt As String, opt2 As String) events.Add(If(intercept, "intercept ", "release ") & opt & " " & opt2)
