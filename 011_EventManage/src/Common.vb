@@ -35,7 +35,7 @@ Public Class VoiceChat
             CheckTime = Now
         End If
     End Sub
-    Sub StartPlay(ByVal level As Integer, ByVal offtime As Integer)
+    Sub StartPlay(ByVal level As Integer, Optional ByVal offtime As Integer = 0)
         If Communicating Then Exit Sub
 
         Communicating = True
@@ -190,7 +190,9 @@ Module VoiceChatMain
         End If
         Dim id As Integer = 0, ip As String = "", port As Integer = 9070
         Dim mutex As New Threading.Mutex(False, "VoiceChat")
-        If Not mutex.WaitOne(0, False) Then
+        ' Mono's named mutex is seen by its own process only: a taken control port also tells of a first copy.
+        Dim running As Boolean = Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveUdpListeners().Any(Function(ep) ep.Port = ControlPort)
+        If Not mutex.WaitOne(0, False) OrElse running Then
             If Environment.GetCommandLineArgs.Length > 2 Then
                 ip = Environment.GetCommandLineArgs(2)
                 If Environment.GetCommandLineArgs.Length > 3 AndAlso IsNumeric(Environment.GetCommandLineArgs(3)) Then port = Environment.GetCommandLineArgs(3)
@@ -261,6 +263,8 @@ Module VoiceChatMain
             Microsoft.Win32.Registry.LocalMachine.OpenSubKey( _
             "SOFTWARE\Microsoft\NET Framework Setup\NDP\", _
             False)
+            ' No such key where the runtime is not Windows' own (Mono): its version tells instead.
+            If reg1 Is Nothing Then Return Environment.Version.Major >= 4
 
             For Each sName As String In reg1.GetSubKeyNames
                 If sName.StartsWith("v4") Then
@@ -334,13 +338,13 @@ Public Class VoiceControl
                         bin = Encoding.UTF8.GetBytes("ok")
                         RemoteIP = ""
                         RemotePort = 0
-                    ElseIf ary(0).ToLower = "intercept" AndAlso RemoteIP = Remote.Address.ToString Then
+                    ElseIf ary(0).ToLower = "intercept" AndAlso RemoteIP <> Remote.Address.ToString Then
                         RaiseEvent RemoteStatusChanged(True, ary(1), "")
-                    ElseIf ary(0).ToLower = "release" AndAlso RemoteIP = Remote.Address.ToString Then
+                    ElseIf ary(0).ToLower = "release" AndAlso RemoteIP <> Remote.Address.ToString Then
                         Dim tmp As String = ""
                         If ary.Length > 2 Then tmp = ary(2)
                         RaiseEvent RemoteStatusChanged(False, ary(1), tmp)
-                    ElseIf ary(0).ToLower = "pgmend" AndAlso RemoteIP = Remote.Address.ToString Then
+                    ElseIf ary(0).ToLower = "pgmend" AndAlso RemoteIP <> Remote.Address.ToString Then
                         RaiseEvent RemoteEnd()
                     Else
                         '{ゲームの起動　ローカルから
