@@ -44,6 +44,8 @@ Public Class Manage
             rows(0).Cells.Add(New DataGridViewCheckBoxCell(False))
             rows(0).Cells(i).Value = courts(i).Enabled
             rows(0).Cells(i).Tag = courts(i).Enabled
+            ' Only CellClick toggles it: a read-only box is not also toggled by the grid itself (Mono).
+            rows(0).Cells(i).ReadOnly = True
 
             rows(1).Cells.Add(New DataGridViewTextBoxCell())
             rows(1).Cells(i).ReadOnly = True
@@ -83,6 +85,8 @@ Public Class Manage
                 fSize.Width += (col.Width)
             Next
             fSize.Width += (.RowHeadersWidth + .Margin.Left + .Margin.Right)
+            ' Wide enough for the whole menu: Mono's menu strip shows no overflow button.
+            fSize.Width = Math.Max(fSize.Width, MenuStrip1.PreferredSize.Width)
             ' Only the width is limited to the working area.
             If Screen.PrimaryScreen.WorkingArea.Width < fSize.Width Then
                 fSize.Width = Screen.PrimaryScreen.WorkingArea.Width

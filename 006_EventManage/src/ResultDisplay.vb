@@ -62,7 +62,7 @@ Public Class ResultDisplay
         Dim ev() As EventClass = ResultDisplayMain.EventClasses.Values(False, 0)
         For i = 0 To ev.Length - 1
             If ev(i).PlayMethod = EventClass.PMType.League Then
-                For Each lb As PM_League.PM_LeagueBlock In CType(ev(i).pm, PM_League).block.Values
+                For Each lb As PM_League.PM_LeagueBlock In CType(ev(i).pm, PM_League).block
                     Dim cn As String = ev(i).EventName
                     If CType(ev(i).pm, PM_League).blocks > 1 Then
                         cn += " " & lb.name & " ブロック"
@@ -73,7 +73,7 @@ Public Class ResultDisplay
                     End If
                     SetDataGridViewRow(dgvDisplay.Rows.Add, cn, ev(i).key, iRank)
                 Next
-            ElseIf ev(i).PlayMethod = EventClass.PMType.RoundRobin Then
+            ElseIf ev(i).PlayMethod = EventClass.PMType.LeagueLeague Then
                 Dim iRank()() As Integer = {}
                 If ResultDisplayMain.MatchResults.IsLeagueFinished(ev(i).key, "@") Then
                     iRank = ResultDisplayMain.MatchResults.LeagueRank(ev(i).key, "@")
@@ -94,11 +94,14 @@ Public Class ResultDisplay
                 .AutoResizeColumn(d.Index, DataGridViewAutoSizeColumnMode.AllCells)
             Next
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            ' Mono does not re-measure the rows when cell values change, even in AllCells mode.
+            .AutoResizeRows()
             For Each c As DataGridViewRow In .Rows
                 If c.Index Mod 2 = 1 Then
                     c.DefaultCellStyle.BackColor = Color.AliceBlue
                 End If
             Next
+            RemoveHandler .ColumnWidthChanged, AddressOf GridWidthChange
             AddHandler .ColumnWidthChanged, AddressOf GridWidthChange
             GridWidthChange()
         End With
@@ -416,7 +419,8 @@ Public Class ResultDisplay
             PrintProcess = Process.Start(ConfigDir & "\賞状" & msopt)
         ElseIf setting.PrintAward = 2 Then
             Dim templatefile As String = IIf(dgvDisplay.Rows(dgvDisplay.SelectedCells(0).RowIndex).Tag = 0, AwardElravanTemplateTeam, AwardElravanTemplate)
-            PrintProcess = Process.Start(AppDir & "\PrintAward.exe", """" & templatefile & """")
+            ' Path.Combine: under Mono a "\" in the exe path hides its folder, and its DLLs are not found.
+            PrintProcess = Process.Start(Path.Combine(AppDir, "PrintAward.exe"), """" & templatefile & """")
         End If
         Return strPrinter
     End Function
@@ -424,7 +428,12 @@ Public Class ResultDisplay
     ''' Word version 12 or later gets ".docm". Every older version gets ".doc".
     ''' </summary>
     Private Function GetDocExt() As String
-        Dim appVer As Object = CreateObject("Word.Application")
+        Dim appVer As Object = Nothing
+        ' Word が無い PC では CreateObject が例外になる
+        Try
+            appVer = CreateObject("Word.Application")
+        Catch ex As Exception
+        End Try
         If appVer Is Nothing Then
             Return ".docx"
         End If
@@ -730,7 +739,8 @@ Public Class ResultDisplay
                     .Filter = "Word文書|*.doc;*.docx"
                     .DefaultExt = "doc"
                 ElseIf setting.PrintAward = 2 Then
-                    .Filter = "賞状設定ファイル|*.cfg"
+                    ' Both cases: Mono's file dialog matches the pattern case-sensitively.
+                    .Filter = "賞状設定ファイル|*.cfg;*.CFG"
                     .DefaultExt = "cfg"
                 End If
                 .Title = "ファイル選択"
@@ -833,7 +843,8 @@ Public Class ResultDisplay
                 Next
             Next
             c = Nothing
-            Process.Start(AppDir & "\PrintTeamGameList.exe", " """ & ConfigDir & "\PrintList.txt""")
+            SR.Close()
+            Process.Start(Path.Combine(AppDir, "PrintTeamGameList.exe"), " """ & ConfigDir & "\PrintList.txt""")
         Catch ex As Exception
             SO = ex
             Common.Log("Write:" & SO.Message, "PrintList.txt", True, SO)
@@ -979,9 +990,10 @@ Public Class ResultDisplay
     End Sub
 
     Private Sub btnPrintResultDetail_Click(sender As Object, e As EventArgs) Handles btnPrintResult.Click
-        ' Starts ResultInput.exe with the event folder, in quotes, and mode 2.
-        Dim tp As String = """" & AppDir & "\ResultInput.exe"
-        Process.Start(tp & """", """" & EventDir & """ 2")
+        ' Starts ResultInput.exe with the event folder, in quotes, and mode 2. The program path
+        ' goes unquoted: Mono does not find a quoted file name.
+        Dim tp As String = Path.Combine(AppDir, "ResultInput.exe")
+        Process.Start(tp, """" & EventDir & """ 2")
     End Sub
 
     Private Sub tmUpdate_Tick(sender As Object, e As EventArgs) Handles tmUpdate.Tick
@@ -990,8 +1002,8 @@ Public Class ResultDisplay
         ' every 60 seconds.
         Static LastWriteTime As Date
         Dim EventInfo As New IO.DirectoryInfo(EventDir + "\result")
-        ' An empty result folder means nothing to refresh.
-        If EventInfo.EnumerateFiles.Count = 0 Then
+        ' A missing or empty result folder means nothing to refresh.
+        If Not EventInfo.Exists OrElse EventInfo.EnumerateFiles.Count = 0 Then
             Exit Sub
         End If
         Dim LastUpdateTime As Date = EventInfo.EnumerateFiles.OrderByDescending(Function(pred) pred.LastWriteTime).First.LastWriteTime
@@ -1012,7 +1024,10 @@ Public Class ResultDisplay
             Next
             Dim ec As EventClass = ResultDisplayMain.EventClasses(dgr.Cells(0).Tag)
             If ec.PlayMethod = EventClass.PMType.League Then
-                For Each lb As PM_League.PM_LeagueBlock In CType(ec.pm, PM_League).block.Values
+                ' The rows of a league's blocks follow each other in block order, so the row's
+                ' place among the rows of its class gives its block.
+                Dim bi As Integer = dgvDisplay.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Index < dgr.Index AndAlso r.Cells(0).Tag = dgr.Cells(0).Tag)
+                For Each lb As PM_League.PM_LeagueBlock In CType(ec.pm, PM_League).block.Skip(bi).Take(1)
                     Dim cn As String = ec.EventName
                     If CType(ec.pm, PM_League).blocks > 1 Then
                         cn += " " & lb.name & " ブロック"
@@ -1023,7 +1038,7 @@ Public Class ResultDisplay
                     End If
                     SetDataGridViewRow(dgr.Index, cn, ec.key, iRank)
                 Next
-            ElseIf ec.PlayMethod = EventClass.PMType.RoundRobin Then
+            ElseIf ec.PlayMethod = EventClass.PMType.LeagueLeague Then
                 Dim iRank()() As Integer = {}
                 If ResultDisplayMain.MatchResults.IsLeagueFinished(ec.key, "@") Then
                     iRank = ResultDisplayMain.MatchResults.LeagueRank(ec.key, "@")
@@ -1032,7 +1047,8 @@ Public Class ResultDisplay
             Else
                 SetDataGridViewRow(dgr.Index, ec.EventName, ec.key, ResultDisplayMain.MatchResults.TornamentRank(ec.key))
             End If
-
+            ' Each row takes back only its own awards; blocks of one league share the key.
+            AwardCollection.Clear()
         Next
         AwardCollection.Clear()
         With dgvDisplay
@@ -1043,11 +1059,14 @@ Public Class ResultDisplay
                 .AutoResizeColumn(d.Index, DataGridViewAutoSizeColumnMode.AllCells)
             Next
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            ' Mono does not re-measure the rows when cell values change, even in AllCells mode.
+            .AutoResizeRows()
             For Each c As DataGridViewRow In .Rows
                 If c.Index Mod 2 = 1 Then
                     c.DefaultCellStyle.BackColor = Color.AliceBlue
                 End If
             Next
+            RemoveHandler .ColumnWidthChanged, AddressOf GridWidthChange
             AddHandler .ColumnWidthChanged, AddressOf GridWidthChange
             GridWidthChange()
         End With

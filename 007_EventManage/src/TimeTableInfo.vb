@@ -39,7 +39,7 @@ Public Class TimeTableInfo
             Dim entries As Integer = 0
             Dim block As String = "なし"
             Select Case ec.PlayMethod
-                Case EventClass.PMType.LeagueAndTournament
+                Case EventClass.PMType.LeageTornament
                     method = "予選リーグ・決勝トーナメント"
                     entries = CType(ec.pm(1), PM_League).MaxEntries
                     ' Rounds needed for a round robin of n entries: n(n-1)/2 matches at floor(n/2)
@@ -47,15 +47,15 @@ Public Class TimeTableInfo
                     ' to 5 count as qualifying.
                     entries = Math.Ceiling((entries * entries - entries) / 2 / Math.Floor(entries / 2)) + 1
                     block = GetBlockString(CType(ec.pm(1), PM_League).block.ToList())
-                Case EventClass.PMType.LeagueAndLeague
+                Case EventClass.PMType.LeagueLeague
                     method = "予選リーグ・決勝リーグ"
                     entries = CType(ec.pm(1), PM_League).MaxEntries
                     entries = Math.Ceiling((entries * entries - entries) / 2 / Math.Floor(entries / 2)) + 1
                     block = GetBlockString(CType(ec.pm(1), PM_League).block.ToList())
-                Case EventClass.PMType.Leaugue
+                Case EventClass.PMType.League
                     method = "リーグ戦"
                     block = GetBlockString(CType(ec.pm, PM_League).block.ToList())
-                Case EventClass.PMType.Tournament
+                Case EventClass.PMType.Tornament
                     method = "トーナメント"
             End Select
             itm.SubItems.Add(method)
@@ -139,12 +139,26 @@ Public Class TimeTableInfo
         If DblClick = True Then
             e.NewValue = e.CurrentValue
             DblClick = False
+            RefusedCheck = e.Index
             Return
         End If
+        RefusedCheck = -1
 
         If ListView1.Items(e.Index).Tag IsNot Nothing Then
             CType(Owner, TimeTableManage).SetVisibleECG(ListView1.Items(e.Index).Tag, (e.NewValue = CheckState.Checked))
             Owner.Activate()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono ignores the NewValue set in ItemCheck, so the check change that a double-click made is
+    ''' undone here.
+    ''' </summary>
+    Private RefusedCheck As Integer = -1
+    Private Sub ListView1_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles ListView1.ItemChecked
+        If e.Item.Index = RefusedCheck Then
+            RefusedCheck = -1
+            e.Item.Checked = Not e.Item.Checked
         End If
     End Sub
 

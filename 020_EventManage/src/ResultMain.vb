@@ -113,8 +113,8 @@ Module ResultMain
                                 If Not isDoubleSheet OrElse Not isSingleSheet Then
                                     objBook.Close()
                                     objExcel.Quit()
-                                    Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
-                                    Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                                    If Runtime.InteropServices.Marshal.IsComObject(objBook) Then Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
+                                    If Runtime.InteropServices.Marshal.IsComObject(objExcel) Then Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                                     objBook = Nothing
                                     objExcel = Nothing
                                     MsgBox("スコアシートの形式が正しくありません", MsgBoxStyle.Critical, "結果入力")
@@ -146,11 +146,11 @@ Module ResultMain
                     Finally
                         If objBook IsNot Nothing Then
                             objBook.Close()
-                            Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
+                            If Runtime.InteropServices.Marshal.IsComObject(objBook) Then Runtime.InteropServices.Marshal.ReleaseComObject(objBook)
                         End If
                         If objExcel IsNot Nothing Then
                             objExcel.Quit()
-                            Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                            If Runtime.InteropServices.Marshal.IsComObject(objExcel) Then Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                             Try
                                 ' If the temp copy cannot be deleted, the next start cannot save
                                 ' over it. The message asks for a restart instead.
@@ -166,84 +166,6 @@ Module ResultMain
             End If
         End If
     End Sub
-
-    Sub PrintTeamTemp(ByVal umpire As String, ByVal gameno As String)
-        ' Both sides must resolve to entrant numbers above 0, otherwise nothing is printed.
-        Dim no0 As Integer = CInt(MatchResults.GetPlayers(gameno, 0, True))
-        Dim no1 As Integer = CInt(MatchResults.GetPlayers(gameno, 1, True))
-
-        If no0 > 0 AndAlso no1 > 0 Then
-            Dim stw As StreamWriter = Nothing
-            Try
-                Dim outfile As String = ConfigDir & "\ScoreSheet.tmp"
-                ' An existing ScoreSheet.tmp is treated as a print still in progress. This method
-                ' writes the file but never deletes it.
-                If File.Exists(outfile) Then
-                    MsgBox("印刷中です")
-                    Return
-                End If
-                stw = New StreamWriter(outfile, False, ste)
-                ' File layout: the first line is the printer name, then one tab-separated line for
-                ' each sub-game of the team match.
-                stw.WriteLine(setting.MainPrinter)
-
-                Dim tg As TeamGameFormat = EventClasses(MatchResults(gameno).ClassName).TeamGame
-                For cnt As Integer = 0 To tg.Count - 1
-                    Dim team As MatchTeamResultDetail = MatchResults(gameno).TeamResult.Items(cnt)
-                    Dim point As String = CStr(IIf(setting.PrintPointSetting, tg.GetPointStr(cnt), ""))
-
-                    Dim name0 As String = Entrants(no0).Value(team.LPlayer1)(0)
-                    Dim name1 As String = Entrants(no1).Value(team.RPlayer1)(0)
-                    ' For game type 2, an empty second-player name becomes a single space, so the
-                    ' field is never empty.
-                    If tg.GameType(cnt) = 2 Then
-                        If name0 = "" Then
-                            name0 = " "
-                        End If
-                        If name1 = "" Then
-                            name1 = " "
-                        End If
-                    End If
-
-                    Dim w As String = setting.AssociationName & vbTab & EventName & vbTab & tg.GameName(cnt) & vbTab & vbTab & _
-                                        EventDate & vbTab & EventClasses(MatchResults(gameno).ClassName).EventName & vbTab & _
-                                        Entrants(no0).Value(team.LPlayer0)(1) & vbTab & Entrants(no0).Value(team.LPlayer0)(0) & vbTab & _
-                                        Entrants(no0).Value(team.LPlayer1)(1) & vbTab & name0 & vbTab & _
-                                        Entrants(no1).Value(team.RPlayer0)(1) & vbTab & Entrants(no1).Value(team.RPlayer0)(0) & vbTab & _
-                                        Entrants(no1).Value(team.RPlayer1)(1) & vbTab & name1 & vbTab & _
-                                        Entrants(no0).TeamName & vbTab & Entrants(no1).TeamName & vbTab & _
-                                        umpire & vbTab & gameno & " " & (cnt + 1).ToString & vbTab & vbTab & vbTab & _
-                                        point
-                    stw.WriteLine(w)
-                Next
-
-                If stw IsNot Nothing Then stw.Close()
-                stw = Nothing
-
-                ' The call waits up to 5000 ms for PrintScoreSheet.exe before continuing.
-                Shell("PrintScoreSheet.exe """ & outfile & """", AppWinStyle.MinimizedFocus, True, 5000)
-            Catch fex As Exception
-                If stw IsNot Nothing Then stw.Close()
-                MsgBox(fex.Message & vbCrLf & "再度印刷して下さい", MsgBoxStyle.Exclamation, "印刷エラー")
-                Log("ResultMain.vb: " & vbCrLf & fex.Message, "PrintScoreSheet(" & gameno & ")", True, fex)
-            End Try
-        End If
-    End Sub
-
-    Function PrintTeamPara(ByVal umpire As String, ByVal gameno As String, ByVal no As Integer) As Boolean
-        Dim str As String = PrintTeamParaStr(umpire, gameno, no)
-        ' An empty parameter string means there is nothing to print, and False is returned without
-        ' starting the printing tool.
-        If str = "" Then Return False
-
-        Try
-            Shell("PrintScoreSheet.exe """ & setting.MainPrinter & """ """ & str, AppWinStyle.MinimizedFocus, True, 500)
-        Catch fex As Exception
-            Log("ResultMain.vb:PrintTeamPara: " & str & vbCrLf & fex.Message, "PrintScoreSheet(" & gameno & ")", True, fex)
-            Return False
-        End Try
-        Return True
-    End Function
 
     ''' <summary>
     ''' Return values: {bottom y, 0} when drawn. {0, needed height} when a small bracket does not
@@ -280,7 +202,7 @@ Module ResultMain
         Dim szm As Single = CSng(IIf(EventClasses(key).type = 0, 1.5, IIf(EventClasses(key).type = 1, 2.5, 4.5)))
         Dim fKey As New Font(PrintTitleFont, FontStyle.Bold Or FontStyle.Underline)
         Dim fNorm As Font = PrintNormalFont
-        Dim Title As String = EventClasses(key).EventName & IIf(EventClasses(key).PlayMethod = EventClass.PMType.Tornament2, " 決勝トーナメント", "")
+        Dim Title As String = EventClasses(key).EventName & IIf(EventClasses(key).PlayMethod = EventClass.PMType.LeageTornament, " 決勝トーナメント", "")
         Dim size As SizeF = g.MeasureString(Title, fKey, 500)
         Dim margin As Integer = 10
         Dim roundsize As String = CStr(4)
@@ -343,12 +265,12 @@ Module ResultMain
             height = CInt(height - (size.Height + margin))
             Dim blQuana As Boolean = False
 
-            If EventClasses(key).PlayMethod = EventClass.PMType.Tornament2 Then
-                If EventClasses(key).pm(0).type = PM_Tornament.TornamentType.Quana Then
+            If EventClasses(key).PlayMethod = EventClass.PMType.LeageTornament Then
+                If EventClasses(key).pm(0).type = PM_Tornament.TornamentType.Bronze Then
                     blQuana = True
                 End If
             Else
-                If EventClasses(key).pm.type = PM_Tornament.TornamentType.Quana Then
+                If EventClasses(key).pm.type = PM_Tornament.TornamentType.Bronze Then
                     blQuana = True
                 End If
             End If
@@ -669,14 +591,14 @@ Module ResultMain
                 Dim trns As New TornamentResult(cls)
                 f = trns.SetTornament()
                 If f Then trns.CreateMatchResult()
-            ElseIf cls.PlayMethod = EventClass.PMType.Tornament2 Then
+            ElseIf cls.PlayMethod = EventClass.PMType.LeageTornament Then
                 f = GamePair.SetLeague(MatchResults, cls.key, DirectCast(cls.pm(1), PM_League), False)
                 If f Then
                     Dim trns As New TornamentResult(cls, DirectCast(cls.pm(1), PM_League))
                     f = trns.SetTornament()
                     If f Then trns.CreateMatchResult()
                 End If
-            ElseIf cls.PlayMethod = EventClass.PMType.League_Tornament Then
+            ElseIf cls.PlayMethod = EventClass.PMType.LeagueLeague Then
                 ' For League_Tornament, pm(1) is set first and then pm(0) with the last argument
                 ' True.
                 f = GamePair.SetLeague(MatchResults, cls.key, DirectCast(cls.pm(1), PM_League), False)
@@ -712,6 +634,6 @@ Module ResultMain
     Sub ExecGateway()
         ' Both the current process id and the event folder are passed in quotes as the gateway's
         ' arguments.
-        Process.Start("""" & AppDir & "\" & ResultGateway & """", """" & Process.GetCurrentProcess.Id & """ """ & EventDir & """")
+        Process.Start(IO.Path.Combine(AppDir, ResultGateway), """" & Process.GetCurrentProcess.Id & """ """ & EventDir & """")
     End Sub
 End Module
