@@ -104,22 +104,38 @@ Public Class MatchSettingTests
         Application.DoEvents()
         CType(f.Controls.Find("ListBox1", True)(0), ListBox).SelectedIndex = EventClass.PMType.Tornament
         Application.DoEvents()
-        CloseMessageBoxes()
-        Click(f, "Button2") ' 戻る: checks, writes EventClass.cfg, says so and closes
+        Using CloseMessageBoxes()
+            Click(f, "Button2") ' 戻る: checks, writes EventClass.cfg, says so and closes
+        End Using
         Assert.True(f.IsDisposed OrElse Not f.Visible)
         SettingCommon.EventClasses.ReadConfig(SettingCommon.Entrants, "")
         Assert.Equal(EventClass.PMType.Tornament, SettingCommon.EventClasses("WS").PlayMethod)
         Assert.Equal(PM_Tornament.TornamentType.Gold, CType(SettingCommon.EventClasses("WS").pm, PM_Tornament).type)
     End Sub
 
-    ''' <summary>Answers the next message boxes (the programs' guidance) while a test waits in one.</summary>
-    Friend Shared Sub CloseMessageBoxes()
+    <Fact>
+    Public Sub BestOfZeroIsRefusedOnClosing()
+        MakeEvent()
+        SettingCommon.EventClasses("MS").pm = New PM_Tornament With {.type = PM_Tornament.TornamentType.Best, .rank = 0, .point = 21, .games = 3, .maxpoint = 30}
+        Dim f As New MatchWay("MS")
+        f.Show()
+        Application.DoEvents()
+        Using CloseMessageBoxes()
+            f.Close() ' the check of the rank refuses 0 (a power of two is needed) and keeps the form open
+        End Using
+        Assert.True(f.Visible)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>Answers the programs' message boxes (checks, guidance) until the timer is disposed.</summary>
+    Friend Shared Function CloseMessageBoxes() As Timer
         Dim t As New Timer With {.Interval = 300}
         AddHandler t.Tick, Sub()
                                For Each m As Form In Application.OpenForms.OfType(Of Form).ToArray
-                                   If m.Modal AndAlso m.GetType.Assembly Is GetType(Form).Assembly Then m.Close() : t.Stop()
+                                   If m.Modal AndAlso m.GetType.Assembly Is GetType(Form).Assembly Then m.Close()
                                Next
                            End Sub
         t.Start()
-    End Sub
+        Return t
+    End Function
 End Class
