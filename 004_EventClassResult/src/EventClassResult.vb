@@ -774,6 +774,7 @@ EndResult:
         ' it), and the child can't open the pipe and writes its message to the standard output.
         ps.StartInfo.FileName = System.IO.Path.Combine(EventManage.Common.AppDir, "UploadFile.exe")
         ps.StartInfo.RedirectStandardOutput = True
+        ps.StartInfo.StandardOutputEncoding = EventManage.Common.ste
 
         Using server As New System.IO.Pipes.AnonymousPipeServerStream(IO.Pipes.PipeDirection.In, IO.HandleInheritability.Inheritable)
             ps.StartInfo.Arguments = """" & EventManage.Common.EventDir & """ " & CStr(type) & " " & server.GetClientHandleAsString()

@@ -25,7 +25,14 @@ Module ResultMain
 
         Dim lg As New Login
         If lg.ShowDialog() <> DialogResult.OK Then Exit Sub
+        If OpenEvent() Then Application.Run(New ResultTimeTableWeb)
+    End Sub
 
+    ''' <summary>
+    ''' Fetches the event's settings into EventDir (Offline when that fails) and reads the event as
+    ''' ResultInput does. False when there is no event to show.
+    ''' </summary>
+    Function OpenEvent() As Boolean
         ' A positive code is a failed download; -1 still saved the settings.
         Offline = EventClassResult.EventClassResult.CallUpload(21) > 0
         If Not Offline AndAlso setting.PrintScorebyExcel Then EventClassResult.EventClassResult.CallUpload(23)
@@ -49,13 +56,13 @@ Module ResultMain
         GetLeagueOrder()
         If Not (Entrants.ReadConfig("") AndAlso EventClasses.ReadConfig(Entrants, "")) Then
             MsgBox(IIf(Offline, "大会の設定を取得できませんでした" & vbCrLf & Message, "大会の設定がありません"), MsgBoxStyle.Exclamation, "結果入力WEB")
-            Exit Sub
+            Return False
         End If
         GamePair.ReadConfig()
         MatchResults.ReadConfig(EventClasses)
         TimeTableList.ReadConfig(EventClasses, "")
-        Application.Run(New ResultTimeTableWeb)
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Thread procedure: sends the result files of one game ("" sends all) to the result web server

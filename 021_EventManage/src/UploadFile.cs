@@ -263,7 +263,8 @@ namespace EventManage
                 {
                     // Mono does not hand the pipe handle to the child: the message goes to the
                     // standard output, which the caller reads instead.
-                    Console.WriteLine(message);
+                    using StreamWriter stdout = new StreamWriter(Console.OpenStandardOutput(), new System.Text.UTF8Encoding(false));
+                    stdout.WriteLine(message);
                 }
             }
             // The exit code is Upload's result: 0 for success, 1 when the service cannot be

@@ -6,7 +6,7 @@
 '   last, and the sub arena PC clears its folder first); 23: the stored score sheet (a file body).
 ' Accounts are the lines "mail<TAB>password" of users.txt in the data folder.
 ' Start: ResultWebServer.exe [port (8088)] [data folder (ResultWeb beside the exe)]
-Module ResultWebServer
+Public Module ResultWebServer
     Private ReadOnly enc As Encoding = New UTF8Encoding(False)
     Private DataDir As String
 
@@ -18,27 +18,27 @@ Module ResultWebServer
         System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite)
     End Sub
 
-    ''' <summary>Listens on 127.0.0.1:port and serves each request on a pool thread.</summary>
+    ''' <summary>Listens on 127.0.0.1:port; each request is served as it comes.</summary>
     Public Function Start(port As Integer, folder As String) As HttpListener
         DataDir = folder
         Directory.CreateDirectory(DataDir)
         Dim listener As New HttpListener
         listener.Prefixes.Add($"http://127.0.0.1:{port}/system/")
         listener.Start()
-        Dim th As New System.Threading.Thread(
-            Sub()
-                While listener.IsListening
-                    Try
-                        Dim ctx As HttpListenerContext = listener.GetContext()
-                        System.Threading.ThreadPool.QueueUserWorkItem(Sub() Serve(ctx))
-                    Catch ex As Exception
-                    End Try
-                End While
-            End Sub)
-        th.IsBackground = True
-        th.Start()
+        listener.BeginGetContext(AddressOf Accept, listener)
         Return listener
     End Function
+
+    Private Sub Accept(ar As IAsyncResult)
+        Dim listener As HttpListener = CType(ar.AsyncState, HttpListener)
+        Try
+            Dim ctx As HttpListenerContext = listener.EndGetContext(ar)
+            listener.BeginGetContext(AddressOf Accept, listener)
+            Serve(ctx)
+        Catch ex As Exception
+            ' The listener was closed.
+        End Try
+    End Sub
 
     Private Class Part
         Public Name As String

@@ -1,0 +1,69 @@
+Imports System.IO
+Imports EventManage
+Imports Xunit
+Imports R = EventClassResult.EventClassResult
+
+Public Class UmpireTests
+    <Fact>
+    Public Sub TypedUmpireIsSavedIntoTheResult()
+        Dim dir As String = MainEvent()
+        Using f As New UmpireInput
+            f.Show()
+            Dim dg As DataGridView = Find(Of DataGridView)(f, "DataGridView1")
+            ' Court 1 of the first slot is MS-1; row 1 is the first umpire.
+            dg.CurrentCell = dg(0, 1)
+            dg.BeginEdit(True)
+            dg.EditingControl.Text = "佐藤次郎"
+            dg.EndEdit()
+        End Using
+        Assert.Equal("佐藤次郎", R.MatchResults("MS-1").strUmpire(0))
+        Assert.Contains("Umpire=佐藤次郎", File.ReadAllText(Path.Combine(dir, "result", "MS-1"), Common.ste))
+    End Sub
+
+    ''' <summary>
+    ''' 印刷可能分 writes one line per match that is ready or in play, after the printer, and hands
+    ''' the file to PrintScoreSheet.exe (here a script that leaves it).
+    ''' </summary>
+    <Fact>
+    Public Sub ScoreSheetBatchHasALinePerPrintableMatch()
+        Dim dir As String = MainEvent()
+        R.MatchResults("MS-2").strUmpire(0) = "田中三郎"
+        Dim cwd As String = Directory.GetCurrentDirectory
+        Dim tmp As String = Path.Combine(Common.ConfigDir, "ScoreSheet.tmp")
+        Directory.SetCurrentDirectory(Root)
+        File.WriteAllText(Path.Combine(Root, "PrintScoreSheet.exe"), "#!/bin/sh" & vbLf & "exit 0" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(Root, "PrintScoreSheet.exe") & """").WaitForExit()
+        Try
+            Using f As New UmpireInput
+                f.Show()
+                ' The printer dialog is answered OK as soon as it opens.
+                Dim t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       For Each o As Form In Application.OpenForms
+                                           If o Is f Then Continue For
+                                           For Each b As Button In Descendants(o).OfType(Of Button)
+                                               If b.Text.Replace("&", "") = "OK" Then t.Stop() : b.PerformClick() : Exit Sub
+                                           Next
+                                       Next
+                                   End Sub
+                t.Start()
+                Find(Of Button)(f, "btnScoreA").PerformClick()
+                t.Dispose()
+            End Using
+        Finally
+            Directory.SetCurrentDirectory(cwd)
+        End Try
+        Dim lines() As String = File.ReadAllLines(tmp, Common.ste)
+        File.Delete(tmp)
+        ' MS-1 and MS-2 (first row, in play); MS-3 has no players yet.
+        Assert.Equal(3, lines.Length)
+        Dim ms2() As String = lines(2).Split(vbTab)
+        Assert.Equal(21, ms2.Length)
+        Assert.Equal({"MS-2", "佐藤次郎", "田中三郎", "C高校", "田中三郎", "0"}, {ms2(17), ms2(7), ms2(11), ms2(14), ms2(16), ms2(19)})
+        Assert.True(R.MatchResults("MS-1").printed)
+    End Sub
+
+    Private Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
+    End Function
+End Class
