@@ -39,7 +39,6 @@ Public Class VoiceIcon
         Me.ServerID = id
         Me.RemoteIP = ip
         Me.RemotePort = port
-        AddHandler control.EndPoint, AddressOf control_EndPoint
     End Sub
 
     ''' <summary>
@@ -76,6 +75,7 @@ Public Class VoiceIcon
             End If
 
             control = New VoiceControl(9071, RemotePort)
+            AddHandler control.EndPoint, AddressOf control_EndPoint
             ' Reading Handle creates the window handle of this never-shown form, so Invoke and
             ' BeginInvoke from the network and audio threads have a target.
             Dim hwnd As IntPtr = Me.Handle
@@ -93,8 +93,12 @@ Public Class VoiceIcon
     Private Sub WaitExit(ByVal id As Integer)
         Try
             Dim proc As Process = Process.GetProcessById(id)
-            proc.WaitForExit()
-            Quit()
+            ' Mono's WaitForExit returns at once for a process that this one did not start.
+            Do Until proc.HasExited
+                System.Threading.Thread.Sleep(1000)
+            Loop
+            ' Quit ends the message loop, which runs on the form's thread.
+            Me.BeginInvoke(New NoparaDelegate(AddressOf Quit))
         Catch ex As Exception
             ' If the process cannot be found or waited on, the End item comes back so the user can
             ' still quit.
@@ -148,7 +152,7 @@ Public Class VoiceIcon
             ' and True is still returned.
             If gsStatus = net.Stop Then
                 chat.StartRecord()
-                voice.StartConect(RemoteIP, RemotePort)
+                voice.StartConect(address, port)
                 chat.StartPlay(-1)
             ElseIf (gsStatus = net.PC OrElse gsStatus = net.Connecting) Then
                 voice.ChangeSend(address, port)
@@ -173,6 +177,21 @@ Public Class VoiceIcon
         If gsStatus = net.Stop OrElse gsStatus = net.PC Then Return
         Me.BeginInvoke(New ChatCloseDelegate(AddressOf ChatClose), _
                        New Object() {"タブレットの要求により"})
+    End Sub
+
+    ''' <summary>
+    ''' A second start of VoiceChat hands its partner's address over the loopback: later calls go there.
+    ''' </summary>
+    Private Sub control_EndPoint(ByVal address As String, ByVal port As Integer)
+        Me.BeginInvoke(New NoparaDelegate(Sub() ControlEndPoint(address, port)))
+    End Sub
+
+    Private Sub ControlEndPoint(ByVal address As String, ByVal port As Integer)
+        RemoteIP = address
+        RemotePort = port
+        voice.SetDefaultAddr(RemoteIP, RemotePort)
+        chat.StartRecord()
+        tsmiControl.Available = True
     End Sub
 
     Private Sub control_RemoteEnd() Handles control.RemoteEnd
