@@ -8,6 +8,16 @@ Public Class DataGridViewTextBoxCellEx : Inherits DataGridViewTextBoxCell
 	End Sub
 
 	''' <summary>
+	''' Each cell made from the column's template gets a style of its own (Mono's Clone hands on the
+	''' template's style object, so one cell's colour would paint them all).
+	''' </summary>
+	Public Overrides Function Clone() As Object
+		Dim c As DataGridViewTextBoxCellEx = MyBase.Clone()
+		c.Style = New DataGridViewCellStyle(Me.Style)
+		Return c
+	End Function
+
+	''' <summary>
 	''' The game number is kept in this cell, not in the grid's row storage.
 	''' </summary>
 	Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean

@@ -152,9 +152,9 @@ Public Class ResultTeamInputWeb
                 sw.WriteLine("Player1=" & p1)
                 sw.WriteLine("Point=" & Join(pts)) 'V1.5.3
             Next
-            ' The path is quoted so an EventDir with spaces still reaches the tool as one
-            ' argument.
-            Process.Start(AppDir & "\PrintTeamGameList.exe", " """ & EventDir & "\PrintList.txt""")
+            ' The path is quoted so an EventDir with spaces still reaches the tool as one argument; the
+            ' program is named by its real path (under Mono it looks for its libraries beside it).
+            Process.Start(IO.Path.Combine(AppDir, "PrintTeamGameList.exe"), " """ & EventDir & "\PrintList.txt""")
         Catch ex
             Log("Write:" & ex.Message, "PrintList.txt", True, ex)
         End Try
