@@ -749,12 +749,12 @@ EndResult:
         'Page作成
         Dim ps As Process
         ' Each run finishes before the next starts and before the upload. Exit codes are not
-        ' checked.
-        ps = Process.Start("""" & EventManage.Common.AppDir & "\ResultInput.exe""",
+        ' checked. The program is named by its real path (Mono looks for its libraries beside it).
+        ps = Process.Start(System.IO.Path.Combine(EventManage.Common.AppDir, "ResultInput.exe"),
                            """" & EventManage.Common.EventDir & """ " & CStr(IIf(blStart, 3, 4)))
         ps.WaitForExit()
 
-        ps = Process.Start("""" & EventManage.Common.AppDir & "\ResultInput.exe""",
+        ps = Process.Start(System.IO.Path.Combine(EventManage.Common.AppDir, "ResultInput.exe"),
                            """" & EventManage.Common.EventDir & """ " & CStr(IIf(blStart, 5, 6)))
         ps.WaitForExit()
 
