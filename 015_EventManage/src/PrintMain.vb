@@ -81,10 +81,12 @@ Module PrintMain
                 Catch
                 End Try
             End If
-            Dim CopyFile As String = System.IO.Path.GetTempPath() & "scoresheet.xlsx"
+            ' The name as ResultInput and UmpireSetting save it (file names have case on Linux).
+            Dim CopyFile As String = System.IO.Path.GetTempPath() & "ScoreSheet.xlsx"
             If (setting.PrintScorebyExcel AndAlso System.IO.File.Exists(CopyFile)) Then
                 Dim ObjExcel As Object
-                ObjExcel = GetObject(CopyFile)
+                ' Mono has no COM: the workbook is opened through Excel.Application (GetObject throws there).
+                ObjExcel = CreateObject("Excel.Application").Workbooks.Open(CopyFile)
                 Dim xlApp As Object = ObjExcel.Application
                 Try
                     ' Stops Excel from asking for confirmation when each printed sheet is deleted.
@@ -100,8 +102,8 @@ Module PrintMain
 
                 End Try
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjExcel)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+                If System.Runtime.InteropServices.Marshal.IsComObject(ObjExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjExcel)
+                If System.Runtime.InteropServices.Marshal.IsComObject(xlApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
 
             Else
                 Dim pd As New System.Drawing.Printing.PrintDocument

@@ -23,7 +23,7 @@ Imports ClosedXML.Excel
 
 <ProgId("Excel.Application"), ComVisible(True)>
 Public Class Application
-    Public ReadOnly Property Workbooks As New Workbooks
+    Public ReadOnly Property Workbooks As New Workbooks(Me)
     Public Property DisplayAlerts As Boolean = True
 
     ''' <summary>Excel.Application.Application is the application itself.</summary>
@@ -61,16 +61,21 @@ End Class
 
 Public Class Workbooks
     Friend ReadOnly Items As New List(Of Workbook)
+    Private ReadOnly owner As Application
+
+    Friend Sub New(owner As Application)
+        Me.owner = owner
+    End Sub
 
     Public Function Add() As Workbook
-        Dim book As New Workbook(New XLWorkbook())
+        Dim book As New Workbook(New XLWorkbook(), owner)
         book.Book.AddWorksheet("Sheet1")
         Items.Add(book)
         Return book
     End Function
 
     Public Function Open(Filename As String) As Workbook
-        Dim book As New Workbook(New XLWorkbook(Filename))
+        Dim book As New Workbook(New XLWorkbook(Filename), owner)
         Items.Add(book)
         Return book
     End Function
@@ -81,9 +86,18 @@ Public Class Workbook
     ''' <summary>The file the workbook was last saved as; "" while it is new.</summary>
     Public Property FullName As String = ""
 
-    Friend Sub New(book As XLWorkbook)
+    Public ReadOnly Property Application As Application
+
+    Friend Sub New(book As XLWorkbook, app As Application)
         Me.Book = book
+        Application = app
     End Sub
+
+    Public ReadOnly Property ActiveSheet As Worksheet
+        Get
+            Return New Worksheet(If(Book.Worksheets.FirstOrDefault(Function(s) s.TabActive), Book.Worksheet(1)))
+        End Get
+    End Property
 
     Public ReadOnly Property Sheets As Sheets
         Get
@@ -181,16 +195,220 @@ Public Class Worksheet
     End Property
 
     Public ReadOnly Property PageSetup As New PageSetup(Me)
+
+    ''' <summary>The cells from the first to the last one holding a value or a format.</summary>
+    Public ReadOnly Property UsedRange As Range
+        Get
+            Return New Range(If(Sheet.RangeUsed(XLCellsUsedOptions.All), Sheet.Range("A1")))
+        End Get
+    End Property
+
+    ''' <summary>Copies the sheet, as "name (2)", before the sheet Before; the copy becomes the active sheet.</summary>
+    Public Sub Copy(Before As Object)
+        Dim n As Integer = 2
+        While Sheet.Workbook.Worksheets.Contains(Sheet.Name & " (" & n & ")")
+            n += 1
+        End While
+        Sheet.CopyTo(Sheet.Name & " (" & n & ")", CType(Before, Worksheet).Sheet.Position).SetTabActive()
+    End Sub
+
+    ''' <summary>Pastes what Range.Copy() put on the clipboard, from the top left cell of Destination.</summary>
+    Public Sub Paste(Destination As Object)
+        Global.Excel.Range.Clipboard.CopyTo(CType(Destination, Range).Cells.FirstCell())
+    End Sub
+
+    Public ReadOnly Property HPageBreaks As New HPageBreaks(Me)
+    ''' <summary>Row heights (points) that PrintOut draws with, by row number.</summary>
+    Private heights As Single()
+
+    ''' <summary>
+    ''' Prints the print area (else the used cells) on the default printer, as Excel does: texts with
+    ''' their fonts and alignment, merged cells and borders, at the sheet's column widths and row
+    ''' heights, a new page at each page break or where the page is full.
+    ''' </summary>
+    Public Sub PrintOut()
+        Dim used As IXLRange = Sheet.RangeUsed(XLCellsUsedOptions.All)
+        If used Is Nothing Then Return
+        Dim area As IXLRangeAddress = If(Sheet.PageSetup.PrintAreas.FirstOrDefault()?.RangeAddress, used.RangeAddress)
+        Dim lastRow As Integer = Math.Min(area.LastAddress.RowNumber, used.RangeAddress.LastAddress.RowNumber)
+        Dim firstCol As Integer = area.FirstAddress.ColumnNumber, lastCol As Integer = area.LastAddress.ColumnNumber
+        Dim row As Integer = area.FirstAddress.RowNumber
+        Dim pd As New System.Drawing.Printing.PrintDocument With {.DocumentName = Sheet.Name}
+        pd.PrintController = New System.Drawing.Printing.StandardPrintController()
+        With Sheet.PageSetup
+            pd.DefaultPageSettings.Landscape = .PageOrientation = XLPageOrientation.Landscape
+            pd.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins(.Margins.Left * 100, .Margins.Right * 100, .Margins.Top * 100, .Margins.Bottom * 100)
+        End With
+        ' Drawn in points: the column width (characters) is 7 pixels a character and 5 more at 96 dpi.
+        Dim widths As Single() = Enumerable.Range(firstCol, lastCol - firstCol + 1).Select(Function(c) CSng(If(Sheet.Column(c).Width > 0, (Sheet.Column(c).Width * 7 + 5) * 0.75, 0))).ToArray()
+        ' A row is at least as high as its largest font needs, as Excel makes it.
+        heights = Enumerable.Range(0, lastRow + 1).Select(Function(r) If(r = 0, 0, CSng(Math.Max(Sheet.Row(r).Height,
+            1.3 * Sheet.Row(r).CellsUsed().Select(Function(c) c.Style.Font.FontSize).DefaultIfEmpty(0).Max())))).ToArray()
+        AddHandler pd.PrintPage,
+            Sub(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+                Dim g As Graphics = e.Graphics
+                ' Mono hands every page the same Graphics: the transform is undone at the page's end.
+                Dim state As Drawing2D.GraphicsState = g.Save()
+                g.PageUnit = GraphicsUnit.Point
+                Dim left As Single = e.MarginBounds.Left * 0.72F, top As Single = e.MarginBounds.Top * 0.72F
+                Dim scale As Single = Math.Min(1.0F, e.MarginBounds.Width * 0.72F / widths.Sum())
+                g.TranslateTransform(left, top)
+                g.ScaleTransform(scale, scale)
+                Dim height As Single = e.MarginBounds.Height * 0.72F / scale
+                Dim y As Single = 0
+                Dim first As Integer = row
+                While row <= lastRow
+                    Dim h As Single = heights(row)
+                    If row > first AndAlso (y + h > height OrElse Sheet.PageSetup.RowBreaks.Contains(row - 1)) Then Exit While
+                    Dim x As Single = 0
+                    For c As Integer = firstCol To lastCol
+                        DrawCell(g, Sheet.Cell(row, c), x, y, widths, firstCol, lastCol)
+                        x += widths(c - firstCol)
+                    Next
+                    y += h
+                    row += 1
+                End While
+                e.HasMorePages = row <= lastRow
+                g.Restore(state)
+            End Sub
+        pd.Print()
+        pd.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' One cell: its borders, and its text in its own box, or in the merged one, or, left aligned, over the
+    ''' empty cells on its right.
+    ''' </summary>
+    Private Sub DrawCell(g As Graphics, cell As IXLCell, x As Single, y As Single, widths As Single(), firstCol As Integer, lastCol As Integer)
+        Dim w As Single = widths(cell.Address.ColumnNumber - firstCol), h As Single = heights(cell.Address.RowNumber)
+        With cell.Style.Border
+            DrawEdge(g, .TopBorder, x, y, x + w, y)
+            DrawEdge(g, .BottomBorder, x, y + h, x + w, y + h)
+            DrawEdge(g, .LeftBorder, x, y, x, y + h)
+            DrawEdge(g, .RightBorder, x + w, y, x + w, y + h)
+        End With
+        If cell.IsMerged() Then
+            Dim m As IXLRangeAddress = cell.MergedRange().RangeAddress
+            If m.FirstAddress.RowNumber <> cell.Address.RowNumber OrElse m.FirstAddress.ColumnNumber <> cell.Address.ColumnNumber Then Return
+            w = 0
+            For c As Integer = m.FirstAddress.ColumnNumber To m.LastAddress.ColumnNumber
+                w += widths(Math.Min(Math.Max(c - firstCol, 0), widths.Length - 1))
+            Next
+            h = 0
+            For r As Integer = m.FirstAddress.RowNumber To m.LastAddress.RowNumber
+                h += heights(Math.Min(r, heights.Length - 1))
+            Next
+        End If
+        Dim text As String = cell.GetFormattedString()
+        If text = "" Then Return
+        Dim st As IXLStyle = cell.Style
+        Dim fstyle As FontStyle = If(st.Font.Bold, FontStyle.Bold, FontStyle.Regular) Or If(st.Font.Italic, FontStyle.Italic, FontStyle.Regular) Or
+            If(st.Font.Underline <> XLFontUnderlineValues.None, FontStyle.Underline, FontStyle.Regular)
+        Dim size As Single = CSng(st.Font.FontSize)
+        Using sf As New StringFormat(If(st.Alignment.WrapText, 0, StringFormatFlags.NoWrap))
+            Select Case st.Alignment.Horizontal
+                Case XLAlignmentHorizontalValues.Center, XLAlignmentHorizontalValues.CenterContinuous : sf.Alignment = StringAlignment.Center
+                Case XLAlignmentHorizontalValues.Right : sf.Alignment = StringAlignment.Far
+                Case XLAlignmentHorizontalValues.General : sf.Alignment = If(cell.DataType = XLDataType.Number, StringAlignment.Far, StringAlignment.Near)
+            End Select
+            If sf.Alignment = StringAlignment.Near AndAlso Not cell.IsMerged() AndAlso Not st.Alignment.WrapText AndAlso Not st.Alignment.ShrinkToFit Then
+                Dim c As Integer = cell.Address.ColumnNumber + 1
+                While c <= lastCol AndAlso cell.Worksheet.Cell(cell.Address.RowNumber, c).IsEmpty()
+                    w += widths(c - firstCol)
+                    c += 1
+                End While
+            End If
+            sf.LineAlignment = If(st.Alignment.Vertical = XLAlignmentVerticalValues.Top, StringAlignment.Near, If(st.Alignment.Vertical = XLAlignmentVerticalValues.Center, StringAlignment.Center, StringAlignment.Far))
+            Dim f As New System.Drawing.Font(st.Font.FontName, size, fstyle, GraphicsUnit.Point)
+            If st.Alignment.ShrinkToFit Then
+                Dim tw As Single = g.MeasureString(text, f).Width
+                If tw > w Then
+                    f.Dispose()
+                    f = New System.Drawing.Font(st.Font.FontName, size * w / tw, fstyle, GraphicsUnit.Point)
+                End If
+            End If
+            g.DrawString(text, f, Brushes.Black, New RectangleF(x + 1, y, w - 2, h), sf)
+            f.Dispose()
+        End Using
+    End Sub
+
+    Private Shared Sub DrawEdge(g As Graphics, style As XLBorderStyleValues, x1 As Single, y1 As Single, x2 As Single, y2 As Single)
+        If style = XLBorderStyleValues.None Then Return
+        Dim width As Single = If(style = XLBorderStyleValues.Thick, 2.25F, If(style.ToString().StartsWith("Medium"), 1.5F, 0.75F))
+        Using p As New Pen(Color.Black, width)
+            If style.ToString().Contains("Dash") OrElse style = XLBorderStyleValues.Dotted OrElse style = XLBorderStyleValues.Hair Then p.DashStyle = Drawing2D.DashStyle.Dash
+            If style = XLBorderStyleValues.Double Then
+                ' Two thin lines, one on each side of the edge.
+                Dim dx As Single = If(x1 = x2, 1, 0), dy As Single = If(y1 = y2, 1, 0)
+                g.DrawLine(p, x1 - dx, y1 - dy, x2 - dx, y2 - dy)
+                g.DrawLine(p, x1 + dx, y1 + dy, x2 + dx, y2 + dy)
+            Else
+                g.DrawLine(p, x1, y1, x2, y2)
+            End If
+        End Using
+    End Sub
+End Class
+
+Public Class HPageBreaks
+    Private ReadOnly owner As Worksheet
+
+    Friend Sub New(owner As Worksheet)
+        Me.owner = owner
+    End Sub
+
+    ''' <summary>A page break above the row of Before.</summary>
+    Public Sub Add(Before As Object)
+        owner.Sheet.PageSetup.AddHorizontalPageBreak(CType(Before, Range).Cells.RangeAddress.FirstAddress.RowNumber - 1)
+    End Sub
 End Class
 
 Public Class Range
     Friend ReadOnly Cells As IXLRange
     Private ReadOnly byColumn As Boolean
+    Private ReadOnly byRow As Boolean
+    ''' <summary>What Copy() put on Excel's clipboard, for Worksheet.Paste.</summary>
+    Friend Shared Clipboard As IXLRange
 
-    Friend Sub New(cells As IXLRange, Optional byColumn As Boolean = False)
+    Friend Sub New(cells As IXLRange, Optional byColumn As Boolean = False, Optional byRow As Boolean = False)
         Me.Cells = cells
         Me.byColumn = byColumn
+        Me.byRow = byRow
     End Sub
+
+    ''' <summary>The address with "$" signs, e.g. "$A$1:$E$9".</summary>
+    Public ReadOnly Property Address As String
+        Get
+            Return Cells.RangeAddress.ToStringFixed()
+        End Get
+    End Property
+
+    Public Sub Copy()
+        Clipboard = Cells
+    End Sub
+
+    ''' <summary>The rows of the range (Rows.Count), or its Index-th row (1-based).</summary>
+    Public ReadOnly Property Rows(Optional Index As Object = Nothing) As Range
+        Get
+            If Index Is Nothing Then Return New Range(Cells, byRow:=True)
+            Return New Range(Cells.Row(CInt(Index)).AsRange())
+        End Get
+    End Property
+
+    ''' <summary>How many rows (of Rows), columns (of Columns) or cells.</summary>
+    Public ReadOnly Property Count As Integer
+        Get
+            Return If(byRow, Cells.RowCount(), If(byColumn, Cells.ColumnCount(), Cells.RowCount() * Cells.ColumnCount()))
+        End Get
+    End Property
+
+    ''' <summary>Replaces What by Replacement inside the texts of the range's cells (Excel's default, part of a cell).</summary>
+    Public Function Replace(What As Object, Replacement As Object) As Boolean
+        For Each cell As IXLCell In Cells.CellsUsed()
+            Dim text As String = cell.GetString()
+            If Not cell.HasFormula AndAlso text.Contains(CStr(What)) Then cell.Value = text.Replace(CStr(What), CStr(Replacement))
+        Next
+        Return True
+    End Function
 
     ''' <summary>One value goes into every cell; a 2-D array fills the range from its top left cell.</summary>
     Public Property Value As Object
@@ -260,7 +478,10 @@ Public Class Range
         End Set
     End Property
 
-    Public WriteOnly Property RowHeight As Double
+    Public Property RowHeight As Double
+        Get
+            Return Cells.Worksheet.Row(Cells.RangeAddress.FirstAddress.RowNumber).Height
+        End Get
         Set(value As Double)
             For Each row As IXLRangeRow In Cells.Rows()
                 Cells.Worksheet.Row(row.RowNumber()).Height = value
@@ -347,6 +568,22 @@ Public Class PageSetup
     Friend Sub New(owner As Worksheet)
         Me.owner = owner
     End Sub
+
+    ''' <summary>The area that PrintOut prints, e.g. "A:E" (whole columns: read back as "$A:$E").</summary>
+    Public Property PrintArea As String
+        Get
+            Dim a As IXLRangeAddress = owner.Sheet.PageSetup.PrintAreas.FirstOrDefault()?.RangeAddress
+            If a Is Nothing Then Return ""
+            If a.FirstAddress.RowNumber = 1 AndAlso a.LastAddress.RowNumber = XLHelper.MaxRowNumber Then
+                Return "$" & a.FirstAddress.ColumnLetter & ":$" & a.LastAddress.ColumnLetter
+            End If
+            Return a.ToStringFixed()
+        End Get
+        Set(value As String)
+            owner.Sheet.PageSetup.PrintAreas.Clear()
+            owner.Sheet.PageSetup.PrintAreas.Add(value)
+        End Set
+    End Property
 
     ''' <summary>Excel's xlPortrait (1), xlLandscape (2).</summary>
     Public WriteOnly Property Orientation As Integer

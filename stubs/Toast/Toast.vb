@@ -72,6 +72,9 @@ Namespace Windows.UI.Notifications
                                    ni.Dispose()
                                End Sub
             t.Start()
+            ' Without a message loop the timer never ticks; the icon is then disposed when the process
+            ' exits, before Mono's finalizer would reach an X11 connection already gone.
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() ni.Dispose()
         End Sub
     End Class
 End Namespace
