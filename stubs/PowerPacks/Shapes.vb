@@ -314,7 +314,12 @@ Namespace Microsoft.VisualBasic.PowerPacks
             For Each s In Shapes.Snapshot()
                 If s.Visible Then s.Draw(e.Graphics)
             Next
+            ' Mono restacks a child window only while it is mapped, and an empty AutoSize label is
+            ' not (zero size), so a window placed after it lands on top of the others, this
+            ' container too, hiding them. Being painted means being uncovered: go to the bottom.
+            If LowerWindow IsNot Nothing Then LowerWindow.Invoke(Nothing, New Object() {Handle, IntPtr.Zero, False, True})
         End Sub
+        Private Shared ReadOnly LowerWindow As System.Reflection.MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")?.GetMethod("SetZOrder", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Static)
 
         Private Function ShapeAt(p As Point) As Shape
             Dim all = Shapes.Snapshot()
