@@ -177,6 +177,11 @@ Public Class Menu
 	Private Sub btnUmpList_Click(sender As System.Object, e As System.EventArgs) Handles btnUmpList.Click
 		Dim prc As New Process
 		prc.StartInfo.FileName = setting.DataDir.Replace("\"c, IO.Path.DirectorySeparatorChar)
+		' Mono's shell opens no folder (it throws): there the folder goes to xdg-open (xdg-utils).
+		If Environment.OSVersion.Platform = PlatformID.Unix Then
+			prc.StartInfo.Arguments = """" & prc.StartInfo.FileName & """"
+			prc.StartInfo.FileName = "xdg-open"
+		End If
 		prc.Start()
 	End Sub
 

@@ -545,7 +545,11 @@ Public Class PrintTimeTable
             spreadsheetDocument.Dispose()
 
             '保存したファイルを開く
-            Dim th As New System.Threading.Thread(Sub() Process.Start(strFileName.Replace("\"c, IO.Path.DirectorySeparatorChar)))
+            ' Mono's shell opens no document (it throws, and on this thread that ends the program):
+            ' there the file goes to xdg-open (xdg-utils).
+            Dim th As New System.Threading.Thread(Sub() If Environment.OSVersion.Platform = PlatformID.Unix Then _
+                Process.Start("xdg-open", """" & strFileName.Replace("\"c, "/"c) & """") Else _
+                Process.Start(strFileName.Replace("\"c, IO.Path.DirectorySeparatorChar)))
             ' Dispose has already written and closed the package, so the file can be opened by its
             ' associated application.
             th.Start()
