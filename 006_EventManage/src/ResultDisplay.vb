@@ -511,7 +511,12 @@ Public Class ResultDisplay
             End Try
             Try
                 ResultDisplayMain.UpdateAwardDoc(DocFile, ReplaceWord)
-                Process.Start(DocFile)
+                ' Mono's shell opens no document (it throws "Access denied"): there xdg-open (xdg-utils) does.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    Process.Start("xdg-open", """" & DocFile.Replace("\"c, "/"c) & """")
+                Else
+                    Process.Start(DocFile)
+                End If
             Catch ex As Exception
                 Common.Log(ex.Message, "ResultDisplay:CreateAwardDoc", True, Nothing)
             End Try
