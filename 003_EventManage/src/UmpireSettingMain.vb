@@ -80,8 +80,8 @@ Module UmpireSettingMain
                                     If Dbls = False OrElse [Single] = False Then
                                         book.Close
                                         xls.Quit
-                                        Marshal.ReleaseComObject(book)
-                                        Marshal.ReleaseComObject(xls)
+                                        If Marshal.IsComObject(book) Then Marshal.ReleaseComObject(book)
+                                        If Marshal.IsComObject(xls) Then Marshal.ReleaseComObject(xls)
                                         book = Nothing
                                         xls = Nothing
                                         MsgBox("スコアシートの形式が正しくありません", vbCritical, "直前作業")
@@ -106,14 +106,14 @@ Module UmpireSettingMain
                         Finally
                             If book IsNot Nothing Then
                                 book.Close
-                                Marshal.ReleaseComObject(book)
+                                If Marshal.IsComObject(book) Then Marshal.ReleaseComObject(book)
                             End If
                             ' The temp copy is deleted only after Quit, because Excel holds the
                             ' file open until then; a failed delete means the file is still
                             ' locked.
                             If xls IsNot Nothing Then
                                 xls.Quit
-                                Marshal.ReleaseComObject(xls)
+                                If Marshal.IsComObject(xls) Then Marshal.ReleaseComObject(xls)
                                 Try
                                     If File.Exists($"{Path.GetTempPath}ScoreSheet.xlsx") Then
                                         File.Delete($"{Path.GetTempPath}ScoreSheet.xlsx")

@@ -66,15 +66,17 @@ Namespace Windows.UI.Notifications
             Dim longer = notification.Content.DocumentElement.GetAttribute("duration") = "long"
             ni.ShowBalloonTip(If(longer, 25000, 7000))
             Dim t As New System.Windows.Forms.Timer With {.Interval = If(longer, 25000, 7000)}
+            ' Without a message loop the timer never ticks; the icon is then disposed when the process
+            ' exits, before Mono's finalizer would reach an X11 connection already gone.
+            Dim onExit As EventHandler = Sub() ni.Dispose()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, onExit
             AddHandler t.Tick, Sub()
                                    t.Stop()
                                    t.Dispose()
                                    ni.Dispose()
+                                   RemoveHandler AppDomain.CurrentDomain.ProcessExit, onExit
                                End Sub
             t.Start()
-            ' Without a message loop the timer never ticks; the icon is then disposed when the process
-            ' exits, before Mono's finalizer would reach an X11 connection already gone.
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() ni.Dispose()
         End Sub
     End Class
 End Namespace
