@@ -7,13 +7,17 @@
 ' writes lands in a real .xlsx file.
 '   Application: Workbooks, Visible, DisplayAlerts, Application, Quit()
 '   Workbooks: Add() (a new workbook with one sheet, "Sheet1"), Open(path)
-'   Workbook: Sheets(i) / Worksheets(i or name) (also For Each), SaveAs(path), Close()
+'   Workbook: Application, Sheets(i) / Worksheets(i or name) (also For Each), ActiveSheet,
+'             SaveAs(path), Close()
 '   Worksheet: Name, Delete(), Range(address) (get, and set = its Value), Columns(i, "B" or "C:F"),
-'              Rows(i or "12"), PageSetup
+'              Rows(i or "12"), PageSetup, UsedRange, Copy(before), Paste(destination),
+'              HPageBreaks.Add(range), PrintOut()
 '   Range: Value (one value, or a 2-D array from the top left cell), MergeCells, Font (Bold,
 '          Underline, Size), HorizontalAlignment, ShrinkToFit, Borders(edge).LineStyle,
-'          ColumnWidth, AutoFit(), RowHeight
-'   PageSetup: Orientation, Left/Right/Top/Bottom/Header/FooterMargin (points)
+'          ColumnWidth, AutoFit(), RowHeight, Address, Copy(), Rows / Rows(i), Count, Replace(what, by)
+'   PageSetup: Orientation, Left/Right/Top/Bottom/Header/FooterMargin (points), PrintArea
+' PrintOut draws the sheet's cells (texts, merged cells, borders) on a PrintDocument for the default
+' printer, one page at each page break, as Excel's own printing would put them on paper.
 ' Showing Excel (Visible = True) hands each workbook not yet saved to the user: it is saved as
 ' BookN.xlsx in the user's documents folder, the name Excel gives a new workbook.
 ' Other parts that drive Excel add the members they call to these classes, in the same way.
