@@ -749,12 +749,12 @@ EndResult:
         'Page作成
         Dim ps As Process
         ' Each run finishes before the next starts and before the upload. Exit codes are not
-        ' checked.
-        ps = Process.Start("""" & EventManage.Common.AppDir & "\ResultInput.exe""",
+        ' checked. The program is named by its real path (Mono looks for its libraries beside it).
+        ps = Process.Start(System.IO.Path.Combine(EventManage.Common.AppDir, "ResultInput.exe"),
                            """" & EventManage.Common.EventDir & """ " & CStr(IIf(blStart, 3, 4)))
         ps.WaitForExit()
 
-        ps = Process.Start("""" & EventManage.Common.AppDir & "\ResultInput.exe""",
+        ps = Process.Start(System.IO.Path.Combine(EventManage.Common.AppDir, "ResultInput.exe"),
                            """" & EventManage.Common.EventDir & """ " & CStr(IIf(blStart, 5, 6)))
         ps.WaitForExit()
 
@@ -774,6 +774,7 @@ EndResult:
         ' it), and the child can't open the pipe and writes its message to the standard output.
         ps.StartInfo.FileName = System.IO.Path.Combine(EventManage.Common.AppDir, "UploadFile.exe")
         ps.StartInfo.RedirectStandardOutput = True
+        ps.StartInfo.StandardOutputEncoding = EventManage.Common.ste
 
         Using server As New System.IO.Pipes.AnonymousPipeServerStream(IO.Pipes.PipeDirection.In, IO.HandleInheritability.Inheritable)
             ps.StartInfo.Arguments = """" & EventManage.Common.EventDir & """ " & CStr(type) & " " & server.GetClientHandleAsString()
