@@ -331,7 +331,7 @@ Public Class Worksheet
                     f = New System.Drawing.Font(st.Font.FontName, size * w / tw, fstyle, GraphicsUnit.Point)
                 End If
             End If
-            g.DrawString(text, f, Brushes.Black, New RectangleF(x + 1, y, w - 2, h), sf)
+            g.DrawString(text, f, Brushes.Black, New RectangleF(x + 1, y, w - 2, h - 1.5F), sf)
             f.Dispose()
         End Using
     End Sub
