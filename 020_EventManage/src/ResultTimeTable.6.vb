@@ -293,16 +293,16 @@ Partial Public Class ResultTimeTable
                                     New String() {"", ""})), String())
         ' Fills an empty linesman slot from the loser of the second entry returned by
         ' GetFinshedGameinCourt. This happens only for game numbers with exactly one "-" and for
-        ' individual or round-robin classes that set UmpireTwice.
+        ' tournament or league-then-tournament classes that set UmpireTwice.
         If strLinesman(1) = "" Then
             Dim Before = GetFinshedGameinCourt(iCourt)
             If Before.Count > 1 AndAlso Before(1).GameNo.Split("-"c).Length = 2 Then
-                If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Tornament OrElse EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.League Then
+                If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Tornament OrElse EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.LeageTornament Then
                     Dim UmpireTwice As Boolean
                     If EventClassResult.EventClasses(Before(1).ClassName).PlayMethod = EventClass.PMType.Tornament Then
                         UmpireTwice = EventClassResult.EventClasses(Before(1).ClassName).pm.UmpireTwice
                     Else
-                        ' Round-robin classes read the setting from their first pm entry.
+                        ' League-then-tournament classes read the setting from their tournament, pm(0).
                         UmpireTwice = EventClassResult.EventClasses(Before(1).ClassName).pm(0).UmpireTwice
                     End If
                     If UmpireTwice Then
