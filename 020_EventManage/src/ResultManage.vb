@@ -922,7 +922,7 @@ NextPage:
         '自動結果表示実行中か？
         If ResultForm Is Nothing OrElse ResultForm.HasExited Then
             '未稼働なので起動する
-            ResultForm = Process.Start("""" & AppDir & "\ResultDisplay.exe""", """" & EventDir & """")
+            ResultForm = Process.Start(IO.Path.Combine(AppDir, "ResultDisplay.exe"), """" & EventDir & """")
         Else
             '起動済みなので前面に表示する
             Dim thr As New System.Threading.Thread(AddressOf WaitResultDisplay)
@@ -947,7 +947,7 @@ NextPage:
         ' postponement.
         If btnPrint.Text = "用紙" Then
             '「めざせ！全自動」と連結するAppコマンド
-            Process.Start("""" & AppDir & "\PrintTeamList.exe""", """" & EventDir & """ """ & ComboBox1.SelectedItem.ec.key & """")
+            Process.Start(IO.Path.Combine(AppDir, "PrintTeamList.exe"), """" & EventDir & """ """ & ComboBox1.SelectedItem.ec.key & """")
         Else
             '一括保留
             Me.Cursor = Cursors.WaitCursor

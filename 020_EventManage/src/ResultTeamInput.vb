@@ -133,7 +133,7 @@ Public Class ResultTeamInput
             ' file.
             sw.Close()
             sw = Nothing
-            Process.Start(AppDir & "\PrintTeamGameList.exe", " """ & ConfigDir & "\PrintList.txt""")
+            Process.Start(IO.Path.Combine(AppDir, "PrintTeamGameList.exe"), " """ & ConfigDir & "\PrintList.txt""")
         Catch ex As Exception
             errMessage = ex
             Common.Log("Write:" & errMessage.Message, "PrintList.txt", _
