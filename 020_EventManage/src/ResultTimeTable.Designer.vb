@@ -665,3 +665,54 @@ Partial Class ResultTimeTable
     End Sub
 
 End Class
+
+Partial Public Class ResultTimeTable
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DataGridView1 As ListDataGridView
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cbDragEdit As System.Windows.Forms.CheckBox
+    Friend WithEvents gbUmpireCheck As System.Windows.Forms.GroupBox
+    Friend WithEvents rbOnlyUmpire As System.Windows.Forms.RadioButton
+    Friend WithEvents rbNoCheck As System.Windows.Forms.RadioButton
+    Friend WithEvents cbAuto As System.Windows.Forms.CheckBox
+    Friend WithEvents cbPrintPossible As System.Windows.Forms.CheckBox
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents tsmiPrintPossible As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiPrint1Game As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiGoway As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiAutoway As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiAutoumpire As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiOrder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiCourt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiUumpireLoserWinner As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiUumpireLoserMain As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiUumpireLoserSub As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiUumpireNothing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents rbUmpireandLinesman As System.Windows.Forms.RadioButton
+    Friend WithEvents tsmiHelpforAuto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiNetwork As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents スコアシート印刷ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents tsmiPlayerList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiDropout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiOnGameQry As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiNameChange As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiPrinterSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiBlankScoreSheet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents tsmiLeagueCourt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiHelpforManipulate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiUnuseCourt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtTerm As EventManage.NumericTextBox
+End Class
