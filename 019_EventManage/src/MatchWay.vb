@@ -477,7 +477,9 @@ Public Class MatchWay
         ' Each block must have at least 2 and at most 10 entries. For example, 25 entries in 3
         ' blocks gives 8 to 9, which passes, while 13 blocks gives 25 \ 13 = 1, which fails.
         ' Because a zero count is refused here, the division in TextBox21_Validated is never by
-        ' zero.
+        ' zero. Mono also validates the box while it is hidden (a tournament-only class), where
+        ' Windows never does.
+        If Not TextBox21.Visible Then Exit Sub
         If TextBox21.Value = 0 OrElse CLng(TextBox1.Text) \ TextBox21.Value < 2 OrElse Math.Ceiling(CLng(TextBox1.Text) / TextBox21.Value) > 10 Then
             e.Cancel = True
             MsgBox("１ブロックの対戦者数が２以上１０以下になるようにしてください", MsgBoxStyle.Exclamation, "エラー")
