@@ -162,8 +162,12 @@ Public Class Menu
 			sw = Nothing
 			If MsgBox(pname & " を作成しました" & vbNewLine & "今すぐ開きますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 				Dim prc As New Process
-				' The shell opener of Linux takes "/" paths only.
+				' The shell opener of Linux takes "/" paths only, and Mono's shell opens no document: there it goes to xdg-open.
 				prc.StartInfo.FileName = (EventDir & "\" & pname).Replace("\"c, IO.Path.DirectorySeparatorChar)
+				If Environment.OSVersion.Platform = PlatformID.Unix Then
+					prc.StartInfo.Arguments = """" & prc.StartInfo.FileName & """"
+					prc.StartInfo.FileName = "xdg-open"
+				End If
 				prc.Start()
 			End If
 		Catch ex As Exception

@@ -3,7 +3,7 @@
 ' "NG" and a reason code, never "OK", so no licence ever comes from it. Reason 0 = the request
 ' lacks a field, 1 = the mail address is not registered (no user is registered here).
 ' Start: mono AuthServer.exe [prefix]   (default http://127.0.0.1:8095/user/, the address that
-' EventManage.exe.config's AuthServer setting names). Ends with Enter or when killed.
+' EventManage.exe.config's AuthServer setting names). Serves until it is ended (killed).
 Imports System.Net
 
 Module AuthServerMain
@@ -13,8 +13,7 @@ Module AuthServerMain
         listener.Start()
         Console.WriteLine("licence server stand-in (always refuses): " & listener.Prefixes.First())
         listener.BeginGetContext(AddressOf Answer, listener)
-        Console.ReadLine()
-        listener.Stop()
+        Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
     Private Sub Answer(ar As IAsyncResult)
