@@ -12,6 +12,11 @@ Public Class UmpireInput
     Private CourtNum() As Integer = {EventClassResult.TimeTableList.MainArenaCourt, EventClassResult.TimeTableList.SubArenaCourt}
     Private acsc As New AutoCompleteStringCollection
     Private onPrinting As Boolean = False
+    ''' <summary>
+    ''' Mono's clipboard carries DataFormats.Text as Latin-1, so there the copies and the paste
+    ''' use UnicodeText.
+    ''' </summary>
+    Private ReadOnly TextFormat As String = If(Type.GetType("Mono.Runtime") Is Nothing, DataFormats.Text, DataFormats.UnicodeText)
 
     Public Sub New()
 
@@ -421,13 +426,13 @@ Public Class UmpireInput
         Clipboard.SetDataObject(d)
         ' Setting the clipboard again with its text only drops the other formats, so the copy
         ' pastes as plain tab-separated text.
-        Clipboard.SetDataObject(Clipboard.GetData(DataFormats.Text))
+        Clipboard.SetDataObject(Clipboard.GetData(TextFormat))
     End Sub
     Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
         If DataGridView2.SelectedCells.Count = 0 Then Exit Sub
 
         Clipboard.SetDataObject(DataGridView2.GetClipboardContent)
-        Clipboard.SetDataObject(Clipboard.GetData(DataFormats.Text))
+        Clipboard.SetDataObject(Clipboard.GetData(TextFormat))
 
     End Sub
     Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem4.Click
@@ -438,7 +443,7 @@ Public Class UmpireInput
         DataGridView2.SelectionMode = DataGridViewSelectionMode.FullColumnSelect
         DataGridView2.Columns(c).Selected = True
         Clipboard.SetDataObject(DataGridView2.GetClipboardContent)
-        Clipboard.SetDataObject(Clipboard.GetData(DataFormats.Text))
+        Clipboard.SetDataObject(Clipboard.GetData(TextFormat))
         DataGridView2.SelectionMode = DataGridViewSelectionMode.CellSelect
     End Sub
 
@@ -447,17 +452,17 @@ Public Class UmpireInput
         DataGridView2.SelectionMode = DataGridViewSelectionMode.FullColumnSelect
         DataGridView2.SelectAll()
         Clipboard.SetDataObject(DataGridView2.GetClipboardContent)
-        Clipboard.SetDataObject(Clipboard.GetData(DataFormats.Text))
+        Clipboard.SetDataObject(Clipboard.GetData(TextFormat))
         DataGridView2.MultiSelect = False
         DataGridView2.SelectionMode = DataGridViewSelectionMode.CellSelect
     End Sub
 
     Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
         Dim d As IDataObject = Clipboard.GetDataObject()
-        If Not d.GetDataPresent(DataFormats.Text) OrElse DataGridView1.SelectedCells.Count = 0 Then Exit Sub
-        Dim s As String = CStr(d.GetData(DataFormats.Text))
+        If d Is Nothing OrElse Not d.GetDataPresent(TextFormat) OrElse DataGridView1.SelectedCells.Count = 0 Then Exit Sub
+        Dim s As String = CStr(d.GetData(TextFormat))
         ' Blank lines are dropped, which shifts every following line up one row.
-        Dim rows() As String = s.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim rows() As String = s.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Dim game As String = CStr(DataGridView1.Rows(0).Cells(DataGridView1.SelectedCells(0).ColumnIndex).Value)
         If rows.Length = 1 Then
             SetCellData(DataGridView1.SelectedCells(0).RowIndex, DataGridView1.SelectedCells(0).ColumnIndex, s)

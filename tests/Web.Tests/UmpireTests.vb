@@ -63,6 +63,26 @@ Public Class UmpireTests
         Assert.True(R.MatchResults("MS-1").printed)
     End Sub
 
+    ''' <summary>
+    ''' 貼付 with nothing copied does nothing; after 全コピー of the opponents of the first slot
+    ''' each player row pastes into its own official row.
+    ''' </summary>
+    <Fact>
+    Public Sub CopiedOpponentsPasteRowByRow()
+        MainEvent()
+        Using f As New UmpireInput
+            f.Show()
+            Dim before As String = R.MatchResults("MS-1").strUmpire(0)
+            Clipboard.Clear()
+            Find(Of Button)(f, "btnPaste").PerformClick()
+            Assert.Equal(before, R.MatchResults("MS-1").strUmpire(0))
+            Find(Of ComboBox)(f, "ComboBox2").SelectedIndex = 0
+            Find(Of DataGridView)(f, "DataGridView2").ContextMenuStrip.Items("ToolStripMenuItem5").PerformClick()
+            Find(Of Button)(f, "btnPaste").PerformClick()
+        End Using
+        Assert.Equal({"山田太郎(A高校)", "", "鈴木一郎(B高校)"}, {R.MatchResults("MS-1").strUmpire(0), R.MatchResults("MS-1").strUmpire(1), R.MatchResults("MS-1").strLinesman(0)})
+    End Sub
+
     Private Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
