@@ -116,9 +116,9 @@ Public Class CourtGroupSet
             If DataGridView1(i, 1).Value Then
                 row.sGroup = DataGridView1(i, 2).Value
                 ' Without a group name or a slot, the slot saves as -1.
-                row.iGroupRow = IIf(row.sGroup = "" OrElse DataGridView1(i, 3).Value Is Nothing, -1, DataGridView1(i, 3).Value)
+                row.iGroupRow = IIf(row.sGroup = "" OrElse CellKey(DataGridView1(i, 3)) Is Nothing, -1, CellKey(DataGridView1(i, 3)))
                 ' Without a slot, the action defaults to True.
-                row.bGroupSet = IIf(row.iGroupRow = -1 OrElse DataGridView1(i, 4).Value Is Nothing, True, DataGridView1(i, 4).Value)
+                row.bGroupSet = IIf(row.iGroupRow = -1 OrElse CellKey(DataGridView1(i, 4)) Is Nothing, True, CellKey(DataGridView1(i, 4)))
             Else
                 row.sGroup = ""
                 row.iGroupRow = -1
@@ -126,6 +126,18 @@ Public Class CourtGroupSet
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The Key of a slot or action cell. Under Mono a choice made in the grid leaves the item's
+    ''' text in the cell ("[1, 00:30]", or "" for none), so the item with that text gives the Key.
+    ''' </summary>
+    Private Function CellKey(ByVal cell As DataGridViewCell) As Object
+        If Not TypeOf cell.Value Is String Then Return cell.Value
+        For Each item As Object In CType(cell, DataGridViewComboBoxCell).Items
+            If item.ToString = cell.Value Then Return item.Key
+        Next
+        Return Nothing
+    End Function
 
     Private Sub CourtGroupSet_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' At least one arena must have been added through AddCourt before the form loads, or
@@ -180,7 +192,7 @@ Public Class CourtGroupSet
             CellReadOnlyChange(DataGridView1(e.ColumnIndex, 2), bEnabled)
             CellReadOnlyChange(DataGridView1(e.ColumnIndex, 3), bEnabled)
             ' The action row also stays locked while no slot is chosen.
-            CellReadOnlyChange(DataGridView1(e.ColumnIndex, 4), bEnabled OrElse DataGridView1(e.ColumnIndex, 3).Value Is Nothing OrElse DataGridView1(e.ColumnIndex, 3).Value = -1)
+            CellReadOnlyChange(DataGridView1(e.ColumnIndex, 4), bEnabled OrElse CellKey(DataGridView1(e.ColumnIndex, 3)) Is Nothing OrElse CellKey(DataGridView1(e.ColumnIndex, 3)) = -1)
         End If
     End Sub
 

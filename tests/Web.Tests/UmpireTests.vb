@@ -83,6 +83,44 @@ Public Class UmpireTests
         Assert.Equal({"山田太郎(A高校)", "", "鈴木一郎(B高校)"}, {R.MatchResults("MS-1").strUmpire(0), R.MatchResults("MS-1").strUmpire(1), R.MatchResults("MS-1").strLinesman(0)})
     End Sub
 
+    ''' <summary>
+    ''' コートグループの設定: a group whose time slot is chosen in the grid is saved when the dialog
+    ''' closes, and the umpire screen comes back.
+    ''' </summary>
+    <Fact>
+    Public Sub CourtGroupChosenInTheGridIsSaved()
+        MainEvent()
+        ' As UmpireSetting's start reads the courts.
+        Dim m As Type = GetType(UmpireInput).Assembly.GetType("EventManage.UmpireSettingMain")
+        For Each a As String In {"メイン", "サブ"}
+            R.ReadConfig(a)
+            m.GetField(If(a = "メイン", "CourtMain", "CourtSub")).SetValue(Nothing, R.GetCourtSetting())
+        Next
+        Using f As New UmpireInput
+            f.Show()
+            Dim t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   Dim o As Form = Application.OpenForms.OfType(Of EventClassResult.CourtGroupSet).FirstOrDefault
+                                   If o Is Nothing Then Exit Sub
+                                   t.Stop()
+                                   Dim g As DataGridView = Find(Of DataGridView)(o, "DataGridView1")
+                                   g(0, 1).Value = True
+                                   g(0, 2).Value = "A"
+                                   g.CurrentCell = g(0, 3)
+                                   g.BeginEdit(False)
+                                   CType(g.EditingControl, ComboBox).SelectedIndex = 2
+                                   g.EndEdit()
+                                   o.Close()
+                               End Sub
+            t.Start()
+            Find(Of Button)(f, "btnGroup").PerformClick()
+            t.Dispose()
+            Assert.True(f.Visible)
+        End Using
+        R.ReadConfig("メイン")
+        Assert.Equal({"A", "1"}, {R.GetCourtSetting()(0).sGroup, CStr(R.GetCourtSetting()(0).iGroupRow)})
+    End Sub
+
     Private Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
