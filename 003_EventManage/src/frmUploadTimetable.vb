@@ -9,6 +9,9 @@ Public Class frmUploadTimetable
         InitializeComponent()
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
+        ' Mono measures the font below the designer's 6x12 and would shrink the form with it, so
+        ' that pQR no longer holds the 164-pixel code; there the designed sizes are kept.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then Me.AutoScaleMode = AutoScaleMode.None
         Common.SetControlFont(Me, Nothing)
         ' Right-aligns these AutoSize buttons with txtMemo's right edge.
         btOpenURL.Left = Me.txtMemo.Right - btOpenURL.Width

@@ -30,6 +30,8 @@ Public Class UploadTests
         Assert.Equal("インターネットに接続できません", R.Message)
         Using f As New frmUploadTimetable
             Assert.Equal(New Size(164, 164), Find(Of PictureBox)(f, "pbQR").Image.Size)
+            ' The whole code shows: its box is not shrunk below it.
+            Assert.Equal(New Size(164, 164), Find(Of PictureBox)(f, "pbQR").ClientSize)
         End Using
     End Sub
 
