@@ -75,6 +75,9 @@ Public Class LeagueListViewPanel
         ' The designer's placeholder item is measured here, so this must run before Items.Clear
         ' below.
         Dim rec As Rectangle = PanelListView.Items(0).Bounds
+        ' Mono anchors the list to the scrolled area, which the list itself keeps tall, so it
+        ' would never shrink with the panel below and the first click would scroll the panel.
+        If System.Type.GetType("Mono.Runtime") IsNot Nothing Then Me.AutoScroll = False
         PanelListView.Top = btnCheck.Height + 1
         ' Sets the height to n rows plus the list border plus the button strip, so all rows fit
         ' without scrolling (Scrollable is off). With the control still at Top 0, rec.Bottom is
