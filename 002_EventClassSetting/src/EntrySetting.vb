@@ -16,6 +16,20 @@ Public Module SettingCommon
     ''' before it places anything.
     ''' </summary>
     Public OriginalForm As String = ""
+
+    ''' <summary>
+    ''' A copy of a list item for another list. Mono's Clone leaves the copy's sub-items owned by
+    ''' the original item, so a list draws them at the original's row: there they go to a new item.
+    ''' </summary>
+    Public Function CloneItem(ByVal lvi As ListViewItem) As ListViewItem
+        Dim c As ListViewItem = CType(lvi.Clone(), ListViewItem)
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return c
+        Dim m As New ListViewItem(c.SubItems.Cast(Of ListViewItem.ListViewSubItem).ToArray(), -1)
+        m.Tag = c.Tag
+        m.ToolTipText = c.ToolTipText
+        m.UseItemStyleForSubItems = c.UseItemStyleForSubItems
+        Return m
+    End Function
 End Module
 
 Public Class LeagueList
@@ -260,7 +274,7 @@ Public Class LeagueList
         ' placed in their given order with no team or partner balancing.
         If MatchSettingChecked OrElse strClassName.Contains("-@") Then   ''マッチモードなら最低数のリストにセットする
             For Each lvi As ListViewItem In lvic
-                AddLeastList(CType(lvi.Clone(), ListViewItem))
+                AddLeastList(CloneItem(lvi))
             Next
         Else
             Dim mit As New EventManage.MemberByTeam(lvic)
@@ -281,7 +295,7 @@ Public Class LeagueList
                     partner2 = sp.GetPartner(lvi.SubItems(2).Text)
                 End If
 
-                SetVacantPos(CType(lvi.Clone(), ListViewItem), partner, partner2)
+                SetVacantPos(CloneItem(lvi), partner, partner2)
                 lvi = mit.GetNextMember()
             Loop
 
@@ -328,7 +342,7 @@ Public Class LeagueList
         Else
             ' If every block is full or holds a partner, the partner rule is dropped and the
             ' least-filled rule applies instead.
-            AddLeastList(CType(lvi.Clone(), ListViewItem))
+            AddLeastList(CloneItem(lvi))
         End If
     End Sub
 
@@ -390,10 +404,10 @@ Public Class MemberListView
 
         If ll IsNot Nothing Then
             ' A clone is placed because the selected item is removed from this list right after.
-            ll.AddLeastList(CType(SelectedItems(0).Clone(), ListViewItem))
+            ll.AddLeastList(CloneItem(SelectedItems(0)))
             SelectedItems(0).Remove()
         ElseIf tpc IsNot Nothing Then
-            tpc.SetSingleContent(CType(SelectedItems(0).Clone(), ListViewItem))
+            tpc.SetSingleContent(CloneItem(SelectedItems(0)))
             SelectedItems(0).Remove()
         End If
         Me.Width = w
@@ -407,9 +421,9 @@ Public Class MemberListView
             Dim client As Point = Me.PointToClient(New Point(e.X, e.Y))
             Dim hoverLvi As ListViewItem = Me.GetItemAt(client.X, client.Y)
             If hoverLvi Is Nothing Then
-                AddMember(-1, CType(lvi.Clone(), ListViewItem))
+                AddMember(-1, CloneItem(lvi))
             Else
-                AddMember(hoverLvi.Index, CType(lvi.Clone(), ListViewItem))
+                AddMember(hoverLvi.Index, CloneItem(lvi))
             End If
         End If
     End Sub

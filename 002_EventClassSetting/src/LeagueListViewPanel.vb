@@ -96,7 +96,7 @@ Public Class LeagueListViewPanel
 
     Private Sub PanelListView_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelListView.DoubleClick
         Try
-            mlv.AddMember(-1, PanelListView.SelectedItems(0).Clone)
+            mlv.AddMember(-1, CloneItem(PanelListView.SelectedItems(0)))
             PanelListView.SelectedItems(0).Remove()
         Catch ex As Exception
             Dim st As String = ""
@@ -115,7 +115,7 @@ Public Class LeagueListViewPanel
     Friend Sub Clear()
         ' A copy is walked (as .NET's enumerator does itself); Mono's skips items removed meanwhile.
         For Each lvi As ListViewItem In PanelListView.Items.Cast(Of ListViewItem).ToArray()
-            mlv.AddMember(-1, lvi.Clone)
+            mlv.AddMember(-1, CloneItem(lvi))
             PanelListView.Items.Remove(lvi)
         Next
         If btnCheck.Tag IsNot Nothing AndAlso Not CType(btnCheck.Tag, LeagueCheck).IsDisposed Then
@@ -132,9 +132,9 @@ Public Class LeagueListViewPanel
                 Dim p As Point = PanelListView.PointToClient(New Point(e.X, e.Y))
                 Dim dropLVI As ListViewItem = PanelListView.GetItemAt(p.X, p.Y)
                 If dropLVI Is Nothing Then
-                    PanelListView.Items.Add(lvi.Clone)
+                    PanelListView.Items.Add(CloneItem(lvi))
                 Else
-                    PanelListView.Items.Insert(dropLVI.Index, lvi.Clone)
+                    PanelListView.Items.Insert(dropLVI.Index, CloneItem(lvi))
                 End If
                 ll.ListViewSizeChange(Me)
             End If

@@ -48,7 +48,7 @@ Public Class TornamentPanel
                     Else
                         CType(Me.Parent.Controls(item.Name), TornamentTextBox).Tag = Nothing
                     End If
-                    Me.Tag = item.Clone()
+                    Me.Tag = CloneItem(item)
                     Exit Sub
                 End If
                 ' Only items from the list named "lvMember" are accepted.
@@ -58,7 +58,7 @@ Public Class TornamentPanel
                         ' index.
                         mlv.AddMember(item.Index, CType(Me.Tag, ListViewItem))
                     End If
-                    Me.Tag = item.Clone()
+                    Me.Tag = CloneItem(item)
                 End If
             End If
         End Sub

@@ -366,7 +366,7 @@ Public Class TornamentPanelControl
 
             Dim lvi As ListViewItem = mbt.GetNextMember()
             While lvi IsNot Nothing
-                s.SetVacantPos(lvi.Clone)
+                s.SetVacantPos(CloneItem(lvi))
                 lvi = mbt.GetNextMember()
             End While
 
