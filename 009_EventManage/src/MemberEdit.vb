@@ -84,8 +84,39 @@ Public Class MemberEdit
         If e.FormattedValue.ToString.Contains(")") OrElse e.FormattedValue.ToString.Contains("(") Then
             MsgBox("「(」と「)」は使用できません", MsgBoxStyle.Exclamation, "入力エラー")
             e.Cancel = True
+            Exit Sub
         End If
+        ' A change of a stored entrant is checked by the rules that an added one passes.
+        Dim rw As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
+        If Not IsNumeric(rw.Tag) OrElse e.ColumnIndex > 5 OrElse e.FormattedValue.ToString = Convert.ToString(rw.Cells(e.ColumnIndex).Value) Then Exit Sub
+        Dim cells(5) As String
+        For ic As Integer = 0 To 5
+            cells(ic) = Convert.ToString(IIf(ic = e.ColumnIndex, e.FormattedValue, rw.Cells(ic).Value))
+        Next
+        If RowEntrant(cells) Is Nothing Then e.Cancel = True
     End Sub
+
+    ''' <summary>
+    ''' The entrant that a row's six cells make, or Nothing when a name of the class's persons is
+    ''' empty or the class already holds the same entrant (the reason is shown).
+    ''' </summary>
+    Private Function RowEntrant(ByVal cells() As String) As Entrant
+        Dim Evt As EventClass = DirectCast(ComboBox1.SelectedItem, EventClass)
+        ' Singles take one person, doubles two, each with a name.
+        Dim EnTry As New Entrant(0)
+        For pos As Integer = 0 To CInt(IIf(Evt.type = 2, 1, 0))
+            If cells(pos * 3) = "" Then
+                MsgBox("名前を入力して下さい", MsgBoxStyle.Exclamation, "エラー")
+                Return Nothing
+            End If
+            EnTry.Add(cells(pos * 3), cells(pos * 3 + 1), cells(pos * 3 + 2))
+        Next
+        If Not Evt.CheckMember(MemberEditMain.Entrants, EnTry) Then
+            MsgBox("すでに登録されています", MsgBoxStyle.Exclamation, "エラー")
+            Return Nothing
+        End If
+        Return EnTry
+    End Function
 
     Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
         '列ヘッダークリック
@@ -131,19 +162,8 @@ Public Class MemberEdit
                 Exit Sub
             End If
         Next
-        ' Singles take one person, doubles two, each with a name.
-        Dim EnTry As New Entrant(0)
-        For pos As Integer = 0 To CInt(IIf(Evt.type = 2, 1, 0))
-            If cells(pos * 3) = "" Then
-                MsgBox("名前を入力して下さい", MsgBoxStyle.Exclamation, "エラー")
-                Exit Sub
-            End If
-            EnTry.Add(cells(pos * 3), cells(pos * 3 + 1), cells(pos * 3 + 2))
-        Next
-        If Not Evt.CheckMember(MemberEditMain.Entrants, EnTry) Then
-            MsgBox("すでに登録されています", MsgBoxStyle.Exclamation, "エラー")
-            Exit Sub
-        End If
+        Dim EnTry As Entrant = RowEntrant(cells)
+        If EnTry Is Nothing Then Exit Sub
         ' The new number turns the add row into a stored row, and a new add row follows.
         rc(e.RowIndex).Tag = MemberEditMain.Entrants.Add(EnTry)
         Evt.AddMember(CLng(rc(e.RowIndex).Tag))
