@@ -140,6 +140,8 @@ Public Class MemberTeamEdit
         DataGridView1.Rows(rwCnt).Cells(2).Tag = ""
         DataGridView1.Rows(rwCnt).Cells(3).ToolTipText = "クリックもしくはTabボタンでカーソルをあわせてSpaceボタンで追加"
         rwCnt = 0
+        ' Mono sizes the columns to their cells only after this, so they are sized here first.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then DataGridView1.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
         For Each col As DataGridViewColumn In DataGridView1.Columns
             rwCnt += col.Width
         Next
@@ -236,6 +238,7 @@ Public Class MemberTeamEdit
         End Select
         ' Paste resizes once per row in CellContentClick instead.
         If Not onPaste Then
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then DataGridView1.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
             For Each col As DataGridViewColumn In DataGridView1.Columns
                 tmp += col.Width
             Next
@@ -298,6 +301,7 @@ Public Class MemberTeamEdit
         ListView1.SelectedItems(0).SubItems(1).Text = EnTry.Count.ToString
 
         tmp = 0
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then DataGridView1.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
         For Each col As DataGridViewColumn In DataGridView1.Columns
             tmp += col.Width
         Next
