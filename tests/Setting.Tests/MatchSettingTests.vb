@@ -97,6 +97,28 @@ Public Class MatchSettingTests
     End Sub
 
     <Fact>
+    Public Sub AutoDrawnBlocksShowWholeWithEachRowsOwnTeam()
+        MakeEvent()
+        SettingCommon.OriginalForm = "MatchSetting"
+        Dim f As MatchSetting = OpenSetting("WS")
+        Click(f, "Button3")
+        Dim panel As LeagueListViewPanel = f.Controls.Find("LeagueListViewPanel", True).OfType(Of LeagueListViewPanel).First
+        Dim lv As ListView = panel.Controls.Find("PanelListView", True)(0)
+        ' The list ends inside its panel, so a click does not scroll the block.
+        Assert.InRange(lv.Bottom, 0, panel.ClientSize.Height)
+        ' A row sent back by a double-click draws its team in its own row, as the placed rows do.
+        lv.Items(1).Selected = True
+        lv.GetType.GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty})
+        Application.DoEvents()
+        Dim lvm As MemberListView = f.Controls.OfType(Of MemberListView).First
+        For Each lvi As ListViewItem In lv.Items.Cast(Of ListViewItem).Concat(lvm.Items.Cast(Of ListViewItem))
+            Assert.Equal(lvi.Bounds.Y, lvi.SubItems(1).Bounds.Y)
+            Assert.Equal(SettingCommon.Entrants(CLng(lvi.Tag)).team1, lvi.SubItems(1).Text)
+        Next
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub FormatChangeIsWrittenToEventClassCfg()
         MakeEvent()
         Dim f As New MatchWay("WS")
