@@ -105,6 +105,27 @@ Public Class MemberEditTests
     End Sub
 
     <Fact>
+    Public Sub ChangedEntrantIsCheckedAsAnAddedOne()
+        ' Row 1 differs from 山田 only in its team.
+        Dim dir As String = NewEvent(ENTRANTS & "3,山田太郎,やまだたろう,B高校" & NL, SINGLES.Replace("1," & NL, "1,3," & NL))
+        LoadEvent(dir, GetType(MemberEdit), "MemberEditMain")
+        Using f As New MemberEdit, t As New Timer With {.Interval = 300, .Enabled = True}
+            ' The timer answers the message boxes that tell why a change is refused.
+            AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(m) m.Modal).ToList.ForEach(Sub(m) m.Close())
+            f.Show()
+            Dim refused = Function(col As Integer, value As String) As Boolean
+                              Dim e As DataGridViewCellValidatingEventArgs = Activator.CreateInstance(GetType(DataGridViewCellValidatingEventArgs), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Object() {col, 1, value}, Nothing)
+                              Handler(f, "DataGridView1_CellValidating", e)
+                              Return e.Cancel
+                          End Function
+            Assert.True(refused(0, ""))
+            Assert.True(refused(2, "A高校")) ' 山田 again
+            Assert.False(refused(2, "C高校"))
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MemberEditExitsWithOneForTeamOnlyEvents()
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MemberEdit.exe")
         Dim run = Function(args As String) As Integer
@@ -138,5 +159,22 @@ Public Class MemberEditTests
         Dim t As Entrant = w.Item1(w.Item2("T").Member(0))
         Assert.Equal("東京クラブ", t.TeamName)
         Assert.Equal({"選手一", "せんしゅいち", "M"}, t(1))
+    End Sub
+
+    <Fact>
+    Public Sub TeamWindowShowsTheWholeGrid()
+        Dim dir As String = NewEvent("Team=東京クラブ,1" & NL & "1,選手一,せんしゅいち,M" & NL, TEAM.Replace(NL & NL, NL & "1," & NL))
+        LoadEvent(dir, GetType(MemberTeamEdit), "MemberTeamEditMain")
+        Using f As New MemberTeamEdit
+            f.Show()
+            CType(Member(f, "ListView1"), ListView).Items(0).Selected = True
+            ' A longer name typed into the add row widens its column.
+            Dim grid As DataGridView = Member(f, "DataGridView1")
+            grid.Rows(1).Cells(0).Value = "とても長い名前の選手二"
+            ' Once the columns are sized to their cells (Mono does so when it paints them), they fit.
+            grid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
+            Assert.InRange(grid.Columns.Cast(Of DataGridViewColumn).Sum(Function(c) c.Width), 0, grid.ClientSize.Width)
+            f.Close()
+        End Using
     End Sub
 End Class
