@@ -75,6 +75,9 @@ Public Class LeagueListViewPanel
         ' The designer's placeholder item is measured here, so this must run before Items.Clear
         ' below.
         Dim rec As Rectangle = PanelListView.Items(0).Bounds
+        ' Mono anchors the list to the scrolled area, which the list itself keeps tall, so it
+        ' would never shrink with the panel below and the first click would scroll the panel.
+        If System.Type.GetType("Mono.Runtime") IsNot Nothing Then Me.AutoScroll = False
         PanelListView.Top = btnCheck.Height + 1
         ' Sets the height to n rows plus the list border plus the button strip, so all rows fit
         ' without scrolling (Scrollable is off). With the control still at Top 0, rec.Bottom is
@@ -93,7 +96,7 @@ Public Class LeagueListViewPanel
 
     Private Sub PanelListView_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelListView.DoubleClick
         Try
-            mlv.AddMember(-1, PanelListView.SelectedItems(0).Clone)
+            mlv.AddMember(-1, CloneItem(PanelListView.SelectedItems(0)))
             PanelListView.SelectedItems(0).Remove()
         Catch ex As Exception
             Dim st As String = ""
@@ -112,7 +115,7 @@ Public Class LeagueListViewPanel
     Friend Sub Clear()
         ' A copy is walked (as .NET's enumerator does itself); Mono's skips items removed meanwhile.
         For Each lvi As ListViewItem In PanelListView.Items.Cast(Of ListViewItem).ToArray()
-            mlv.AddMember(-1, lvi.Clone)
+            mlv.AddMember(-1, CloneItem(lvi))
             PanelListView.Items.Remove(lvi)
         Next
         If btnCheck.Tag IsNot Nothing AndAlso Not CType(btnCheck.Tag, LeagueCheck).IsDisposed Then
@@ -129,9 +132,9 @@ Public Class LeagueListViewPanel
                 Dim p As Point = PanelListView.PointToClient(New Point(e.X, e.Y))
                 Dim dropLVI As ListViewItem = PanelListView.GetItemAt(p.X, p.Y)
                 If dropLVI Is Nothing Then
-                    PanelListView.Items.Add(lvi.Clone)
+                    PanelListView.Items.Add(CloneItem(lvi))
                 Else
-                    PanelListView.Items.Insert(dropLVI.Index, lvi.Clone)
+                    PanelListView.Items.Insert(dropLVI.Index, CloneItem(lvi))
                 End If
                 ll.ListViewSizeChange(Me)
             End If
