@@ -278,8 +278,9 @@ Public Class TeamResultDetail
 
     Private Sub txtTime_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtStart.KeyPress, txtEnd.KeyPress
 
-        ' Any non-digit typed is remembered so TextChanged can strip every occurrence of it.
-        If wrong_char = "" AndAlso Not IsNumeric(e.KeyChar) Then
+        ' Any non-digit typed is remembered so TextChanged can strip every occurrence of it. The
+        ' colon is not: TextChanged puts it back after the first two digits itself.
+        If wrong_char = "" AndAlso Not IsNumeric(e.KeyChar) AndAlso e.KeyChar <> ":"c Then
             wrong_char = e.KeyChar
         End If
 
