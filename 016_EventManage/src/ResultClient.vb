@@ -302,6 +302,8 @@ Public Class ResultClient
 #Region " 試合状況変更機能 "
     Private SelCell As DataGridViewCell
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+        ' Mono raises CellClick on the press of any button: a right-click only opens the cell menu.
+        If Control.MouseButtons = MouseButtons.Right Then Exit Sub
         If e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 Then
             Dim cell As DataGridViewTextBoxCellEx = CType(DataGridView1.Item(e.ColumnIndex, e.RowIndex), DataGridViewTextBoxCellEx)
             If cell.Value = "" Then Exit Sub

@@ -385,6 +385,8 @@ Partial Public Class ResultTimeTable
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         If e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Exit Sub
+        ' Mono raises CellClick on the press of any button: a right-click only opens the cell menu.
+        If Control.MouseButtons = Windows.Forms.MouseButtons.Right Then Exit Sub
 
         Dim c As DataGridViewCheckBoxLabelCellEx = DataGridView1.Item(e.ColumnIndex, e.RowIndex)
         If c.Value = "" Then Exit Sub
@@ -1017,6 +1019,14 @@ Partial Public Class ResultTimeTable
         End If
     End Sub
 
+    Private Sub DataGridView1_MouseDown(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseDown
+        ' Mono raises CellMouseDown for the cells alone: a press on a column or row header is handed on here.
+        If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        Dim hti As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)
+        If hti.Type = DataGridViewHitTestType.ColumnHeader OrElse hti.Type = DataGridViewHitTestType.RowHeader Then
+            DataGridView1_CellMouseDown(sender, New DataGridViewCellMouseEventArgs(hti.ColumnIndex, hti.RowIndex, e.X, e.Y, e))
+        End If
+    End Sub
 
     Private Sub tsmiPrintPossible_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiPrintPossible.Click
         If MsgBox("試合可能なスコアシートを印刷しますか？", MsgBoxStyle.OkCancel, "確認") = MsgBoxResult.Cancel Then
