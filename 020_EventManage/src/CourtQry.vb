@@ -52,7 +52,7 @@ Public Class CourtQry
                 Next
 
             End If
-            DataGridView1.Rows.Add(dgvcc.Index + 1, IIf((dgvcc.OnGame), "試合中", "空き"), OnGameno, dgvcc.LastInputGame, t, dgvcc.LastUpdateDate.ToShortTimeString, dgvcc.AutoMode)
+            DataGridView1.Rows.Add(dgvcc.Index + 1, IIf((dgvcc.OnGame), "試合中", "空き"), OnGameno, dgvcc.LastInputGame, t, dgvcc.LastUpdateDate.ToShortTimeString)
 
         Next
 
