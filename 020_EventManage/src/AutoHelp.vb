@@ -97,6 +97,9 @@ Public Class AutoHelp
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         ' Checked keeps this window above the timetable. Unchecked detaches it.
         Me.Owner = CType(IIf(CheckBox1.Checked, OwnerForm, Nothing), Form)
+        ' Mono moves a shown form whose owner is cleared under its hidden parent window, out of
+        ' sight: the window is made again on the desktop, which stacks the controls the other way round.
+        If Owner Is Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then RecreateHandle() : Button1.BringToFront()
     End Sub
 
     ''' <summary>
@@ -106,7 +109,7 @@ Public Class AutoHelp
     Private Sub AutoHelp_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         AddHandler Owner.VisibleChanged, AddressOf ParentVisibled
         OwnerForm = CType(Me.Owner, ResultTimeTable)
-        Me.Owner = Nothing
+        CheckBox1_CheckedChanged(CheckBox1, e)
     End Sub
 
     ''' <summary>
