@@ -95,4 +95,50 @@ Public Class ResultInputTests
             tt.CloseForm() : ts.CloseForm()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TeamGameTimeTypedWithItsColonIsSaved()
+        ResultEvent.Create()
+        Dim ent As Entrant() = {New Entrant(11), New Entrant(12)}
+        For Each t In ent
+            t.TeamName = "クラブ" & t.no
+            t.Add("選手" & t.no, "センシュ", "M", 1)
+        Next
+        Dim r As New MatchTeamResultDetail With {.Player0 = {1}, .MCPlayer0 = {0}, .Player1 = {1}, .MCPlayer1 = {0}}
+        Dim f As New EventClassResult.TeamResultDetail("男単1", "TM-1 2", 21, 3, 30, "S", r, ent, Nothing, 1)
+        f.Show()
+        Dim tb As TextBox = ResultEvent.Find(Of TextBox)(f, "txtStart")
+        ' Typed as the user does: key down, key press, then the character lands at the caret.
+        For Each c As Char In "09:10"
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tb, {New KeyEventArgs(Keys.None)})
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(c)})
+            tb.SelectedText = c
+        Next
+        ResultEvent.Find(Of Button)(f, "btnInput").PerformClick()
+        Assert.Equal("09:10", r.tmGameStart)
+    End Sub
+
+    <Fact>
+    Public Sub HeaderAndListMenusOfTheTimetableOpen()
+        ResultEvent.Create()
+        Dim tt As New ResultTimeTable("メイン", 2, ResultEvent.NewManage())
+        tt.Show()
+        Try
+            ' A right-click on court 1's header builds the court menu.
+            Dim g As DataGridView = ResultEvent.Find(Of DataGridView)(tt, "DataGridView1")
+            Dim r As Rectangle = g.GetCellDisplayRectangle(0, -1, False)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New MouseEventArgs(MouseButtons.Right, 1, r.X + 5, r.Y + 5, 0)})
+            GetType(ToolStripDropDown).GetMethod("OnOpening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g.ContextMenuStrip, {New ComponentModel.CancelEventArgs()})
+            Assert.Contains("コートグループの設定", g.ContextMenuStrip.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+
+            Dim q As New CourtQry(g)
+            q.Show()
+            Assert.Equal(2, ResultEvent.Find(Of DataGridView)(q, "DataGridView1").RowCount)
+            q.Close()
+            Dim h As New AutoHelp("試合自動進行の説明", 1)
+            Assert.Contains("試合自動進行", ResultEvent.Find(Of Label)(h, "Label1").Text)
+        Finally
+            tt.CloseForm()
+        End Try
+    End Sub
 End Class
