@@ -169,10 +169,12 @@ namespace PrintAward
             // Every layout coordinate, size and offset below is in millimetres.
             e.Graphics.PageUnit = GraphicsUnit.Millimeter;
             // Mono (libgdiplus) places and measures text in points whatever the page unit, so there
-            // a world scale from millimetres to points stands in for the unit.
+            // a world scale from millimetres to points stands in for the unit. The page's Graphics
+            // keeps the transform of the page before, so the scale is set afresh on each page.
             if (Type.GetType("Mono.Runtime") != null)
             {
                 e.Graphics.PageUnit = GraphicsUnit.Point;
+                e.Graphics.ResetTransform();
                 e.Graphics.ScaleTransform(72f / 25.4f, 72f / 25.4f);
             }
             PrintMain.pageTransform = e.Graphics.Transform;
