@@ -27,6 +27,14 @@ Public Module MonoPrint
                        End Using
                        e.Graphics.DrawImage(bmp, New Rectangle(0, 0, pb.Width, pb.Height))
                    End Using
+                   ' 横向きのジョブはページがもう横の大きさなのに CUPS へ landscape が付いて渡り、2 ページ目から
+                   ' 90 度回る。最後のページの後、ジョブの設定を縦にし、文書には横のままの写しを持たせる
+                   If Not e.HasMorePages AndAlso e.PageSettings.Landscape Then
+                       Dim doc As PrintDocument = sender
+                       Dim ps As PageSettings = doc.DefaultPageSettings
+                       doc.DefaultPageSettings = ps.Clone()
+                       ps.Landscape = False
+                   End If
                End Sub
     End Function
 End Module
