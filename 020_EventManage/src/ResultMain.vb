@@ -546,8 +546,9 @@ Module ResultMain
         Dim tat As New Utility.TextAlignmentStyleInfo
         tat.Style = Utility.TextAlignmentStyle.StartAlignment
 
-        ' Oversized text is fitted by scaling g. Rendering hint, pixel offset mode and transform
-        ' changes are left on g afterwards, with the transform reset to identity.
+        ' Oversized text is fitted by scaling g. Rendering hint and pixel offset mode changes are
+        ' left on g afterwards; the transform is put back as it was (a printed page may have its own).
+        Dim tf As Drawing2D.Matrix = g.Transform
         If ms.Width > width OrElse ms.Height > height Then
             g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
             g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.HighQuality
@@ -571,7 +572,7 @@ Module ResultMain
         End If
 
         Utility.DrawJapaneseString(g, str, ft, Color.Black, rc, tat)
-        If ms.Width > width OrElse ms.Height > height Then g.ResetTransform()
+        If ms.Width > width OrElse ms.Height > height Then g.Transform = tf
     End Sub
 
     ''' <summary>
