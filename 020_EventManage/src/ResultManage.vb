@@ -557,8 +557,9 @@ Public Class ResultManage
                 Else
                     pdMatchMake_PrintRsultPage(pdMatchMake, eBMPPrint)
                 End If
-                ' The native image writer does not map "\" in paths (Mono), so the path is joined.
-                bms.Save(IO.Path.Combine(EventDir, pdMatchMake.PrintedPage & ".png"), ImageFormat.Png)
+                ' The native image writer ignores MONO_IOMAP, so a "\" of the event folder (as the
+                ' callers pass it) becomes the system's separator.
+                bms.Save(IO.Path.Combine(EventDir, pdMatchMake.PrintedPage & ".png").Replace("\"c, IO.Path.DirectorySeparatorChar), ImageFormat.Png)
                 grs.Dispose()
                 bms.Dispose()
             Loop While eBMPPrint.HasMorePages
