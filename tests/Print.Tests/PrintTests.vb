@@ -94,15 +94,23 @@ Public Class PrintProgramTests
         Assert.True(Run(pm, Nothing, "CreateAutoTable", txt))
         SetFld(pm, Nothing, "ElravanConfig", Path.Combine(Dir, "Data", "award.cfg"))
         SetFld(pm, Nothing, "CfgVersion", 2)
-        ' Page at 72 dpi (1 pixel = 1 point); the first partner's name line at 40 mm, 117-129 mm.
-        Dim nameArea As New Rectangle(110, 330, 300, 35)
-        Dim p1 = Page(pm, "pd_PrintPage", dpi:=72, area:=nameArea)
-        Assert.True(p1.Item1)
-        Assert.True(p1.Item2 > 20)
+        ' Pages at 72 dpi (1 pixel = 1 point), both on one Graphics as a printer job under Mono gives
+        ' them; the first partner's name line at 40 mm, 117-129 mm.
+        Dim ink As New List(Of Integer)
+        Using bmp As New Bitmap(595, 842), g As Graphics = Graphics.FromImage(bmp)
+            bmp.SetResolution(72, 72)
+            For p As Integer = 1 To 2
+                g.Clear(System.Drawing.Color.White)
+                Dim e As New Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 727, 1079), New Rectangle(0, 0, 827, 1169), New Printing.PageSettings)
+                Run(pm, Nothing, "pd_PrintPage", Nothing, e)
+                Assert.Equal(p = 1, e.HasMorePages)
+                Assert.True(Enumerable.Range(110, 300).Sum(Function(x) Enumerable.Range(330, 35).Count(Function(y) bmp.GetPixel(x, y).R < 128)) > 80)
+                ink.Add(Enumerable.Range(0, 595).Sum(Function(x) Enumerable.Range(0, 842).Count(Function(y) bmp.GetPixel(x, y).R < 128)))
+            Next
+        End Using
         Assert.Equal("選手複１", CType(Fld(pm, Nothing, "dConvTable"), Dictionary(Of String, String))("&選手名複２"))
-        Dim p2 = Page(pm, "pd_PrintPage", dpi:=72, area:=nameArea)
-        Assert.False(p2.Item1)
-        Assert.True(p2.Item2 > 20)
+        ' The partner's page is drawn at the first page's scale: the same texts, so about the same ink.
+        Assert.InRange(ink(1), ink(0) * 9 \ 10, ink(0) * 11 \ 10)
     End Sub
 
     <Fact>
