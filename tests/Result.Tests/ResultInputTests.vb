@@ -47,8 +47,20 @@ Public Class ResultInputTests
     <Fact>
     Public Sub PrintMode3WritesPngPages()
         Dim dir As String = ResultEvent.Create()
+        ' The event folder as the callers (004's web timetable) pass it: data folder & "\" & event.
+        Common.EventDir = Path.GetDirectoryName(dir) & "\" & Path.GetFileName(dir)
         ResultEvent.NewManage().PrintGameContent("3")
         Assert.True(File.Exists(Path.Combine(dir, "1.png")))
+    End Sub
+    <Fact>
+    Public Sub NameFittedIntoItsCellKeepsThePrintedPagesScale()
+        ' Under Mono a printed page is drawn on a Graphics scaled 3 times (001's MonoPrint); a name
+        ' squeezed into its cell must leave that scale to the rest of the pairings page.
+        Using bmp As New System.Drawing.Bitmap(100, 100), g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
+            g.ScaleTransform(3, 3)
+            ResultEvent.Main.GetMethod("DrawJustify").Invoke(Nothing, New Object() {g, "(駅前クラブ)", New System.Drawing.Font("ＭＳ ゴシック", 12), 0F, 0F, 20.0F, 10.0F})
+            Assert.Equal({3.0F, 0F, 0F, 3.0F, 0F, 0F}, g.Transform.Elements)
+        End Using
     End Sub
     <Fact>
     Public Sub LeagueRanksAreConfirmedByTheCheckBox()
