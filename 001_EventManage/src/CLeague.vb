@@ -328,6 +328,7 @@ Public MustInherit Class CLeague
             End With
             g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
             g.PixelOffsetMode = PixelOffsetMode.HighQuality
+            Dim tf As Matrix = g.Transform
             ' The horizontal scale is width / (90% of the measured width). For text 200 wide
             ' in a 150 box: 150 / 180 ≈ 0.833. rf.X is multiplied by 180 / 150 so that after
             ' scaling it lands back at pt.X + 4.
@@ -335,9 +336,9 @@ Public MustInherit Class CLeague
             rf.X = rf.X * (CInt(sf.Width * 0.9) / width)
             rf.Width = sf.Width
             Utility.DrawJapaneseString(g, cnt.Text, ft, cl, rf, taInfo)
-            ' This clears every transform on g, not only the scale set above.
+            ' The page's transform is put back (a printed page may have its own, e.g. 001's MonoPrint).
             ' TextRenderingHint and PixelOffsetMode stay changed for later drawing.
-            g.ResetTransform()
+            g.Transform = tf
         Else
             g.DrawString(cnt.Text, ft, New SolidBrush(cl), pt)
         End If
