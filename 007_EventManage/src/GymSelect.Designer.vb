@@ -89,7 +89,6 @@ Partial Class GymSelect
         '
         'btnOK, btnCancel
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(196, 240)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(80, 28)

@@ -45,7 +45,6 @@ Public Class GymSelect
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         If nudMain.Value < 1 Then
             MessageDialog.ShowDialog("メインアリーナのコート数を指定してください")
-            Me.DialogResult = DialogResult.None
             Exit Sub
         End If
         With TimeTableMain.TimeTableList
@@ -53,5 +52,6 @@ Public Class GymSelect
             .MainArenaCourt = CLng(nudMain.Value)
             .SubArenaCourt = CLng(nudSub.Value)
         End With
+        Me.DialogResult = DialogResult.OK
     End Sub
 End Class

@@ -119,6 +119,40 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
+    Public Sub RefusedCourtCountKeepsTheGymDialogOpen()
+        Assert.True(LoadEvent())
+        Dim shownAfterRefusal As Boolean = False
+        Using g As New GymSelect, t As New Timer With {.Interval = 300}, msg As New Timer With {.Interval = 300}
+            Dim nudMain As NumericUpDown = Member(g, "nudMain")
+            Dim ticks As Integer = 0
+            ' The refusal's message is closed by a second timer: a timer does not tick again while its own Tick waits.
+            AddHandler msg.Tick, Sub()
+                                     msg.Stop()
+                                     Application.OpenForms.Cast(Of Form).First(Function(x) x IsNot g).Close()
+                                 End Sub
+            ' First tick: a court count of 0 is refused. Second tick, after the dialog's own loop has run: corrected.
+            AddHandler t.Tick, Sub()
+                                   t.Stop()
+                                   ticks += 1
+                                   If ticks = 1 Then
+                                       msg.Start()
+                                       nudMain.Value = 0
+                                       CType(Member(g, "btnOK"), Button).PerformClick()
+                                       t.Start()
+                                   Else
+                                       shownAfterRefusal = g.Visible
+                                       nudMain.Value = 3
+                                       CType(Member(g, "btnOK"), Button).PerformClick()
+                                   End If
+                               End Sub
+            t.Start()
+            Assert.Equal(DialogResult.OK, g.ShowDialog())
+        End Using
+        Assert.True(shownAfterRefusal)
+        Assert.Equal(3L, TimeTableList.MainArenaCourt)
+    End Sub
+
+    <Fact>
     Public Sub MissingFinalTournamentPairsAreReportedAsType1()
         Assert.True(LoadEvent())
         SettingCommon.GamePair.Remove("GS", EventClass.PMType.Tornament)
