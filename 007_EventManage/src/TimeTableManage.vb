@@ -128,7 +128,7 @@ Public Class TimeTableManage
 
     ''' <summary>
     ''' 試合をstartの位置から空いているコートに順に置く。前の回戦の試合と同じ時間帯にならないよう
-    ''' CheckCellbyFloorで確かめ、足りなければ行を足す
+    ''' CheckCellbyFloorで(ブロック単位の試合はRoundFreeでも)確かめ、足りなければ行を足す
     ''' </summary>
     Private Function PlaceGames(dg As ListDataGridView, games As List(Of KeyValuePair(Of String, Integer)), start As Integer, auto As Boolean) As Boolean
         Dim cols As Integer = dg.ColumnCount
@@ -145,11 +145,21 @@ Public Class TimeTableManage
                 x = (p - 1) Mod cols
                 y = (p - 1) \ cols
                 If y >= dg.RowCount Then dg.Rows.Add(1)
-                If (courts Is Nothing OrElse courts.Contains(x)) AndAlso CStr(dg(x, y).Value) = "" AndAlso dg.CheckCellbyFloor(x, y, prefix, g.Value, auto) Then Exit Do
+                If (courts Is Nothing OrElse courts.Contains(x)) AndAlso CStr(dg(x, y).Value) = "" AndAlso dg.CheckCellbyFloor(x, y, prefix, g.Value, auto) AndAlso (g.Value > 0 OrElse RoundFree(dg, y, g.Key)) Then Exit Do
                 p += 1
             Loop
             dg(x, y).Tag = g.Value
             dg(x, y).Value = g.Key
+        Next
+        Return True
+    End Function
+
+    ''' <summary>ブロック単位(階層0)の試合：行yに同じブロックの別の回戦の試合が無ければTrue</summary>
+    Private Function RoundFree(dg As ListDataGridView, y As Integer, gameno As String) As Boolean
+        Dim prefix As String = gameno.Substring(0, gameno.LastIndexOf("-"c))
+        For Each c As DataGridViewCell In dg.Rows(y).Cells
+            Dim v As String = CStr(c.Value)
+            If v <> "" AndAlso v.Substring(0, v.LastIndexOf("-"c)) = prefix AndAlso TimeTableMain.MatchResults(v).floor <> TimeTableMain.MatchResults(gameno).floor Then Return False
         Next
         Return True
     End Function

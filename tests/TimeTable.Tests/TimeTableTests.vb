@@ -187,6 +187,24 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
+    Public Sub BlockPlacedByHandTakesOneRowPerRound()
+        Assert.True(LoadEvent())
+        Dim f As New TimeTableManage
+        f.Show()
+        Application.DoEvents()
+        Dim lv As ListView = Member(Panel(f, "WS"), "ListView2")
+        lv.Items(0).Selected = True
+        Panel(f, "WS").SetTimeTable(lv, False)
+        Dim cl As List(Of String) = Cells(f)
+        Dim games = Matches.MatchResultInClass("WS", 0, False).Where(Function(m) m.Key.StartsWith("WS-A-")).ToList()
+        Assert.Equal(6, games.Count)
+        Assert.All(games, Sub(m) Assert.Equal(m.Value.floor - 1, cl.IndexOf(m.Key) \ 6))
+        ' The block keeps its floor 0 in the timetable, which CheckExistedTimeTable reads as a block.
+        Assert.Equal(0, CType(Member(f, "dgvMain"), ListDataGridView).GetCellList(-1)(0).Value)
+        Leave(f)
+    End Sub
+
+    <Fact>
     Public Sub BatchSettingFillsTheTimetableRoundAfterRound()
         Assert.True(LoadEvent())
         Dim f As New TimeTableManage
