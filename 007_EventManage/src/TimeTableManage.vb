@@ -255,7 +255,10 @@ Public Class TimeTableManage
             games = games.OrderBy(Function(g) IIf(TimeTableMain.MatchResults(g.Key).SaveString.Split(","c)(3) = "0" AndAlso TimeTableMain.MatchResults(g.Key).SaveString.Split(","c)(5) = "0", 0, 1)).ToList()
         End If
         PushUndo(st(0))
-        PlaceGames(AutoGrid, games, LastPos(AutoGrid, st(0)) + 1, True)
+        Dim start As Integer = LastPos(AutoGrid, st(0)) + 1
+        ' 予選リーグの順位で決まる試合は、その種目の最後の試合の次の行から置く
+        If start > 1 AndAlso games.Any(Function(g) TimeTableMain.MatchResults(g.Key).SaveString.Split(","c)(3) = "2") Then start = ((start - 2) \ AutoGrid.ColumnCount + 1) * AutoGrid.ColumnCount + 1
+        PlaceGames(AutoGrid, games, start, True)
         lvi.SubItems(0).Tag = ArenaName(AutoGrid)
     End Sub
 

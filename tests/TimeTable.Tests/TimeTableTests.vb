@@ -204,17 +204,23 @@ Public Class TimeTableTests
         Leave(f)
     End Sub
 
-    <Fact>
-    Public Sub BatchSettingFillsTheTimetableRoundAfterRound()
+    ''' <summary>The batch setting of the given classes on the main arena with the dialog's other defaults.</summary>
+    Private Shared Function Batch(kinds As String()) As TimeTableManage
         Assert.True(LoadEvent())
         Dim f As New TimeTableManage
         f.Show()
         Application.DoEvents()
         Dim ac As Form = Activator.CreateInstance(GetType(TimeTableManage).Assembly.GetType("EventManage.AutoCond"), "メインアリーナ")
-        ac.GetType().GetProperty("Kind", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(ac, New List(Of String)({"MS", "WS", "GS"}))
+        ac.GetType().GetProperty("Kind", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(ac, New List(Of String)(kinds))
         Invoke(ac, "btnAll_Click", Nothing, EventArgs.Empty)
         Invoke(ac, "ClickNext", 2)
         Invoke(f, "SetTimeTableBatch", ac)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub BatchSettingFillsTheTimetableRoundAfterRound()
+        Dim f As TimeTableManage = Batch({"MS", "WS", "GS"})
         Dim cl As List(Of String) = Cells(f)
         Assert.Equal(28, cl.Where(Function(k) k <> "").Count)
         For Each cls As String In {"MS", "WS", "GS"}
@@ -227,6 +233,14 @@ Public Class TimeTableTests
         Next
         ' Fixed courts: the four league blocks share the six courts, block WS-A on courts 1 and 5.
         Assert.True(cl.Select(Function(k, i) New KeyValuePair(Of String, Integer)(k, i Mod 6)).Where(Function(p) p.Key.StartsWith("WS-A-")).All(Function(p) p.Value = 0 OrElse p.Value = 4))
+        Leave(f)
+    End Sub
+
+    <Fact>
+    Public Sub BatchSettingPutsTheFinalTournamentAfterTheLeagueGamesThatDecideIt()
+        Dim f As TimeTableManage = Batch({"GS"})
+        Dim cl As List(Of String) = Cells(f)
+        Assert.True(cl.IndexOf("GS-1") \ 6 > Matches.MatchResultInClass("GS", 3, False).Max(Function(p) cl.IndexOf(p.Key) \ 6))
         Leave(f)
     End Sub
 
