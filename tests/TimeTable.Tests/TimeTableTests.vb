@@ -119,6 +119,40 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
+    Public Sub RefusedCourtCountKeepsTheGymDialogOpen()
+        Assert.True(LoadEvent())
+        Dim shownAfterRefusal As Boolean = False
+        Using g As New GymSelect, t As New Timer With {.Interval = 300}, msg As New Timer With {.Interval = 300}
+            Dim nudMain As NumericUpDown = Member(g, "nudMain")
+            Dim ticks As Integer = 0
+            ' The refusal's message is closed by a second timer: a timer does not tick again while its own Tick waits.
+            AddHandler msg.Tick, Sub()
+                                     msg.Stop()
+                                     Application.OpenForms.Cast(Of Form).First(Function(x) x IsNot g).Close()
+                                 End Sub
+            ' First tick: a court count of 0 is refused. Second tick, after the dialog's own loop has run: corrected.
+            AddHandler t.Tick, Sub()
+                                   t.Stop()
+                                   ticks += 1
+                                   If ticks = 1 Then
+                                       msg.Start()
+                                       nudMain.Value = 0
+                                       CType(Member(g, "btnOK"), Button).PerformClick()
+                                       t.Start()
+                                   Else
+                                       shownAfterRefusal = g.Visible
+                                       nudMain.Value = 3
+                                       CType(Member(g, "btnOK"), Button).PerformClick()
+                                   End If
+                               End Sub
+            t.Start()
+            Assert.Equal(DialogResult.OK, g.ShowDialog())
+        End Using
+        Assert.True(shownAfterRefusal)
+        Assert.Equal(3L, TimeTableList.MainArenaCourt)
+    End Sub
+
+    <Fact>
     Public Sub MissingFinalTournamentPairsAreReportedAsType1()
         Assert.True(LoadEvent())
         SettingCommon.GamePair.Remove("GS", EventClass.PMType.Tornament)
@@ -153,16 +187,40 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
-    Public Sub BatchSettingFillsTheTimetableRoundAfterRound()
+    Public Sub BlockPlacedByHandTakesOneRowPerRound()
+        Assert.True(LoadEvent())
+        Dim f As New TimeTableManage
+        f.Show()
+        Application.DoEvents()
+        Dim lv As ListView = Member(Panel(f, "WS"), "ListView2")
+        lv.Items(0).Selected = True
+        Panel(f, "WS").SetTimeTable(lv, False)
+        Dim cl As List(Of String) = Cells(f)
+        Dim games = Matches.MatchResultInClass("WS", 0, False).Where(Function(m) m.Key.StartsWith("WS-A-")).ToList()
+        Assert.Equal(6, games.Count)
+        Assert.All(games, Sub(m) Assert.Equal(m.Value.floor - 1, cl.IndexOf(m.Key) \ 6))
+        ' The block keeps its floor 0 in the timetable, which CheckExistedTimeTable reads as a block.
+        Assert.Equal(0, CType(Member(f, "dgvMain"), ListDataGridView).GetCellList(-1)(0).Value)
+        Leave(f)
+    End Sub
+
+    ''' <summary>The batch setting of the given classes on the main arena with the dialog's other defaults.</summary>
+    Private Shared Function Batch(kinds As String()) As TimeTableManage
         Assert.True(LoadEvent())
         Dim f As New TimeTableManage
         f.Show()
         Application.DoEvents()
         Dim ac As Form = Activator.CreateInstance(GetType(TimeTableManage).Assembly.GetType("EventManage.AutoCond"), "メインアリーナ")
-        ac.GetType().GetProperty("Kind", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(ac, New List(Of String)({"MS", "WS", "GS"}))
+        ac.GetType().GetProperty("Kind", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(ac, New List(Of String)(kinds))
         Invoke(ac, "btnAll_Click", Nothing, EventArgs.Empty)
         Invoke(ac, "ClickNext", 2)
         Invoke(f, "SetTimeTableBatch", ac)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub BatchSettingFillsTheTimetableRoundAfterRound()
+        Dim f As TimeTableManage = Batch({"MS", "WS", "GS"})
         Dim cl As List(Of String) = Cells(f)
         Assert.Equal(28, cl.Where(Function(k) k <> "").Count)
         For Each cls As String In {"MS", "WS", "GS"}
@@ -175,6 +233,14 @@ Public Class TimeTableTests
         Next
         ' Fixed courts: the four league blocks share the six courts, block WS-A on courts 1 and 5.
         Assert.True(cl.Select(Function(k, i) New KeyValuePair(Of String, Integer)(k, i Mod 6)).Where(Function(p) p.Key.StartsWith("WS-A-")).All(Function(p) p.Value = 0 OrElse p.Value = 4))
+        Leave(f)
+    End Sub
+
+    <Fact>
+    Public Sub BatchSettingPutsTheFinalTournamentAfterTheLeagueGamesThatDecideIt()
+        Dim f As TimeTableManage = Batch({"GS"})
+        Dim cl As List(Of String) = Cells(f)
+        Assert.True(cl.IndexOf("GS-1") \ 6 > Matches.MatchResultInClass("GS", 3, False).Max(Function(p) cl.IndexOf(p.Key) \ 6))
         Leave(f)
     End Sub
 
