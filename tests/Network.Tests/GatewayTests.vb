@@ -4,6 +4,8 @@ Imports System.Threading
 Imports EventManage
 Imports Xunit
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The result server (001 RemoteServer) on this machine's own address and a free port, and
 ''' ResultGateway's code as its client in a second AppDomain (each side registers its own remoting
