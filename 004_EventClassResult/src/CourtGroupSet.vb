@@ -128,8 +128,8 @@ Public Class CourtGroupSet
     End Sub
 
     ''' <summary>
-    ''' The Key of a slot or action cell. Under Mono a choice made in the grid leaves the item's
-    ''' text in the cell ("[1, 00:30]", or "" for none), so the item with that text gives the Key.
+    ''' The Key of a slot or action cell. Under Mono a cell that was edited in the grid holds the
+    ''' item's text ("[1, 00:30]", or "" for none), so the item with that text gives the Key.
     ''' </summary>
     Private Function CellKey(ByVal cell As DataGridViewCell) As Object
         If Not TypeOf cell.Value Is String Then Return cell.Value
@@ -217,6 +217,14 @@ Public Class CourtGroupSet
 
     Private Sub DataGridView1_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles DataGridView1.EditingControlShowing
         If DataGridView1.CurrentCellAddress.X >= 0 Then
+            ' Under Mono the chosen item's text is parsed into the type of the value the cell holds
+            ' (an Integer or Boolean Key refuses it), and the list starts with no item chosen. So the
+            ' cell holds its item's text, which CellKey maps back, and the list starts on that item.
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso TypeOf e.Control Is ComboBox Then
+                For Each item As Object In CType(e.Control, ComboBox).Items
+                    If item.Key.Equals(CellKey(DataGridView1.CurrentCell)) Then DataGridView1.CurrentCell.Value = item.ToString : CType(e.Control, ComboBox).SelectedItem = item
+                Next
+            End If
             If DataGridView1.CurrentCellAddress.Y = 3 Then
                 ' Tag holds the column index. The handler is removed again in CellEndEdit so it is
                 ' not attached twice to a reused editing control.

@@ -85,7 +85,8 @@ Public Class UmpireTests
 
     ''' <summary>
     ''' コートグループの設定: a group whose time slot is chosen in the grid is saved when the dialog
-    ''' closes, and the umpire screen comes back.
+    ''' closes, and the umpire screen comes back. Opened again, the saved slot is changed and the
+    ''' action set to 解除する, and both are saved.
     ''' </summary>
     <Fact>
     Public Sub CourtGroupChosenInTheGridIsSaved()
@@ -96,29 +97,43 @@ Public Class UmpireTests
             R.ReadConfig(a)
             m.GetField(If(a = "メイン", "CourtMain", "CourtSub")).SetValue(Nothing, R.GetCourtSetting())
         Next
+        Dim choose = Sub(g As DataGridView, row As Integer, index As Integer)
+                         g.CurrentCell = g(0, row)
+                         g.BeginEdit(False)
+                         CType(g.EditingControl, ComboBox).SelectedIndex = index
+                         g.EndEdit()
+                     End Sub
+        Dim changes As New List(Of Action(Of DataGridView)) From {
+            Sub(g)
+                g(0, 1).Value = True
+                g(0, 2).Value = "A"
+                choose(g, 3, 2)
+            End Sub,
+            Sub(g)
+                choose(g, 3, 1)
+                choose(g, 4, 1)
+            End Sub}
+        Dim saved As New List(Of String)
         Using f As New UmpireInput
             f.Show()
-            Dim t As New Timer With {.Interval = 200}
-            AddHandler t.Tick, Sub()
-                                   Dim o As Form = Application.OpenForms.OfType(Of EventClassResult.CourtGroupSet).FirstOrDefault
-                                   If o Is Nothing Then Exit Sub
-                                   t.Stop()
-                                   Dim g As DataGridView = Find(Of DataGridView)(o, "DataGridView1")
-                                   g(0, 1).Value = True
-                                   g(0, 2).Value = "A"
-                                   g.CurrentCell = g(0, 3)
-                                   g.BeginEdit(False)
-                                   CType(g.EditingControl, ComboBox).SelectedIndex = 2
-                                   g.EndEdit()
-                                   o.Close()
-                               End Sub
-            t.Start()
-            Find(Of Button)(f, "btnGroup").PerformClick()
-            t.Dispose()
-            Assert.True(f.Visible)
+            For Each change As Action(Of DataGridView) In changes
+                Dim t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       Dim o As Form = Application.OpenForms.OfType(Of EventClassResult.CourtGroupSet).FirstOrDefault
+                                       If o Is Nothing Then Exit Sub
+                                       t.Stop()
+                                       change(Find(Of DataGridView)(o, "DataGridView1"))
+                                       o.Close()
+                                   End Sub
+                t.Start()
+                Find(Of Button)(f, "btnGroup").PerformClick()
+                t.Dispose()
+                Assert.True(f.Visible)
+                R.ReadConfig("メイン")
+                saved.Add(String.Join(",", R.GetCourtSetting()(0).sGroup, R.GetCourtSetting()(0).iGroupRow, R.GetCourtSetting()(0).bGroupSet))
+            Next
         End Using
-        R.ReadConfig("メイン")
-        Assert.Equal({"A", "1"}, {R.GetCourtSetting()(0).sGroup, CStr(R.GetCourtSetting()(0).iGroupRow)})
+        Assert.Equal({"A,1,True", "A,0,False"}, saved)
     End Sub
 
     Private Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
