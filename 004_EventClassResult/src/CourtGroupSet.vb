@@ -235,6 +235,16 @@ Public Class CourtGroupSet
         End If
     End Sub
 
+    Private Sub DataGridView1_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataGridView1.CellFormatting
+        ' Under Mono a slot or action cell shows the Key or item's text that it holds, so the
+        ' item's display text is shown instead.
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 AndAlso TypeOf DataGridView1(e.ColumnIndex, e.RowIndex) Is DataGridViewComboBoxCell Then
+            For Each item As Object In CType(DataGridView1(e.ColumnIndex, e.RowIndex), DataGridViewComboBoxCell).Items
+                If item.Key.Equals(CellKey(DataGridView1(e.ColumnIndex, e.RowIndex))) Then e.Value = item.Value
+            Next
+        End If
+    End Sub
+
     Private Sub ComboBox_SelectedIndexChanged(sender As Object, e As EventArgs)
         ' Index 0 is "指定なし": the action is cleared and locked. Otherwise an empty action is
         ' unlocked and defaults to True.
