@@ -85,8 +85,8 @@ Public Class UmpireTests
 
     ''' <summary>
     ''' コートグループの設定: a group whose time slot is chosen in the grid is saved when the dialog
-    ''' closes, and the umpire screen comes back. Opened again, the saved slot is changed and the
-    ''' action set to 解除する, and both are saved.
+    ''' closes, and the umpire screen comes back. Opened again, the saved action shows as 設定する;
+    ''' the saved slot is changed and the action set to 解除する, and both are saved.
     ''' </summary>
     <Fact>
     Public Sub CourtGroupChosenInTheGridIsSaved()
@@ -110,6 +110,7 @@ Public Class UmpireTests
                 choose(g, 3, 2)
             End Sub,
             Sub(g)
+                Assert.Equal("設定する", g(0, 4).FormattedValue)
                 choose(g, 3, 1)
                 choose(g, 4, 1)
             End Sub}
