@@ -139,6 +139,15 @@ Public Class CourtGroupSet
         Return Nothing
     End Function
 
+    ''' <summary>The item whose Key a slot or action cell holds, or Nothing.</summary>
+    Private Function CellItem(ByVal cell As DataGridViewCell) As Object
+        Dim key As Object = CellKey(cell)
+        For Each item As Object In CType(cell, DataGridViewComboBoxCell).Items
+            If item.Key.Equals(key) Then Return item
+        Next
+        Return Nothing
+    End Function
+
     Private Sub CourtGroupSet_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' At least one arena must have been added through AddCourt before the form loads, or
         ' selecting index 0 throws.
@@ -221,9 +230,8 @@ Public Class CourtGroupSet
             ' (an Integer or Boolean Key refuses it), and the list starts with no item chosen. So the
             ' cell holds its item's text, which CellKey maps back, and the list starts on that item.
             If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso TypeOf e.Control Is ComboBox Then
-                For Each item As Object In CType(e.Control, ComboBox).Items
-                    If item.Key.Equals(CellKey(DataGridView1.CurrentCell)) Then DataGridView1.CurrentCell.Value = item.ToString : CType(e.Control, ComboBox).SelectedItem = item
-                Next
+                Dim item As Object = CellItem(DataGridView1.CurrentCell)
+                If item IsNot Nothing Then DataGridView1.CurrentCell.Value = item.ToString : CType(e.Control, ComboBox).SelectedItem = item
             End If
             If DataGridView1.CurrentCellAddress.Y = 3 Then
                 ' Tag holds the column index. The handler is removed again in CellEndEdit so it is
@@ -239,9 +247,8 @@ Public Class CourtGroupSet
         ' Under Mono a slot or action cell shows the Key or item's text that it holds, so the
         ' item's display text is shown instead.
         If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 AndAlso TypeOf DataGridView1(e.ColumnIndex, e.RowIndex) Is DataGridViewComboBoxCell Then
-            For Each item As Object In CType(DataGridView1(e.ColumnIndex, e.RowIndex), DataGridViewComboBoxCell).Items
-                If item.Key.Equals(CellKey(DataGridView1(e.ColumnIndex, e.RowIndex))) Then e.Value = item.Value
-            Next
+            Dim item As Object = CellItem(DataGridView1(e.ColumnIndex, e.RowIndex))
+            If item IsNot Nothing Then e.Value = item.Value
         End If
     End Sub
 
