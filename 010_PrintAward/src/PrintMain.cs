@@ -136,7 +136,7 @@ namespace PrintAward
                 // to it. Otherwise the user picks a printer, and cancelling prints nothing.
                 foreach (string allString in PrinterSettings.InstalledPrinters)
                 {
-                    if (Operators.CompareString(allString, Conversions.ToString(PrintMain.dAutoTable["print"]), false) != 0)
+                    if (!PrintMain.dAutoTable.ContainsKey("print") || Operators.CompareString(allString, Conversions.ToString(PrintMain.dAutoTable["print"]), false) != 0)
                         continue;
                     pd.PrinterSettings.PrinterName = Conversions.ToString(PrintMain.dAutoTable["print"]);
                     pd.Print();
