@@ -241,7 +241,9 @@ Public MustInherit Class CLeague
                     If (c.Tag And ShapePrint.PrintResult) > 0 Then
                         sf = g.MeasureString(c.Text, ft, 300)
                         If blDraw Then
-                            g.DrawString(c.Text, ft, New SolidBrush(c.ForeColor), xy.GetPos(p))
+                            Using br As New SolidBrush(c.ForeColor)
+                                g.DrawString(c.Text, ft, br, xy.GetPos(p))
+                            End Using
                         End If
                     End If
                 Case "ShapeContainer"
@@ -309,8 +311,11 @@ Public MustInherit Class CLeague
                         Dim r As RectangleF = xy.GetRect(Me.RectangleToScreen(CType(c, OvalShape).Bounds))
                         If blDraw Then g.DrawEllipse(p, r)
                 End Select
+                p.Dispose()
             End If
         Next
+        ftTitle.Dispose()
+        ft.Dispose()
         Return s
     End Function
 
@@ -340,7 +345,9 @@ Public MustInherit Class CLeague
             ' TextRenderingHint and PixelOffsetMode stay changed for later drawing.
             g.Transform = tf
         Else
-            g.DrawString(cnt.Text, ft, New SolidBrush(cl), pt)
+            Using br As New SolidBrush(cl)
+                g.DrawString(cnt.Text, ft, br, pt)
+            End Using
         End If
     End Sub
 
@@ -572,7 +579,9 @@ Public MustInherit Class CLeague
                             lbl = New Label With {.Dock = DockStyle.None, .AutoSize = False, .Left = point(0).Right, .Top = Top + BorderWidth, .Height = Height - BorderWidth * 2, .Font = Common.NormalFont, .TextAlign = ContentAlignment.MiddleLeft}
                             ' The main label is sized to fit the sample score string plus 2
                             ' pixels.
-                            lbl.Width = lbl.CreateGraphics().MeasureString("20x－20x", lbl.Font).ToSize().Width + 2
+                            Using gr As Graphics = lbl.CreateGraphics()
+                                lbl.Width = gr.MeasureString("20x－20x", lbl.Font).ToSize().Width + 2
+                            End Using
                             point(1) = New Label With {.Dock = DockStyle.None, .AutoSize = False, .Left = lbl.Right, .Top = CInt(Top + BorderWidth + (Me.ClientSize.Height / 3)), .Width = CInt(Me.ClientSize.Width / 8), .ForeColor = Color.Red, .Height = CInt(Me.ClientSize.Height / 3), .TextAlign = ContentAlignment.MiddleCenter, .Font = New Font(Common.NormalFont.OriginalFontName, Common.NormalFont.Size + 1, FontStyle.Bold)}
                             If Owner IsNot Nothing Then
                                 Owner.Controls.Add(point(0))
