@@ -99,12 +99,12 @@ Public Class EntrantCollection
         Dim result As New List(Of Long)
         For Each mb As KeyValuePair(Of Long, Entrant) In Items
             Dim count As Integer = mb.Value.Count
-            For i As Integer = 1 To count
-                ' Positions are looked up as keys 1 to Count, and blank names are skipped; an
+            For Each p As String() In mb.Value.Values.Values
+                ' Every stored position is checked, and blank names are skipped; an
                 ' empty name or team matches anything.
-                If mb.Value.Values(i)(0) <> "" Then
-                    If name = "" OrElse mb.Value.Values(i)(0) = name Then
-                        If team = "" OrElse mb.Value.Values(i)(2) = team Then
+                If p(0) <> "" Then
+                    If name = "" OrElse p(0) = name Then
+                        If team = "" OrElse p(2) = team Then
                             result.Add(mb.Key)
                             ' Stops at the first matching person, so each entrant number appears
                             ' only once.
@@ -216,7 +216,7 @@ Public Class EntrantCollection
     Public Sub Restore()
         Try
             'バックアップからの復元
-            File.Delete(EventDir + "\" + FileName)
+            If File.Exists(EventDir + "\" + FileName + ".backup") Then File.Delete(EventDir + "\" + FileName)
             File.Copy(EventDir + "\" + FileName + ".backup", EventDir + "\" + FileName)
             ReadConfig()
         Catch
@@ -320,9 +320,9 @@ Public Class Entrant
         For i = 1 To lst.Count
             NameList.Add(i, lst(i - 1))
         Next
-        ' After the loop i is Count+1, so with 3 names the keys become 1 to 3, maxno becomes 4,
-        ' and the next Add without a position gets 5.
-        maxno = i
+        ' With 3 names the keys become 1 to 3, maxno becomes 3,
+        ' and the next Add without a position gets 4.
+        maxno = lst.Count
     End Sub
 
     Sub New(ByVal n As Long)
