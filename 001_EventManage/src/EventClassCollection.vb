@@ -38,7 +38,7 @@ Public Class EventClassCollection
             If Items(i).key = m.key Then
                 Items.Remove(m.key)
                 m.SetKey(NewKey)
-                If i = Items.Count Then
+                If i > Items.Count Then
                     Items.Add(m, NewKey)
                 Else
                     Items.Add(m, NewKey, i)
