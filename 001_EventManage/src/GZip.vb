@@ -471,6 +471,9 @@ Public Class GZip
 
             If CheckCRC(entry.GetCrc(), buf) Then
                 tmpStream.Write(buf, 0, buf.Length)
+            Else
+                Common.Log("データが破損しています" & vbCrLf & entry.Path, "持ち出しファイル読み込み失敗", True)
+                Exit Sub
             End If
 
             tmpStream.Seek(0, SeekOrigin.Begin)
@@ -480,7 +483,12 @@ Public Class GZip
 
             outStream = New FileStream(startPath & "\" & entry.Path, FileMode.Create)
             ReDim buf(entry.Size - 1)
-            inputStream.Read(buf, 0, entry.Size)
+            Dim readTotal As Integer = 0
+            Do While readTotal < entry.Size
+                Dim readLen As Integer = inputStream.Read(buf, readTotal, entry.Size - readTotal)
+                If readLen <= 0 Then Exit Do
+                readTotal += readLen
+            Loop
             outStream.Write(buf, 0, entry.Size)
 
             outStream.Close()
