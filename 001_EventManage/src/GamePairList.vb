@@ -601,9 +601,8 @@ Public Class GamePairList
                 Exit Do
             Catch ex As Exception
                 ' The exceptions thrown above carry no inner exception; they are shown and the
-                ' scan repeats. An exception with an inner exception is logged and ends the league
-                ' check.
-                If ex.InnerException Is Nothing Then
+                ' scan repeats. Any other exception is logged and ends the league check.
+                If ex.InnerException Is Nothing AndAlso ex.GetType Is GetType(Exception) Then
                     MessageDialog.ShowDialog(ex.Message & vbCrLf & "組合せを確認してください")
                     blExists = True
                 Else
@@ -655,7 +654,7 @@ Public Class GamePairList
                 Next
                 Exit Do
             Catch ex As Exception
-                If ex.InnerException Is Nothing Then
+                If ex.InnerException Is Nothing AndAlso ex.GetType Is GetType(Exception) Then
                     MessageDialog.ShowDialog(ex.Message & vbCrLf & "組合せを確認してください")
                     blError = True
                 Else
