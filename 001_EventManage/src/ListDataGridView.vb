@@ -398,13 +398,13 @@ Public Class ListDataGridView
                 fromPos += 1
             End If
             Dim clup As cellpos = CType(CellCollection.Item(ToPos), cellpos)
-            Dim cldn As String = CType(CellCollection.Item(fromPos), cellpos).key
+            Dim cldn As String = If(fromPos > CellCollection.Count, Nothing, CType(CellCollection.Item(fromPos), cellpos).key)
             Dim tmp1 As Integer
             Dim tmp2 As Integer
             CellCollection.Remove(ToPos)
             CellCollection.Add(clup, clup.key, cldn, Nothing)
             tmp1 = IIf(fromPos < ToPos, fromPos, ToPos)
-            tmp2 = IIf(fromPos > ToPos, fromPos, ToPos)
+            tmp2 = IIf(fromPos > ToPos, Math.Min(fromPos, CellCollection.Count), ToPos)
             CellRangeUpdate(tmp1, tmp2)
             ' Unlike CellMove, no cell is reselected here; the selection is only cleared.
             For Each scell As DataGridViewCell In SelectedCells
@@ -478,7 +478,7 @@ Public Class ListDataGridView
                     Return True
                 ElseIf (c.floor <> floor) AndAlso cls = cc Then
                     Return False
-                ElseIf (c.floor <> floor) AndAlso cc.Contains(cls) AndAlso Math.Floor(i / ColumnCount) = y AndAlso Not auto Then
+                ElseIf (c.floor <> floor) AndAlso cc.Contains(cls) AndAlso Math.Floor((i - 1) / ColumnCount) = y AndAlso Not auto Then
                     Return False
                 End If
             Next
@@ -561,6 +561,7 @@ Public Class ListDataGridView
             pdTimeTable.Tag = pos
             pdTimeTable.DrawFont = ft
             dicConvert = dic
+            lstConvert.Clear()
             For Each r As DataGridViewRow In Rows
                 For Each c As DataGridViewCell In r.Cells
                     If c.Value.ToString <> "" AndAlso Not lstConvert.Contains((c.Value.ToString.Split("-")(0))) Then
@@ -631,10 +632,10 @@ Public Class ListDataGridView
                 ' legible after shrinking.
                 sizeMax = PrintDataGridView(g, ft, 0, 0, True, height * 1.3 < size.Height Or width * 1.3 < size.Width)
                 If pos <> AnchorStyles.None Then
-                    If pos = AnchorStyles.Bottom Then
+                    If pos = AnchorStyles.Bottom OrElse pos = AnchorStyles.Top Then
                         ey = sizeMax.Height + 10
                     End If
-                    If pos = AnchorStyles.Right Then
+                    If pos = AnchorStyles.Right OrElse pos = AnchorStyles.Left Then
                         ex = sizeMax.Width + 10
                     End If
                     sizeExample = PrintExample(g, ft, CInt(ex), CInt(ey), True, height * 1.3 < sizeExample.Height Or width * 1.3 < sizeExample.Width, pos, sizeMax)
@@ -722,6 +723,7 @@ Public Class ListDataGridView
 
             End If
 
+            btnFont.Dispose()
             Return New Size(tWidth, tHeight)
 
         Catch ex As Exception
@@ -744,7 +746,7 @@ Public Class ListDataGridView
             sc = sc & ":" & dicConvert.Item(sc)
             cellSize = g.MeasureString(sc, btnFont, 300)
             If pos = AnchorStyles.Left OrElse pos = AnchorStyles.Right Then
-                If beforeXy.Y + cellSize.Height > max.Height Then
+                If beforeXy.Y - y + cellSize.Height > max.Height Then
                     beforeXy.X += bw
                     beforeXy.Y = y
                     bw = cellSize.Width
@@ -752,7 +754,7 @@ Public Class ListDataGridView
             End If
             If pos = AnchorStyles.Bottom OrElse pos = AnchorStyles.Top Then
 
-                If beforeXy.X + cellSize.Width > max.Width Then
+                If beforeXy.X - x + cellSize.Width > max.Width Then
                     beforeXy.Y += cellSize.Height
                     beforeXy.X = x
                 End If
@@ -781,6 +783,7 @@ Public Class ListDataGridView
             ' origin, the size is 0 x 0.
             h = beforeXy.Y + cellSize.Height
         End If
+        btnFont.Dispose()
         Return New Size(w, h)
     End Function
 
