@@ -88,14 +88,15 @@ Public Class ListViewItemComparer
         Dim itemx As ListViewItem = CType(x, ListViewItem)
         Dim itemy As ListViewItem = CType(y, ListViewItem)
 
-        ' The per-column mode is written into _mode, so it persists. Mode then reports it, and a
-        ' column past the array's end uses the mode of the last column compared.
+        ' The per-column mode applies to this comparison only; a column past the array's end
+        ' uses the configured mode.
+        Dim cmpMode As ComparerMode = _mode
         If _columnModes IsNot Nothing AndAlso _columnModes.Length > _column Then
-            _mode = _columnModes(_column)
+            cmpMode = _columnModes(_column)
         End If
 
         '_modeの値で並び替えのタイプ判定
-        Select Case _mode
+        Select Case cmpMode
             ' Culture-sensitive comparison under the current culture.
             Case ComparerMode.String
                 '文字列と見なして比較する
