@@ -89,14 +89,14 @@ Public Class MatchResult
     Public ReadOnly Property lngGameNo() As Long
         Get
             Try
-                ' Block form takes the first character code plus the number after position 2
+                ' Block form takes the first character code plus the number after the dash
                 ' times 1000, so "A-12" gives 65 + 12000 = 12065.
                 If IsNumeric(strGameNo) Then
                     lngGameNo = CLng(strGameNo)
                     Exit Property
                 End If
                 ' 対戦表の場合、戦番は「ブロック名」+「-」+「戦番」（BB-63　など）
-                lngGameNo = Asc(strGameNo.Substring(0, 1)) + CLng(strGameNo.Substring(2)) * 1000
+                lngGameNo = Asc(strGameNo.Substring(0, 1)) + CLng(strGameNo.Substring(strGameNo.IndexOf("-"c) + 1)) * 1000
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             End Try
@@ -110,7 +110,7 @@ Public Class MatchResult
                     Exit Property
                 End If
                 ' 対戦表の場合、戦番は「ブロック名」+「-」+「戦番」（BB-63　など）
-                strLongGameNo = strGameNo.Substring(0, 1) & " ブロック " & strGameNo.Substring(2)
+                strLongGameNo = strGameNo.Substring(0, strGameNo.IndexOf("-"c)) & " ブロック " & strGameNo.Substring(strGameNo.IndexOf("-"c) + 1)
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             End Try
@@ -420,9 +420,9 @@ Public Class MatchTeamResult
             Dim ret2(1) As Integer
             If detail(i).Points IsNot Nothing Then
                 For p As Integer = 0 To detail(i).Points.GetLength(0) - 1
-                    ' This checks the first game on every pass, so a sub-game with no first
+                    ' This stops at the first unset game, so a sub-game with no first
                     ' game adds 0 to both totals.
-                    If detail(i).Points(0) Is Nothing Then Exit For
+                    If detail(i).Points(p) Is Nothing Then Exit For
                     If detail(i).Points(p)(index) < 0 Then
                         ' A retirement gives the other side tgfDetail(i) times
                         ' ceil(Games(i)/2) points, e.g. 2 times tgfDetail(i) for Games(i) of
