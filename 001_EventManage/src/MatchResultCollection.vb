@@ -564,8 +564,8 @@ Public Class MatchResultCollection
 		If blAdd = True AndAlso IsLeagueFinished(c, b) = False Then
 			LeagueDecision.Add(c & "-" & b, value.ToArray)
 		ElseIf blAdd = False AndAlso b = "" Then
-			' An empty block removes every decision whose key starts with the class name.
-			For Each key As String In LeagueDecision.Keys.Where(Function(pred) pred.StartsWith(c)).ToList()
+			' An empty block removes every decision whose key starts with the class name and a dash.
+			For Each key As String In LeagueDecision.Keys.Where(Function(pred) pred.StartsWith(c & "-")).ToList()
 				LeagueDecision.Remove(key)
 			Next
 		ElseIf blAdd = False AndAlso IsLeagueFinished(c, b) = True Then
