@@ -43,6 +43,7 @@ Public Class MessageDialog
         gp.AddRectangle(New Rectangle(0, r, r, frm.Height - w))
         gp.AddRectangle(New Rectangle(frm.Width - r, r, r, frm.Height - w))
         frm.Region = New Region(gp)
+        gp.Dispose()
         frm.Show(Owner)
         ' Lets the form paint before the caller's long work blocks the UI thread. The caller must
         ' Close the returned form.
@@ -76,5 +77,6 @@ Public Class MessageDialog
         frm.Controls.Item(1).Top = frm.Controls.Item(0).Bottom + 5
         ' Modal without an owner; returns once OK is pressed.
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 End Class
