@@ -68,7 +68,7 @@ Public Class MovableMessage
     Private Function SetRadius() As Object
         Dim Round As Integer = 5
         Dim r = CInt(Round * 2)
-        Dim gp = New GraphicsPath()
+        Using gp As New GraphicsPath()
         gp.AddPie(0, 0, r, r, 180, 90)
         gp.AddPie(CInt(Width - r), 0, r, r, 270, 90)
         gp.AddPie(0, CInt(Height - r), r, r, 90, 90)
@@ -79,6 +79,7 @@ Public Class MovableMessage
         gp.AddRectangle(
             New Rectangle(CInt(Width - Round), Round, Round, CInt(Height - r)))
         Return New Region(gp)
+        End Using
     End Function
 
     Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown, lbl.MouseDown
