@@ -86,7 +86,7 @@ Public Class NumericTextBox
 
         '押されたキーが0～9でない時は、イベントをキャンセルする
         'ただしBackSpaceキー等の編集キーの時はイベントキャンセルしない
-        If (e.KeyCode < Keys.D0 OrElse Keys.D9 < e.KeyCode) AndAlso
+        If (e.KeyCode < Keys.D0 OrElse Keys.D9 < e.KeyCode OrElse e.Shift) AndAlso
            (e.KeyValue < Keys.NumPad0 Or e.KeyValue > Keys.NumPad9) AndAlso
            Not New Integer() {Keys.Back,
             Keys.Delete, Keys.Home, Keys.End,
