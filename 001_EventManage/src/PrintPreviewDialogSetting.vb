@@ -73,9 +73,9 @@ Public Class PrintPreviewDialogSetting
 
     Private Sub FormClose(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         '変更後に作成したフォントを解放する
-        If OriginalFont IsNot Nothing AndAlso Not OriginalFont.Equals(CType(Document, CountPrintDocument).DrawFont) Then
-            ' Only a font made by the picker is disposed; a DrawFont equal to OriginalFont belongs
-            ' to the caller.
+        If OriginalFont IsNot Nothing AndAlso OriginalFont IsNot CType(Document, CountPrintDocument).DrawFont Then
+            ' Only a font made by the picker is disposed; a DrawFont that is OriginalFont itself
+            ' belongs to the caller.
             CType(Document, CountPrintDocument).DrawFont.Dispose()
         End If
         ' The document is disposed on every close, so callers must not use it after the dialog.
@@ -108,7 +108,7 @@ Public Class PrintPreviewDialogSetting
     ''' <summary>フォントサイズ変更時</summary>
     Private Sub Combobox_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
         FontSize = CType(CType(sender, ToolStripComboBox).SelectedItem, Single)
-        If Not OriginalFont.Equals(CType(Document, CountPrintDocument).DrawFont) Then
+        If OriginalFont IsNot CType(Document, CountPrintDocument).DrawFont Then
             '前回作成したフォントを解放する
             CType(Document, CountPrintDocument).DrawFont.Dispose()
         End If
