@@ -18,38 +18,46 @@ Public MustInherit Class iRemoteServer(Of T)
         Get
             Dim delg As T
 
-            If NotifyDelegateTable.Contains(Address) Then
-                delg = CType(NotifyDelegateTable.Item(Address).Value(), T)
-            Else
-                delg = Nothing
-            End If
+            SyncLock NotifyDelegateTable
+                If NotifyDelegateTable.Contains(Address) Then
+                    delg = CType(NotifyDelegateTable.Item(Address).Value(), T)
+                Else
+                    delg = Nothing
+                End If
+            End SyncLock
 
             Return delg
         End Get
         Set
-            If NotifyDelegateTable.Contains(Address) Then
-                NotifyDelegateTable.Remove(Address)
-            End If
-            NotifyDelegateTable.Add(New Generic.KeyValuePair(Of String, T)(Address, Value), Address)
+            SyncLock NotifyDelegateTable
+                If NotifyDelegateTable.Contains(Address) Then
+                    NotifyDelegateTable.Remove(Address)
+                End If
+                NotifyDelegateTable.Add(New Generic.KeyValuePair(Of String, T)(Address, Value), Address)
+            End SyncLock
         End Set
     End Property
 
     Public Sub RemoveDelegate(Address As String)
-        If NotifyDelegateTable.Contains(Address) Then
-            NotifyDelegateTable.Remove(Address)
-            RaiseEvent Delegate_Removed(Address)
-        End If
+        SyncLock NotifyDelegateTable
+            If NotifyDelegateTable.Contains(Address) Then
+                NotifyDelegateTable.Remove(Address)
+                RaiseEvent Delegate_Removed(Address)
+            End If
+        End SyncLock
     End Sub
 
     Function GetServerDelegateAbout(Address As String) As T()
         Dim delgt As New List(Of T)
 
-        For Each Item As Object In NotifyDelegateTable
-            Dim kv As Generic.KeyValuePair(Of String, T) = CType(Item, Generic.KeyValuePair(Of String, T))
-            If kv.Key.StartsWith(Address) Then
-                delgt.Add(kv.Value)
-            End If
-        Next
+        SyncLock NotifyDelegateTable
+            For Each Item As Object In NotifyDelegateTable
+                Dim kv As Generic.KeyValuePair(Of String, T) = CType(Item, Generic.KeyValuePair(Of String, T))
+                If kv.Key.StartsWith(Address) Then
+                    delgt.Add(kv.Value)
+                End If
+            Next
+        End SyncLock
 
         Return delgt.ToArray()
     End Function
@@ -160,7 +168,8 @@ Public MustInherit Class clsRemoteServer
                 End Try
             End While
             If Remote.ipv6 Then UdpSv.DropMulticastGroup(Net.IPAddress.Parse(Remote.MulticastID))
-        Catch
+        Catch ex As Exception
+            Common.Log("RemoteServer:UDPListener():" + ex.Message, Me.GetType().Assembly.GetName().Name, False, ex)
         Finally
             If UdpSv IsNot Nothing Then UdpSv.Close()
         End Try
@@ -198,6 +207,7 @@ Public MustInherit Class clsRemoteClient
                     blConnect = Connect()
                 End If
 
+                If blConnect = False Then iPort = CInt(IIf(port = 0, 8070, port))
                 If blConnect = False AndAlso Connect() = False Then
                     Return False
                 End If
@@ -243,7 +253,7 @@ Public MustInherit Class clsRemoteClient
                 Common.ClientLog("Connect Failed: " & ex.Message, "Debug: ", False, Nothing)
             End If
             blCon = False
-            ipHost = Net.IPAddress.Broadcast
+            ipHost = CType(IIf(Remote.ipv6, System.Net.IPAddress.Parse(Remote.MulticastID), Net.IPAddress.Broadcast), System.Net.IPAddress)
             iPort = 8070
         Finally
             UdpCl.Close()
@@ -297,7 +307,7 @@ Public MustInherit Class clsRemoteClient
                 End Select
             End While
         Catch
-            ipHost = Net.IPAddress.Broadcast
+            ipHost = CType(IIf(Remote.ipv6, System.Net.IPAddress.Parse(Remote.MulticastID), Net.IPAddress.Broadcast), System.Net.IPAddress)
             iPort = 8070
             blConnect = False
         End Try
