@@ -45,8 +45,6 @@ Public Class RemoteSettingClient
     Public Overloads Function Open(Optional ByVal port As Integer = 0) As Boolean
         If MyBase.Open(port) Then
             scRemote = New SettingClient
-            Dim objLease As ILease = DirectCast(scRemote.InitializeLifetimeService(), ILease)
-            objLease.Register(New SponsorClass)
             Return True
         Else
             Return False
@@ -109,6 +107,8 @@ Public Class RemoteSettingClient
             If ConnectWord = "" Then Return False
             Dim retry As Integer = 0
             RemotingServices.Marshal(scRemote, scRemote.GetType().Name)
+            Dim objLease As ILease = DirectCast(scRemote.GetLifetimeService(), ILease)
+            objLease.Register(New SponsorClass)
             Dim ci As New ClientInformation
             ci.ConnectWord = ClientUri & "/" & scRemote.GetType().Name
             ci.Type = CType(parm, DataType)
@@ -126,8 +126,11 @@ Public Class RemoteSettingClient
                     ResumeConnect()
                     retry += 1
                     If retry < 5 Then Continue Do
-                    Exit Do
+                    RemotingServices.Disconnect(scRemote)
+                    MsgBox("大会運営システムに接続できません。組み合わせ編集画面が起動しているか確認して再起動してください", MsgBoxStyle.Critical, "エラー")
+                    Return False
                 Catch ex As Exception
+                    RemotingServices.Disconnect(scRemote)
                     MsgBox("大会運営システムに接続できません。組み合わせ編集画面が起動しているか確認して再起動してください", MsgBoxStyle.Critical, "エラー")
                     Return False
                 End Try
