@@ -70,9 +70,11 @@ Public Class ToolStripLabelCombo
             w = Math.Max(w, g.MeasureString(item.EventName, Owner.Font).Width)
         Next
         g.Dispose()
-        ' The box is 20 px wider than the longest name; the drop-down list is exactly that width.
+        ' The box is 20 px wider than the longest name; when there are items, the drop-down list is exactly that width.
         combo.Width = w + 20
-        combo.DropDownWidth = w
+        If w > 0 Then
+            combo.DropDownWidth = w
+        End If
         MyBase.Control.Width = combo.Left + combo.Width
     End Sub
 
