@@ -38,6 +38,7 @@ Public Class LeagueList
     Private ParentPanel As Panel
     Private SettedMember As New Stack(Of Object)
     Private strClassName As String = ""
+    Private Shared rnd As New Random()
 
     Sub New(ByVal t As Long, ByVal classname As String)
         type = t
@@ -107,6 +108,10 @@ Public Class LeagueList
                         llvp = llc
                     End If
                 Next
+            End If
+
+            If llvp Is Nothing Then
+                Exit Do
             End If
 
             ' A full target silently discards the item, but the panel is still scrolled into view
@@ -337,7 +342,7 @@ Public Class LeagueList
             Dim pos As Long
             ' Ties are broken at random. Next is non-negative, so Mod gives an index from 0 to
             ' Count-1; for example, 7 Mod 3 = 1.
-            pos = CLng(New Random().Next Mod minList.Count)
+            pos = CLng(rnd.Next Mod minList.Count)
             minList(CInt(pos)).PanelListView.Items.Add(lvi)
         Else
             ' If every block is full or holds a partner, the partner rule is dropped and the
