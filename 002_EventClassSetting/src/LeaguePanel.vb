@@ -142,7 +142,10 @@ Public Class LeaguePanel : Inherits CLeague
       ItemText(sender.Tag) = txt
     End If
     ' Clearing combo allows clicks and double-clicks again.
-    Controls.Remove(sender) : combo = Nothing
+    Dim cmb As ComboBox = CType(sender, ComboBox)
+    RemoveHandler cmb.DropDownClosed, AddressOf cmbDropDownClosed : RemoveHandler cmb.LostFocus, AddressOf cmbLostFocus
+    RemoveHandler cmb.DrawItem, AddressOf cmbDrawItem
+    Controls.Remove(cmb) : combo = Nothing : BeginInvoke(New MethodInvoker(AddressOf cmb.Dispose))
   End Sub
   Private Sub cmbDrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
     e.DrawBackground()
