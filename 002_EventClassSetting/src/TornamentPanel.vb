@@ -64,7 +64,9 @@ Public Class TornamentPanel
         End Sub
         Private Sub TornamentTextBox_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
             Dim item As ListViewItem = CType(e.Data.GetData(GetType(System.Windows.Forms.ListViewItem)), ListViewItem)
-            If item.ListView Is Nothing Then
+            If item Is Nothing Then
+                e.Effect = DragDropEffects.None
+            ElseIf item.ListView Is Nothing Then
                 ' Slot-to-slot drags report Copy, so the source slot's Enter handler does not
                 ' clear a Tag the drop has already swapped in.
                 e.Effect = DragDropEffects.Copy
