@@ -453,6 +453,7 @@ Public Class TornamentPanelControl
                 vl = GetVacantList(pos1, pos2, lvi.Text, "", st, ed)
             End If
 
+            If vl Is Nothing Then Exit Sub
             Dim rnd As New Random
             ' The slot is chosen at random among all vacancies of the chosen range, so repeated
             ' auto-fills can give different brackets.
@@ -496,15 +497,15 @@ Public Class TornamentPanelControl
             Dim mid As Double = Math.Ceiling((st + ed - 1) / 2)
             Dim a, b, c, d As Long
             If ExistInRange(pos1, st, ed) Then
-                a = IIf(mid <= pos1, st, mid + 1)
-                b = IIf(mid <= pos1, mid, ed)
-                c = IIf(mid <= pos1, mid + 1, st)
-                d = IIf(mid <= pos1, ed, mid)
+                a = IIf(mid < pos1, st, mid + 1)
+                b = IIf(mid < pos1, mid, ed)
+                c = IIf(mid < pos1, mid + 1, st)
+                d = IIf(mid < pos1, ed, mid)
             ElseIf ExistInRange(pos2, st, ed) Then
-                a = IIf(mid <= pos2, st, mid + 1)
-                b = IIf(mid <= pos2, mid, ed)
-                c = IIf(mid <= pos2, mid + 1, st)
-                d = IIf(mid <= pos2, ed, mid)
+                a = IIf(mid < pos2, st, mid + 1)
+                b = IIf(mid < pos2, mid, ed)
+                c = IIf(mid < pos2, mid + 1, st)
+                d = IIf(mid < pos2, ed, mid)
             Else
                 ' With no partner in range, the half with fewer members of team1 goes first. Only
                 ' on a tie is team2 compared, and then a further tie favours the lower half.
@@ -577,11 +578,11 @@ Public Class SetPartner
                 If en.no = n1 Then Continue For
                 If en.name2 = "" Then Continue For
                 If Entrants(n1).name1 <> en.name1 AndAlso Entrants(n1).name1 <> en.name2 AndAlso Not (Entrants(n1).name2 = en.name1 OrElse Entrants(n1).name2 = en.name2) Then Continue For
-                ' Dictionary.Add throws on a name already present; the catch swallows it, so the
-                ' first pairing seen for a name is kept.
+                ' A name already present is not added again, so the first pairing seen for a
+                ' name is kept.
                 Try
-                    partner.Add(en.name1, en.name2)
-                    partner.Add(en.name2, en.name1)
+                    If Not partner.ContainsKey(en.name1) Then partner.Add(en.name1, en.name2)
+                    If Not partner.ContainsKey(en.name2) Then partner.Add(en.name2, en.name1)
                 Catch ex As Exception
                 End Try
 
@@ -590,8 +591,8 @@ Public Class SetPartner
     End Sub
 
     Public Sub AddMember(ByVal n As String, ByVal l As Long)
-        ' Each name can be added once per SetPartner; adding the same name again throws.
-        MemberPos.Add(n, l)
+        ' Adding a name that is already present replaces its recorded position.
+        MemberPos(n) = l
     End Sub
 
     Public Function GetPartnerPos(ByVal n As String) As Long
