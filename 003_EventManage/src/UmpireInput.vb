@@ -250,7 +250,7 @@ Public Class UmpireInput
             With dg
                 .Rows.Clear()
                 .Rows.Add(5)
-                For c As Integer = 0 To dTT(arena)(no).Count - 1
+                For c As Integer = 0 To If(dTT(arena).ContainsKey(no), dTT(arena)(no).Count - 1, 0)
                     .Rows(0).HeaderCell.Value = "試合番号"
                     .Rows(0).ReadOnly = True
                     .Rows(1).HeaderCell.Value = IIf(blfirst, "主審１", "左選手１")
@@ -330,7 +330,7 @@ Public Class UmpireInput
     Private Sub DataGridView_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded, DataGridView2.CellValueNeeded
         Dim bl As Boolean = sender.Name = "DataGridView1"
         Dim no As Integer = CType(IIf(bl, Me.ComboBox1.SelectedItem, Me.ComboBox2.SelectedItem), KeyValuePair(Of Integer, String)).Key
-        If dTT(ComboBox3.SelectedIndex)(no).Count <= e.ColumnIndex Then Exit Sub
+        If Not dTT(ComboBox3.SelectedIndex).ContainsKey(no) OrElse dTT(ComboBox3.SelectedIndex)(no).Count <= e.ColumnIndex Then Exit Sub
         Dim game As String = dTT(ComboBox3.SelectedIndex)(no)(e.ColumnIndex)
         If game = "" Then
             Exit Sub
@@ -465,19 +465,27 @@ Public Class UmpireInput
         Dim rows() As String = s.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Dim game As String = CStr(DataGridView1.Rows(0).Cells(DataGridView1.SelectedCells(0).ColumnIndex).Value)
         If rows.Length = 1 Then
-            SetCellData(DataGridView1.SelectedCells(0).RowIndex, DataGridView1.SelectedCells(0).ColumnIndex, s)
+            SetCellData(DataGridView1.SelectedCells(0).RowIndex, DataGridView1.SelectedCells(0).ColumnIndex, rows(0))
             DataGridView1.InvalidateCell(DataGridView1.SelectedCells(0))
         ElseIf rows.Length > 1 AndAlso Not rows(0).Contains(vbTab) Then
             SetColumnData(DataGridView1.SelectedCells(0).ColumnIndex, rows)
         ElseIf rows.Length > 1 Then
 
-            Dim data(4)() As String
-            For i As Integer = 1 To 4
+            Dim n As Integer = Math.Min(4, rows.Length - 1)
+            Dim data(n)() As String
+            Dim cols As Integer = DataGridView1.ColumnCount
+            For i As Integer = 1 To n
                 data(i) = rows(i).Split(vbTab)
+                cols = Math.Min(cols, data(i).Length)
             Next
 
-            For c As Integer = 0 To DataGridView1.ColumnCount - 1
-                SetColumnData(c, {"", data(1)(c), data(2)(c), data(3)(c), data(4)(c)})
+            For c As Integer = 0 To cols - 1
+                Dim ar(n) As String
+                ar(0) = ""
+                For i As Integer = 1 To n
+                    ar(i) = data(i)(c)
+                Next
+                SetColumnData(c, ar)
             Next
         End If
     End Sub
@@ -582,6 +590,7 @@ Public Class UmpireInput
                 Next
                 sw.Write(vbCrLf & "試合,")
                 For i As Integer = 0 To c - 1
+                    If i + arena * c >= lst.Count Then Exit For
                     sw.Write(lst(i + arena * c).Key & ",")
                 Next
 
@@ -591,14 +600,17 @@ Public Class UmpireInput
                 For libt As Integer = 0 To 1
                     sw.Write(vbCrLf & "審判,")
                     For i As Integer = 0 To c - 1
+                        If i + arena * c >= lst.Count Then Exit For
                         sw.Write(GetName(EventClassResult.MatchResults, lst(i + arena * c).Key, libt, 0, False) & ",")
                     Next
                     sw.Write(vbCrLf & ",")
                     For i As Integer = 0 To c - 1
+                        If i + arena * c >= lst.Count Then Exit For
                         sw.Write(GetName(EventClassResult.MatchResults, lst(i + arena * c).Key, libt, 1, False) & ",")
                     Next
                     sw.Write(vbCrLf & ",")
                     For i As Integer = 0 To c - 1
+                        If i + arena * c >= lst.Count Then Exit For
                         Dim team As String = GetName(EventClassResult.MatchResults, lst(i + arena * c).Key, libt, 0, True)
                         If team <> GetName(EventClassResult.MatchResults, lst(i + arena * c).Key, libt, 1, True) Then
                             If "" <> GetName(EventClassResult.MatchResults, lst(i + arena * c).Key, libt, 1, True) Then
@@ -614,15 +626,17 @@ Public Class UmpireInput
             sw.Close()
             sw = Nothing
 
-            ' The form stays hidden until the program that opened the CSV exits.
+            ' The form stays hidden until the program that opened the CSV exits, when a new process was started.
             If MsgBox(fn & " を作成しました" & vbCrLf & "今すぐ開きますか？", vbYesNo, "確認") = vbYes Then
                 Me.Visible = False
-                Dim p As New Process()
-                p.StartInfo.FileName = EventDir & "\" & fn
-                p.Start()
-                p.WaitForExit()
-                p.Close()
-                Me.Visible = True
+                Try
+                    Dim p As New Process()
+                    p.StartInfo.FileName = EventDir & "\" & fn
+                    If p.Start() Then p.WaitForExit()
+                    p.Close()
+                Finally
+                    Me.Visible = True
+                End Try
             End If
 
         Catch ex As Exception
