@@ -29,11 +29,17 @@ Public Class frmUploadTimetable
 
         ' All three files are written before UploadTimetable is called; memo2 carries the text
         ' with CRLF turned into <br>.
-        MemoWrite(False, "memo1.txt", EventClassResult.EventClassResult.EventName)
-        MemoWrite(False, "memo2.txt", Me.txtMemo.Text.Replace(vbCrLf, "<br>"))
-        ' top=True writes to DataDir rather than the event folder, which is where MemoRead looks
-        ' when the form opens.
-        MemoWrite(True, "UploadMemo.txt", Me.txtMemo.Text)
+        Try
+            MemoWrite(False, "memo1.txt", EventClassResult.EventClassResult.EventName)
+            MemoWrite(False, "memo2.txt", Me.txtMemo.Text.Replace(vbCrLf, "<br>"))
+            ' top=True writes to DataDir rather than the event folder, which is where MemoRead looks
+            ' when the form opens.
+            MemoWrite(True, "UploadMemo.txt", Me.txtMemo.Text)
+        Catch ex As Exception
+            Cursor = Cursors.Default
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "アップロード")
+            Exit Sub
+        End Try
         ' IIf evaluates both branches, so Message is read even when the upload succeeds.
         MsgBox(CStr(IIf(EventClassResult.EventClassResult.UploadTimetable(True), "タイムテーブルと組み合わせをインターネットにアップロードしました", EventClassResult.EventClassResult.Message)), MsgBoxStyle.Information, "アップロード")
         Cursor = Cursors.Default
@@ -82,7 +88,8 @@ Public Class frmUploadTimetable
                     sw.Write(Me.txtMemo.Text)
                 End Using
 
-            Catch
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "保存")
             End Try
         End If
     End Sub
@@ -103,7 +110,8 @@ Public Class frmUploadTimetable
                     Me.txtMemo.Text = sr.ReadToEnd
                 End Using
 
-            Catch
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "呼び出し")
             End Try
         End If
     End Sub
@@ -133,6 +141,7 @@ Public Class frmUploadTimetable
             End Using
 
         Catch
+            Throw
         End Try
     End Sub
 
