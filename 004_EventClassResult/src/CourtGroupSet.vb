@@ -38,7 +38,10 @@ Public Class CourtGroupSet
         ' list even after ComboBox1.SelectedItem has already changed.
         DataGridView1.Tag = ComboBox1.SelectedItem
 
-        Dim MaxSize As Size = DataGridViewCell.MeasureTextPreferredSize(DataGridView1.CreateGraphics, "設定する", DataGridView1.Font, 1000, TextFormatFlags.Default)
+        Dim MaxSize As Size
+        Using g As Graphics = DataGridView1.CreateGraphics
+            MaxSize = DataGridViewCell.MeasureTextPreferredSize(g, "設定する", DataGridView1.Font, 1000, TextFormatFlags.Default)
+        End Using
         For i As Integer = 0 To infoCourt.Count - 1
             Dim col As DataGridViewColumn = DataGridView1.Columns(DataGridView1.Columns.Add(i, ""))
             col.Width = MaxSize.Width + 25
