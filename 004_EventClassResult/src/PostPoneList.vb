@@ -10,7 +10,9 @@ Public Class PostPoneList
         If d.ContainsKey(classname) Then
             For Each kvp As KeyValuePair(Of String, List(Of String)) In d(classname).Items
                 For Each gameno As String In kvp.Value
-                    ppgl.Remove(gameno)
+                    If ppgl.Remove(gameno) Then
+                        RaiseEvent PostPoneGame(gameno, False)
+                    End If
                 Next
             Next
             d(classname).Items.Clear()
