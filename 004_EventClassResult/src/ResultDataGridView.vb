@@ -22,6 +22,7 @@ Public Class DataGridViewCourtColumn
             ' Setting AutoMode goes through the header checkbox; its event writes back to info
             ' only when the checked state actually changes.
             AutoMode = value.bAutoWay
+            HeaderCellTextUpdate()
         End Set
     End Property
     Public ReadOnly Property CourtGroup() As String
@@ -457,6 +458,7 @@ Public Class DataGridViewCheckBoxHeaderCell
             End If
 
             textBrush.Dispose()
+            textFormat.Dispose()
         End If
 
         'paint focus
