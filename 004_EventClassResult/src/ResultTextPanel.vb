@@ -277,8 +277,8 @@ Public Class ResultTextPanel
             End If
         End If
         ' lblLeft.Tag and lblRight.Tag hold the games won by each side. A blank score is
-        ' allowed, but a non-blank, non-numeric score on one side sets the result to 2-0 for
-        ' the other side. After that, later rows are still listed but no longer counted.
+        ' allowed, but a non-blank, non-numeric score on one side gives the other side the games
+        ' needed to win. After that, later rows are still listed but no longer counted.
         Dim errored As Boolean = False
         Me.lblLeft.Tag = 0
         Me.lblRight.Tag = 0
@@ -290,18 +290,18 @@ Public Class ResultTextPanel
                 Me.lbScore.Items.Add(item)
                 If sp(0).Trim <> "" AndAlso Not IsNumeric(sp(0).Trim) Then
                     Me.lblLeft.Tag = 0
-                    Me.lblRight.Tag = 2
+                    Me.lblRight.Tag = CInt(Math.Ceiling(Me.game / 2))
                     errored = True
                 ElseIf sp(1).Trim <> "" AndAlso Not IsNumeric(sp(1).Trim) Then
-                    Me.lblLeft.Tag = 2
+                    Me.lblLeft.Tag = CInt(Math.Ceiling(Me.game / 2))
                     Me.lblRight.Tag = 0
                     errored = True
                 ElseIf Not errored Then
                     ' A tied game counts for neither side.
-                    If sp(0) > sp(1) Then
+                    If Val(sp(0)) > Val(sp(1)) Then
                         Me.lblLeft.Tag += 1
                     End If
-                    If sp(0) < sp(1) Then
+                    If Val(sp(0)) < Val(sp(1)) Then
                         Me.lblRight.Tag += 1
                     End If
                 End If
@@ -541,6 +541,7 @@ Public Class ResultTextPanel
         If rslt = DialogResult.Yes Then
             RaiseEvent NeedNextGame(Me.no, dlg.Top, dlg.Left)
         End If
+        dlg.Dispose()
     End Sub
 
     ''' <summary>
