@@ -86,21 +86,21 @@ Public Class TeamResultDetail
                     ali_item.Tag = -1
                 End If
                 lbScore.Items.Add(ali_item)
-                ' A non-numeric point marks a forfeit. The other side is given 2 sets, and later
-                ' rows are no longer counted.
+                ' A non-numeric point marks a forfeit. The other side is given the sets needed to
+                ' win, and later rows are no longer counted.
                 If p(0).Trim <> "" AndAlso Not IsNumeric(p(0).Trim) Then
                     TextBox6.Tag = 0
-                    TextBox7.Tag = 2
+                    TextBox7.Tag = CInt(Math.Ceiling(sets / 2))
                     dropped = True
                 ElseIf p(1).Trim <> "" AndAlso Not IsNumeric(p(1).Trim) Then
-                    TextBox6.Tag = 2
+                    TextBox6.Tag = CInt(Math.Ceiling(sets / 2))
                     TextBox7.Tag = 0
                     dropped = True
                 ElseIf Not dropped Then
-                    If p(0) > p(1) Then
+                    If Val(p(0)) > Val(p(1)) Then
                         TextBox6.Tag += 1
                     End If
-                    If p(0) < p(1) Then
+                    If Val(p(0)) < Val(p(1)) Then
                         TextBox7.Tag += 1
                     End If
                 End If
