@@ -74,8 +74,6 @@ Public MustInherit Class clsOnGameQry
     ''' <remarks></remarks>
     Private Sub txtPlayer_TextChanged(sender As Object, e As EventArgs) Handles txtPlayer.TextChanged
 
-        If txtPlayer.Text = "" Then Exit Sub
-
         Dim StartIndex As Integer = 0
 
         'reset
@@ -84,6 +82,10 @@ Public MustInherit Class clsOnGameQry
             selectedItem.SubItems(0).BackColor = System.Drawing.SystemColors.Window
         Next
         SelectedItems.Clear()
+        If txtPlayer.Text = "" Then
+            lvQry.ResumeLayout()
+            Exit Sub
+        End If
 
         'select next
         While (0 <= StartIndex And StartIndex < lvQry.Items.Count)
