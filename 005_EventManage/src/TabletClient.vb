@@ -55,7 +55,7 @@ Public Class TabletClient
             'マルチキャストグループから抜ける
             udp.DropMulticastGroup(MultiAddr)
         Catch ex As Exception
-
+            Common.Log(ex.Message, "Gateway:UDPListener", False, ex)
         Finally
             If udp IsNot Nothing Then
                 udp.Close() '閉じないと次はbindできない
@@ -67,13 +67,15 @@ Public Class TabletClient
         Dim MsgLine() As String = message.Split(New String() {vbCrLf}, StringSplitOptions.None)
         Dim court As String = ""
         If Common.setting.Log Then Common.Log("UDP(recv):" & client.Address.ToString & vbCrLf & message, "Gateway:DataReceive", False, Nothing)
-        If dicClient.ContainsValue(client.Address) Then
-            court = dicClient.Where(Function(kvp) kvp.Value.Equals(client.Address)).ElementAtOrDefault(0).Key
-        Else
-            If MsgLine(0) <> "connect" AndAlso MsgLine(0) <> "result" AndAlso MsgLine(0) <> "detail" AndAlso MsgLine(0) <> "timetable" AndAlso MsgLine(0) <> "game" Then
-                Exit Sub
+        SyncLock dicClient
+            If dicClient.ContainsValue(client.Address) Then
+                court = dicClient.Where(Function(kvp) kvp.Value.Equals(client.Address)).ElementAtOrDefault(0).Key
+            Else
+                If MsgLine(0) <> "connect" AndAlso MsgLine(0) <> "result" AndAlso MsgLine(0) <> "detail" AndAlso MsgLine(0) <> "timetable" AndAlso MsgLine(0) <> "game" Then
+                    Exit Sub
+                End If
             End If
-        End If
+        End SyncLock
         Try
             Select Case MsgLine(0)
                 Case "connect"
@@ -84,12 +86,16 @@ Public Class TabletClient
                     Dim lane As Boolean = False
                     If court <> "" Then
                         arm = GatewayMain.ComObj.GetAlarmLevel(court)
-                        dicPort.Remove(client.Address)
-                        dicPort.Add(client.Address, CInt(MsgLine(2)))
+                        SyncLock dicClient
+                            dicPort.Remove(client.Address)
+                            dicPort.Add(client.Address, CInt(MsgLine(2)))
+                        End SyncLock
                     Else
                         RaiseEvent Connect(MsgLine, court, arm, lane)
-                        dicClient.Add(court, client.Address)
-                        dicPort.Add(client.Address, CInt(MsgLine(2)))
+                        SyncLock dicClient
+                            dicClient.Add(court, client.Address)
+                            dicPort.Add(client.Address, CInt(MsgLine(2)))
+                        End SyncLock
                     End If
                     UDPSender({IIf(lane, "passng", "court") & vbCrLf & court & vbCrLf & arm.ToString, court, CStr(court = "0")})
                 Case "end"
@@ -101,8 +107,10 @@ Public Class TabletClient
                     If court <> "" Then
                         RemoveClient(court)
                     End If
-                    dicPort.Add(client.Address, CInt(MsgLine(3)))
-                    dicClient.Add(MsgLine(1), client.Address)
+                    SyncLock dicClient
+                        dicPort.Add(client.Address, CInt(MsgLine(3)))
+                        dicClient.Add(MsgLine(1), client.Address)
+                    End SyncLock
                     Dim gameCancel As Boolean = False
                     RaiseEvent Game(MsgLine, gameCancel)
                     If gameCancel Then
@@ -130,11 +138,13 @@ Public Class TabletClient
                         If MsgLine(2) = "3" Then
                             ipeMemberList = ipe
                         ElseIf MsgLine(2) = "1" OrElse MsgLine(2) = "2" Then
-                            If ipeTimeTable.ContainsKey(client.Address.ToString) Then
-                                ipeTimeTable(client.Address.ToString) = ipe
-                            Else
-                                ipeTimeTable.Add(client.Address.ToString, ipe)
-                            End If
+                            SyncLock ipeTimeTable
+                                If ipeTimeTable.ContainsKey(client.Address.ToString) Then
+                                    ipeTimeTable(client.Address.ToString) = ipe
+                                Else
+                                    ipeTimeTable.Add(client.Address.ToString, ipe)
+                                End If
+                            End SyncLock
                             RaiseEvent TimeTable(MsgLine(2), client.Address.ToString)
                         End If
                     End If
@@ -159,7 +169,10 @@ Public Class TabletClient
             udp = New UdpClient(CType(IIf(Common.setting.IPV6, AddressFamily.InterNetworkV6, AddressFamily.InterNetwork), AddressFamily))
             udp.Client.SendTimeout = 5000
             Dim buf As Byte() = Encoding.UTF8.GetBytes(msg(0))
-            Dim client As New IPEndPoint(dicClient.Item(msg(1)), dicPort.Item(dicClient.Item(msg(1))))
+            Dim client As IPEndPoint
+            SyncLock dicClient
+                client = New IPEndPoint(dicClient.Item(msg(1)), dicPort.Item(dicClient.Item(msg(1))))
+            End SyncLock
             If Common.setting.Log Then Common.Log("UDP(send):" & client.Address.ToString & vbCrLf & msg(0), "Gateway:UDPSender", False, Nothing)
             udp.Send(buf, buf.Length, client)
             If CBool(msg(2)) Then
@@ -184,14 +197,16 @@ Public Class TabletClient
     Private Sub UDPTimeTableSender(ByVal msg() As String)
         Dim udp As UdpClient = Nothing
         Try
-            If msg(1) <> "" AndAlso Not ipeTimeTable.ContainsKey(msg(1)) Then
-                Exit Sub
-            End If
             Dim client As IPEndPoint = ipeMemberList
-            If msg(1) <> "" Then
-                client = ipeTimeTable(msg(1))
-                ipeTimeTable.Remove(msg(1))
-            End If
+            SyncLock ipeTimeTable
+                If msg(1) <> "" AndAlso Not ipeTimeTable.ContainsKey(msg(1)) Then
+                    Exit Sub
+                End If
+                If msg(1) <> "" Then
+                    client = ipeTimeTable(msg(1))
+                    ipeTimeTable.Remove(msg(1))
+                End If
+            End SyncLock
             If Common.setting.Log Then Common.Log("UDP(send):" & client.Address.ToString & ":" & client.Port.ToString, "Gateway:UDPTimeTableSender", False, Nothing)
             udp = New UdpClient(CType(IIf(Common.setting.IPV6, AddressFamily.InterNetworkV6, AddressFamily.InterNetwork), AddressFamily))
             udp.Client.SendTimeout = 5000
@@ -205,12 +220,14 @@ Public Class TabletClient
         End If
     End Sub
     Private Sub RemoveClient(court As String)
-        If dicClient.ContainsKey(court) Then
-            If dicPort.ContainsKey(dicClient(court)) Then
-                dicPort.Remove(dicClient(court))
+        SyncLock dicClient
+            If dicClient.ContainsKey(court) Then
+                If dicPort.ContainsKey(dicClient(court)) Then
+                    dicPort.Remove(dicClient(court))
+                End If
+                dicClient.Remove(court)
             End If
-            dicClient.Remove(court)
-        End If
+        End SyncLock
     End Sub
     Public Sub Close()
         UDPListenerEnd = True
