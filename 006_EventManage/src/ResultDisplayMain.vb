@@ -132,8 +132,8 @@ Module ResultDisplayMain
 
             '元の プロパティ を引き継ぐ
             Try
-                ' If the run cannot be rebuilt, it is left as it was, but the method still reports
-                ' the text as replaced.
+                ' If the run cannot be rebuilt, it is left as it was and the method reports
+                ' the text as not replaced.
                 Dim OrignalRun As Run = para.Elements(Of Run).ElementAtOrDefault(index)
                 Dim NewRun As New Run() With {
                     .RunProperties = CType(OrignalRun.RunProperties.CloneNode(True), RunProperties)
@@ -153,6 +153,7 @@ Module ResultDisplayMain
                 para.ReplaceChild(NewRun, OrignalRun)
             Catch
                 ' 置換できない Run はそのままにする
+                Return False
             End Try
             OriginalText = ReplacedText
             Return True
