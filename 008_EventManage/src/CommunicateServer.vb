@@ -13,6 +13,7 @@ Public Class CommunicateServer
             ' Cancel.
             Me.DialogResult = CType(IIf(ret, DialogResult.OK, DialogResult.Cancel), Windows.Forms.DialogResult)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Me.Close()
     End Sub
