@@ -32,8 +32,8 @@ Friend Class DataGridViewEx
         CurrentCell.ColumnIndex,
         CurrentCell.RowIndex))
       End If
-      ' KeyCode carries no modifiers, so this always tabs forward.
-      Return ProcessTabKey(e.KeyCode)
+      ' KeyData carries the modifiers, so Shift+Enter tabs backward.
+      Return ProcessTabKey(e.KeyData)
     ElseIf e.KeyCode = Keys.Delete Then
       BeginEdit(False)
       If Not EditingControl Is Nothing Then
