@@ -330,6 +330,10 @@ Public Class VoiceControl
                         RaiseEvent Connect(Remote.Address.ToString, ary(2), ary(3), ok)
                         If ok Then
                             bin = Encoding.UTF8.GetBytes("ok " & ChatPort.ToString)
+                        Else
+                            bin = Encoding.UTF8.GetBytes("ng")
+                            RemoteIP = ""
+                            RemotePort = 0
                         End If
                     ElseIf ary(0).ToLower = "connect" Then
                         bin = Encoding.UTF8.GetBytes("ng")
