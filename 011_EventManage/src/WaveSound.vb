@@ -85,6 +85,7 @@ Public Class WaveSound
         If ret Then
             ClientLog("waveInOpen:" & ret, "VoiceChat")
             print(ClassName, "RecordStart", "waveInOpen ret:" & ret)
+            onRecord = 0
             Return (Nothing)
         End If
 
@@ -170,13 +171,15 @@ Public Class WaveSound
     Public Function PlayAddBuffer(ByVal bytes As Byte()) As Object
 
         ' Chunks larger than BufSize are refused because each playback buffer holds BufSize bytes.
-        If onPlay = False OrElse bytes.Length > BufSize Then
+        If onPlay = False OrElse (bytes IsNot Nothing AndAlso bytes.Length > BufSize) Then
             Return (False)
         End If
         print(ClassName, "PlayAddBuffer", " left:" & lstBuffer.Count)
 
         If bytes IsNot Nothing Then
-            lstBuffer.Add(bytes)
+            SyncLock lstBuffer
+                lstBuffer.Add(bytes)
+            End SyncLock
         End If
         Return (True)
     End Function
@@ -185,12 +188,15 @@ Public Class WaveSound
         Static Error_Close As Boolean = False
         Try
             While onPlay
-                ' More than 50 pending chunks counts as a failure. The thread ends and playback
-                ' restarts with the backlog kept, since PlayStop(False) does not clear it.
+                ' More than 50 pending chunks counts as a failure. The backlog is discarded, the
+                ' thread ends and playback restarts.
                 If lstBuffer.Count > 50 Then
                     For i = 0 To BufMaxInd
                         print(ClassName, "PrintWaveOutHeader", "WaveHeader(" & i & "):" & oWaveHeader(i).dwFlags)
                     Next
+                    SyncLock lstBuffer
+                        lstBuffer.Clear()
+                    End SyncLock
                     Throw New Exception("Wave play buffer count > 50")
                 End If
                 If lstBuffer.Count > 0 Then
@@ -198,28 +204,30 @@ Public Class WaveSound
                     For i = 0 To BufMaxInd
                         If (oWaveHeader(i).dwFlags And WHDR_INQUEUE) = 0 Then
                             If lstBuffer.Count > 0 Then
-                                If onPlay = False Then
-                                    Exit While
-                                End If
-                                ' The length is set to the chunk size so a short chunk plays only
-                                ' its own bytes; PlayStop restores BufSize before unpreparing.
-                                oWaveHeader(i).dwBufferLength = lstBuffer(0).Length()
-                                ' ユーザーが作成したバッファーを指定
-                                Marshal.Copy(lstBuffer(0), 0, oWaveHeader(i).lpData, oWaveHeader(i).dwBufferLength)
-
-                                ret = waveOutWrite(hWaveOut, oWaveHeader(i), SIZEOF_WAVEHDR)
-                                print(ClassName, "Play", "waveOutWrite(" & i.ToString & ") ret:" & ret & " left:" & lstBuffer.Count)
-                                '再生に成功した際,lstBufferより先頭のバッファを削除
-                                If ret = 0 Then
-                                    If lstBuffer.Count > 0 Then
-                                        lstBuffer.RemoveAt(0)
+                                SyncLock lstBuffer
+                                    If onPlay = False Then
+                                        Exit While
                                     End If
-                                    ' Only one chunk is written per pass; the loop repeats without
-                                    ' sleeping while chunks remain.
-                                    Exit For
-                                Else
-                                    Throw New Exception("waveOutWrite ret:" & ret)
-                                End If
+                                    ' The length is set to the chunk size so a short chunk plays only
+                                    ' its own bytes; PlayStop restores BufSize before unpreparing.
+                                    oWaveHeader(i).dwBufferLength = lstBuffer(0).Length()
+                                    ' ユーザーが作成したバッファーを指定
+                                    Marshal.Copy(lstBuffer(0), 0, oWaveHeader(i).lpData, oWaveHeader(i).dwBufferLength)
+
+                                    ret = waveOutWrite(hWaveOut, oWaveHeader(i), SIZEOF_WAVEHDR)
+                                    print(ClassName, "Play", "waveOutWrite(" & i.ToString & ") ret:" & ret & " left:" & lstBuffer.Count)
+                                    '再生に成功した際,lstBufferより先頭のバッファを削除
+                                    If ret = 0 Then
+                                        If lstBuffer.Count > 0 Then
+                                            lstBuffer.RemoveAt(0)
+                                        End If
+                                        ' Only one chunk is written per pass; the loop repeats without
+                                        ' sleeping while chunks remain.
+                                        Exit For
+                                    Else
+                                        Throw New Exception("waveOutWrite ret:" & ret)
+                                    End If
+                                End SyncLock
                             End If
                         End If
                     Next i
@@ -252,22 +260,24 @@ Public Class WaveSound
         End If
         onPlay = False
 
-        If blClear Then
-            lstBuffer.Clear()
-        End If
-
-        ret = waveOutReset(hWaveOut)
-        For i = 0 To BufMaxInd
-            If oWaveHeader(i).lpData <> IntPtr.Zero Then
-                oWaveHeader(i).dwBufferLength = BufSize
-                waveOutUnprepareHeader(hWaveOut, oWaveHeader(i), SIZEOF_WAVEHDR)
-                ' A zero lpData marks the header as unprepared; PlayPrepare assigns the pointer
-                ' again.
-                oWaveHeader(i).lpData = 0
+        SyncLock lstBuffer
+            If blClear Then
+                lstBuffer.Clear()
             End If
-        Next i
-        waveOutClose(hWaveOut)
-        hWaveOut = Nothing
+
+            ret = waveOutReset(hWaveOut)
+            For i = 0 To BufMaxInd
+                If oWaveHeader(i).lpData <> IntPtr.Zero Then
+                    oWaveHeader(i).dwBufferLength = BufSize
+                    waveOutUnprepareHeader(hWaveOut, oWaveHeader(i), SIZEOF_WAVEHDR)
+                    ' A zero lpData marks the header as unprepared; PlayPrepare assigns the pointer
+                    ' again.
+                    oWaveHeader(i).lpData = 0
+                End If
+            Next i
+            waveOutClose(hWaveOut)
+            hWaveOut = Nothing
+        End SyncLock
     End Sub
 
     ' 録音中ですか？
@@ -304,7 +314,7 @@ Public Class WaveSound
             If WaveFormat.BitsPerSample = 8 Then
                 ' 8bit mono
                 For i As Integer = 0 To mSize - 1
-                    sum += CDbl(lpData(i)) * lpData(i)
+                    sum += (CDbl(lpData(i)) - 128) * (CDbl(lpData(i)) - 128)
                 Next i
             ElseIf WaveFormat.BitsPerSample = 16 Then
                 ' 16bit mono
@@ -316,7 +326,8 @@ Public Class WaveSound
             End If
 
             ' Example, 16-bit: samples 1000 and -1000 in 4 bytes give a sum of 2,000,000; over 2
-            ' samples the RMS is 1000, and 20*log10(1000) = 60 dB. An all-zero chunk, or a bit
+            ' samples the RMS is 1000, and 20*log10(1000) = 60 dB. A silent chunk (zero at 16 bits,
+            ' 128 at 8 bits), or a bit
             ' depth other than 8 or 16, gives -Infinity, and an empty chunk gives NaN, not an
             ' exception.
             Dim RMS As Double
