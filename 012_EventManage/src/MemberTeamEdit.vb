@@ -52,6 +52,13 @@ Public Class MemberTeamEdit
         ' True when pairings exist for the event. The button then swaps teams instead of adding
         ' them, and the team menu (rename, delete, move) is disabled.
         btnAdd.Tag = MemberTeamEditMain.GamePair.CheckConfig(Evt.key)
+        ' Leave any swap in progress before the team list is rebuilt.
+        If ExchangeMsg IsNot Nothing Then
+            If ExchangeRow >= 0 Then ListView1.Items(ExchangeRow).Checked = False
+            ListView1.CheckBoxes = False
+            ExchangeMsg.Close()
+            ExchangeMsg = Nothing
+        End If
         btnAdd.Text = IIf(btnAdd.Tag, "入替", "追加")
         ContextMenuStrip1.Enabled = Not btnAdd.Tag
         ListView1.Items.Clear()
