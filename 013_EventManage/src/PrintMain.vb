@@ -113,7 +113,7 @@ Module PrintMain
         End If
 
         ' Each page takes at most Div ^ 2 = 9 games from the front of the list.
-        Do While (Game.Count > 0 AndAlso Count <= Div ^ 2)
+        Do While (Game.Count > 0 AndAlso Count <= If(Mode = 1, Div ^ 2, 1))
 
             If Mode = 1 Then
                 Dim Margin As RectangleF = e.MarginBounds
@@ -195,7 +195,7 @@ Module PrintMain
         End If
 
         '個人リスト高さ
-        Dim PlayerHeight As Single = (Margin.Height - Height * 5) \ gd.Point.Count
+        Dim PlayerHeight As Single = (Margin.Height - Height * 5) \ Math.Max(gd.Point.Count, 1)
 
         Dim Top As Single = Margin.Top + Height * 5
         For i As Integer = 0 To gd.Point.Count - 1
