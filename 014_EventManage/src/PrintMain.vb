@@ -138,6 +138,11 @@ Module PrintMain
             End If
         Catch ex As Exception
             Log("Error: " & ex.Message, PathToName(Application.ExecutablePath, True), True, ex)
+            If lstPrint.Count > 0 Then
+                lstPrint.RemoveAt(0)
+            ElseIf lstPrint2.Count > 0 Then
+                lstPrint2.RemoveAt(0)
+            End If
         End Try
         e.Graphics.ResetTransform()
         ' Printing continues while either list still holds teams.
