@@ -144,7 +144,9 @@ Module PrintModule
         e.Graphics.DrawString("ｵｰﾀﾞｰ用紙には氏名と番号を記入して下さい", Common.PrintNormalFont, Brushes.Black, width / 4, y + 5)
         y += height * 1.2
         Dim tmp As Single = DrawLeft(e.Graphics, PrintMain.EventName & "  " & name, _x, y, width, False)
-        e.Graphics.DrawString(entry.TeamName, New System.Drawing.Font(Common.PrintTitleFont, System.Drawing.FontStyle.Bold), Brushes.Black, tmp + 20, y - height * 0.1)
+        Using boldFont As New System.Drawing.Font(Common.PrintTitleFont, System.Drawing.FontStyle.Bold)
+            e.Graphics.DrawString(entry.TeamName, boldFont, Brushes.Black, tmp + 20, y - height * 0.1)
+        End Using
         y += height
         tmp = _x
         For Each member As KeyValuePair(Of Integer, String()) In entry.Values
@@ -212,7 +214,7 @@ Module PrintModule
                     sz = g.MeasureString(tmp2nd, Common.PrintBigFont)
                 End While
                 arr.Add(tmp2nd)
-                str = str.Replace(tmp2nd, "")
+                str = str.Substring(tmp2nd.Length)
             End While
             str = String.Join(vbCrLf, arr.ToArray)
             sz = g.MeasureString(str, Common.PrintBigFont)
