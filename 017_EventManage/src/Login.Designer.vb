@@ -55,6 +55,7 @@ Partial Class Login
         Me.txtPass.Name = "txtPass"
         Me.txtPass.Size = New System.Drawing.Size(184, 19)
         Me.txtPass.TabIndex = 2
+        Me.txtPass.UseSystemPasswordChar = True
         '
         'Label1
         '
