@@ -369,6 +369,17 @@ Public Class ResultTimeTableWeb
                 Next
             Next
         Next
+        For i As Integer = 0 To 1
+            If iPlayer(i) = 0 Then Continue For
+            For j As Integer = 0 To strLinsman.Length - 1
+                For k As Integer = 1 To 2
+                    If Entrants(iPlayer(i)).LongName(k) = "" Then Continue For
+                    If Entrant.Compare(Entrants(iPlayer(i)).LongName(k), strLinsman(j)) = True Then
+                        Return 2
+                    End If
+                Next
+            Next
+        Next
         Return 0
     End Function
     ''' <summary>
@@ -646,6 +657,7 @@ Public Class ResultTimeTableWeb
 
             ' Only the drop column counts; the row is ignored and the cell keeps its grid
             ' position.
+            If hti.ColumnIndex < 0 Then Exit Sub
             Select Case CourtNoChange(SourceCell.Value, hti.ColumnIndex + 1)
                 Case 1
                     MsgBox("対戦者と主審が同じ人です", MsgBoxStyle.Information, "注意")
