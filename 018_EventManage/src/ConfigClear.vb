@@ -1,5 +1,7 @@
 Public Class ConfigClear
 
+    Private mDeleteFailed As Boolean
+
     Private Enum EnumConfig
         GamePair
         TimeTable
@@ -42,20 +44,23 @@ Public Class ConfigClear
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
+        mDeleteFailed = False
         For Each dgr As DataGridViewRow In Me.dgvConfig.Rows
             If CBool(dgr.Cells(0).Value) = True Then
                 Me.Delete(dgr.Tag)
             End If
         Next
 
-        MsgBox("    設定をクリアしました", MsgBoxStyle.Information, "データクリア")
+        If Not mDeleteFailed Then
+            MsgBox("    設定をクリアしました", MsgBoxStyle.Information, "データクリア")
+        End If
 
     End Sub
 
     Private Sub Delete(ByVal FileType As EnumConfig)
         ' An empty key is the "全て" item and means all events.
         Dim key As String = cmbClass.SelectedItem.Key
-        ' Any exception ends this item without notice; other ticked items are still processed.
+        ' Any exception ends this item and is shown to the user; other ticked items are still processed.
         Try
             If FileType = EnumConfig.GamePair Then
                 If key = "" Then
@@ -83,8 +88,8 @@ Public Class ConfigClear
                         For i As Integer = 1 To 2
                             Dim lst As New List(Of KeyValuePair(Of String, Integer))
                             For Each ttx As KeyValuePair(Of String, Integer) In tc.List(i)
-                                ' This is a prefix match on the event key.
-                                lst.Add(If(ttx.Key.StartsWith(key), New KeyValuePair(Of String, Integer)("", -1), ttx))
+                                ' This is a prefix match on the event key and its "-".
+                                lst.Add(If(ttx.Key.StartsWith(key & "-"), New KeyValuePair(Of String, Integer)("", -1), ttx))
                             Next
                             If i = 1 Then
                                 tc.MainList = lst.ToArray
@@ -115,7 +120,8 @@ Public Class ConfigClear
                 DeleteFolderFile(Common.EventDir & "\result", key)
             End If
         Catch ex As Exception
-
+            mDeleteFailed = True
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "データクリア")
         End Try
     End Sub
 
@@ -151,8 +157,9 @@ Public Class ConfigClear
     End Sub
 
     Private Sub DeleteFolderFile(ByVal srtFolder As String, ByVal strClass As String)
+        If Not System.IO.Directory.Exists(srtFolder) Then Exit Sub
         For Each FileName As String In System.IO.Directory.GetFiles(srtFolder)
-            If strClass = "" OrElse System.IO.Path.GetFileName(FileName).StartsWith(strClass) Then
+            If strClass = "" OrElse System.IO.Path.GetFileName(FileName).StartsWith(strClass & "-") Then
                 System.IO.File.Delete(FileName)
             End If
         Next
