@@ -308,7 +308,7 @@ Public Class ElravanSelect
 
             Dim ent As New Entrant(0)
 
-            If chkFemaleChecked AndAlso ss(0).Chars(0) = "W"c Then
+            If chkFemaleChecked AndAlso ss(0).StartsWith("W", StringComparison.Ordinal) Then
                 ss(0) = "F" & ss(0).Substring(1)
             End If
 
