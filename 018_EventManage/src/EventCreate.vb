@@ -312,6 +312,7 @@ Public Class EventCreate
 
     Private Sub DataGridView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDown
         ' Dragging starts only from the Header column.
+        DragRowIndex = -1
         If e.Button = Windows.Forms.MouseButtons.Left AndAlso DataGridView1.SelectedRows.Count > 0 _
         AndAlso e.ColumnIndex = 0 Then
             DragRowIndex = e.RowIndex
