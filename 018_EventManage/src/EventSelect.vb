@@ -60,7 +60,7 @@ Public Class EventSelect
         OK_Button()
     End Sub
     Private Sub OK_Button()
-        If ListView1.SelectedItems.Count <> 1 Then
+        If ListView1.SelectedItems.Count <> 1 OrElse ListView1.SelectedItems(0).SubItems.Count < 2 Then
             Exit Sub
         End If
 
@@ -140,7 +140,7 @@ Public Class EventSelect
     End Sub
 
     Private Sub btnWrite_Click(sender As Object, e As EventArgs) Handles btnWrite.Click
-        If ListView1.SelectedItems.Count <> 1 Then
+        If ListView1.SelectedItems.Count <> 1 OrElse ListView1.SelectedItems(0).SubItems.Count < 2 Then
             Exit Sub
         End If
         If MsgBox("選択した大会データを他のＰＣに持ち出しますか？", MsgBoxStyle.YesNo, ListView1.SelectedItems(0).Text + " " + ListView1.SelectedItems(0).SubItems(1).Text) = MsgBoxResult.No Then
