@@ -272,7 +272,7 @@ Public Class PrintTimeTable
             Dim strMatch As New List(Of String)
             For Each row As DataGridViewRow In dgv.Rows
                 For Each cell As DataGridViewCell In row.Cells
-                    If cell.Value.ToString <> "" AndAlso Not strMatch.Contains(cell.Value.ToString.Split("-")(0)) Then
+                    If cell.Value IsNot Nothing AndAlso cell.Value.ToString <> "" AndAlso Not strMatch.Contains(cell.Value.ToString.Split("-")(0)) Then
                         strMatch.Add(cell.Value.ToString.Split("-")(0))
                     End If
                 Next
@@ -556,17 +556,22 @@ Public Class PrintTimeTable
             Cursor = Cursors.Default
             MsgBox(strFileName & " を作成しました")
         Catch ex As Exception
+            Cursor = Cursors.Default
+            spreadsheetDocument.Dispose()
             MsgBox(ex.Message)
         End Try
 
     End Sub
 
 
+    Private Shared ReadOnly WidthFont As New System.Drawing.Font("Ariel", 11)
+    Private Shared ReadOnly WidthPad As Integer = TextRenderer.MeasureText("__", WidthFont).Width
+
     Private Sub CheckWidth(dic As Dictionary(Of Integer, Single), str As String, index As Integer)
-        Dim font As New System.Drawing.Font("Ariel", 11)
+        Dim font As System.Drawing.Font = WidthFont
         ' The text is wrapped in underscores and the width of "__" is subtracted, so leading and
         ' trailing spaces and TextRenderer padding are measured consistently.
-        Dim k As Integer = TextRenderer.MeasureText("__", font).Width
+        Dim k As Integer = WidthPad
         ' This converts pixels to column-width units. For example, 95 px minus 23 px for "__",
         ' plus 15, divided by 8, gives 10.875.
         Dim width As Single = (TextRenderer.MeasureText("_" & str & "_", font).Width - k + 15) / 8
@@ -837,6 +842,12 @@ Public Class PrintTimeTable
             Dim line_No As Integer
 
             For Each ec In EventClasses.Values(False, 0)
+                ' Every 8 entries the legend moves three columns right: key in one column, name
+                ' merged over two. For example, 10 events fill K–M for 8 rows and N–P for 2.
+                If line_index > 8 Then
+                    cIndex = Chr(Asc(cIndex) + 3)
+                    line_index = 1
+                End If
                 line_No = Row_End + line_index
                 sheet.Range(cIndex & line_No).Value = ec.key
                 sheet.Range(cIndex & line_No).HorizontalAlignment = XlConstants.xlCenter
@@ -845,12 +856,6 @@ Public Class PrintTimeTable
                 sheet.Range(Chr(Asc(cIndex) + 1) & line_No & ":" & Chr(Asc(cIndex) + 2) & line_No).ShrinkToFit = True
 
                 line_index += 1
-                ' Every 8 entries the legend moves three columns right: key in one column, name
-                ' merged over two. For example, 10 events fill K–M for 8 rows and N–P for 2.
-                If line_index > 8 Then
-                    cIndex = Chr(Asc(cIndex) + 3)
-                    line_index = 1
-                End If
             Next
 
             ' The box always spans 8 legend rows, from the first block to the current one.
