@@ -133,14 +133,18 @@ Public Class MatchSetting
 
     End Sub
 
+    Private blClosed As Boolean = False
+
     Private Sub MatchSetting_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing the form always goes through the same save path as the back button.
+        If blClosed Then Exit Sub
         Button2_Click(Nothing, Nothing)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         Me.Enabled = False
+        blClosed = True
         Dim mf As New System.Windows.Forms.Form()
 
         mf.Text = "確認"
