@@ -23,8 +23,8 @@ Public Class ComponentLabel
            (ByVal hwd As Long, ByVal Msg As Long, _
             ByVal wpara As Long, ByVal lpara As Long) As Long
     Private Declare Function GetWindowTextA Lib "user32" _
-            (ByVal hwd As Long, ByVal lpString As String, _
-            ByVal cch As Long) As Long
+            (ByVal hwd As Integer, ByVal lpString As String, _
+            ByVal cch As Integer) As Integer
 
 
     Private Const WM_DESTROY As Integer = &H2
@@ -70,14 +70,19 @@ Public Class ComponentLabel
         Try
             Do While ResultMain.Mainform.Created
                 ' The five-second timeout makes the loop recheck the main form regularly; the
-                ' thread ends once that form is gone or anything throws.
+                ' thread ends once that form is gone or the loop itself throws.
                 If prVoiceChat IsNot Nothing AndAlso prVoiceChat.WaitForExit(5000) Then
-                    prVoiceChat.Start()
-                    Common.Log("VoiceChat restart", "ResultInput", False, Nothing)
+                    Try
+                        prVoiceChat.Start()
+                        Common.Log("VoiceChat restart", "ResultInput", False, Nothing)
+                    Catch exStart As Exception
+                        Common.Log("VoiceChat restart failed: " & exStart.Message, "ResultInput", False, Nothing)
+                        Thread.Sleep(5000)
+                    End Try
                 End If
             Loop
         Catch ex As Exception
-
+            Common.Log("VoiceChat monitor stopped: " & ex.Message, "ResultInput", False, Nothing)
         End Try
     End Sub
 
@@ -96,14 +101,16 @@ Public Class ComponentLabel
                         BarWakuBP = Trim(BarWakuBP.Replace(vbNullChar, ""))
                         RaiseEvent GetMessage(BarWakuBP)
 
-                        Dim frmInput As ResultInput = New ResultInput(BarWakuBP)
-                        If Not frmInput.error_ Then
-                            frmInput.ShowDialog()
-                        End If
+                        Using frmInput As ResultInput = New ResultInput(BarWakuBP)
+                            If Not frmInput.error_ Then
+                                frmInput.ShowDialog()
+                            End If
+                        End Using
                         ' Set only after the modal dialog closes, so the five seconds count from
                         ' its closing; a thrown exception leaves the timer unchanged.
                         ts = Now
                     Catch ex As Exception
+                        Common.Log("Barcode input error: " & ex.Message, "ResultInput", False, Nothing)
                     End Try
                 End If
             End If
