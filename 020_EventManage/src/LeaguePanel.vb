@@ -228,8 +228,10 @@ Partial Public Class LeaguePanel
     End Sub
 
     Private Sub combo_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.LostFocus
-        Me.Controls.Remove(combo)
+        Dim c As ComboBox = combo
+        Me.Controls.Remove(c)
         combo = Nothing
+        If c IsNot Nothing Then Me.BeginInvoke(New MethodInvoker(AddressOf c.Dispose))
     End Sub
 
     Private Sub LeaguePanel_ParentChanged(sender As Object, e As EventArgs) Handles Me.ParentChanged
