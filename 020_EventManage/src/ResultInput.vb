@@ -268,10 +268,13 @@ Public Class ResultInput
         For i As Integer = 0 To result.Count - 1
             result(i) = {IIf(sender.Equals(btnLNextPrint), TextBox1.Value, 0), IIf(sender.Equals(btnRNextPrint), TextBox1.Value, 0)}
         Next
-        EventClassResult.MatchResults.SetResult(txtGameNo.Text, result, True)
+        Dim blConfigChanged As Boolean = EventClassResult.MatchResults.SetResult(txtGameNo.Text, result, True)
 
         EventClassResult.MatchResults.SetGameInfo(txtGameNo.Text, txtStart.Text, Now.ToString("HH:mm"), IIf(txtShuttle.Text = "", 0, txtShuttle.Text), {txtUmpire1.Text, txtUmpire2.Text}, {txtLine1.Text, txtLine2.Text})
         EventClassResult.MatchResults.WriteResult(txtGameNo.Text)
+        If blConfigChanged Then
+            EventClassResult.MatchResults.WriteConfig2()
+        End If
 
         Me.Close()
         Cursor = Cursors.Default
