@@ -219,6 +219,7 @@ Module ResultMain
         If TotalCnt < 4 Then
             Dim cs As Single = NameSize.Height * szm
             If size.Height + margin + (cs * TotalCnt) > height Then
+                fKey.Dispose()
                 Return {0, CInt(size.Height + margin + (cs * TotalCnt))}
             End If
 
@@ -255,6 +256,7 @@ Module ResultMain
                 palList.Clear()
                 palList = palList_New
             Next
+            fKey.Dispose()
             Return {CInt(y + size.Height + margin + (cs * TotalCnt)), 0}
         Else
             ' An odd extra entrant goes left when TotalCnt mod 4 = 1 and right when it is 3. For
@@ -281,6 +283,7 @@ Module ResultMain
                 height = CInt(height - (margin + (NameSize.Height * 4)))
             End If
             If lft * NameSize.Height * szm > height OrElse rgt * NameSize.Height * szm > height Then
+                fKey.Dispose()
                 Return {0, CInt(Math.Ceiling(IIf(lft > rgt, lft, rgt) * NameSize.Height * szm + size.Height + margin)), CInt(Math.Floor(height / (IIf(lft > rgt, lft, rgt) * szm)))}
             End If
 
@@ -427,9 +430,15 @@ Module ResultMain
 
         ' 0 means the table does not fit. With blPrint False, only the bottom y is returned and
         ' nothing is drawn.
-        If height < h1st + cellHe * load.Count + IIf(Title, size.Height, 0) Then Return 0
+        If height < h1st + cellHe * load.Count + IIf(Title, size.Height, 0) Then
+            fKey.Dispose()
+            Return 0
+        End If
         height = CInt(h1st + cellHe * load.Count)
-        If blPrint = False Then Return y + height + IIf(Title, size.Height, 0)
+        If blPrint = False Then
+            fKey.Dispose()
+            Return y + height + IIf(Title, size.Height, 0)
+        End If
 
         If Title Then
             g.DrawString(EventClasses(key).EventName, fKey, Brushes.Black, x, y)
