@@ -687,10 +687,10 @@ Public Class ResultManage
                             magX = e.MarginBounds.Width / x
                             x = e.MarginBounds.Width
                         End If
-                        If e.MarginBounds.Height < Y Then
+                        If e.MarginBounds.Height - sz1st.Height < Y Then
                             '高さ調整
-                            magY = e.MarginBounds.Height / Y
-                            Y = e.MarginBounds.Height
+                            magY = Int(e.MarginBounds.Height - sz1st.Height) / Y
+                            Y = Int(e.MarginBounds.Height - sz1st.Height)
                         End If
                         ' A tab that does not fit below the current line leaves iConstItems
                         ' unchanged, so printing resumes with it on the next page.
@@ -739,6 +739,7 @@ NextPage:
                 'すべて印刷されたので終わり
                 e.HasMorePages = False
                 iCntItems = iConstTopPos
+                iConstItems = iConstTopPos
                 Exit While
             End If
             e.HasMorePages = True
@@ -868,6 +869,7 @@ NextPage:
                 'すべて印刷されたので終わり
                 e.HasMorePages = False
                 iCntItems = iConstTopPos
+                iConstItems = iConstTopPos
                 Exit While
             End If
             e.HasMorePages = True
