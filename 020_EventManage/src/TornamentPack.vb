@@ -222,6 +222,7 @@ Friend Class TornamentPack
             ' No score yet, so the label is removed and every line goes back to black.
             If s(0) Is Nothing AndAlso Not lblResult Is Nothing Then
                 tp.Controls.Remove(lblResult)
+                lblResult.Dispose()
                 lblResult = Nothing
                 If UpperVertical IsNot Nothing Then UpperVertical.BorderColor = Color.Black
                 If UpperHorizon IsNot Nothing Then UpperHorizon.BorderColor = Color.Black
@@ -240,6 +241,7 @@ Friend Class TornamentPack
                 End If
                 ' The old label is always replaced rather than edited.
                 tp.Controls.Remove(lblResult)
+                lblResult.Dispose()
 
                 If UpperVertical IsNot Nothing Then UpperVertical.BorderColor = Color.Black
                 If UpperHorizon IsNot Nothing Then UpperHorizon.BorderColor = Color.Black
@@ -269,6 +271,7 @@ Friend Class TornamentPack
             ' size.
             AddHandler lblResult.SizeChanged, AddressOf lblResult_SizeChanged
             tp.Controls.Add(lblResult)
+            lblResult_SizeChanged()
             If w = 0 Then
                 If UpperVertical IsNot Nothing Then UpperVertical.BorderColor = Color.Red
                 If UpperHorizon IsNot Nothing Then UpperHorizon.BorderColor = Color.Red
