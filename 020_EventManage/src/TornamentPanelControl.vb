@@ -450,8 +450,8 @@ Public Class TornamentPanelControl
         Dim ret As New SizeF(0, 0)
 
         Try
-            Dim fBig As New Font(Common.PrintTitleFont.FontFamily, Common.PrintTitleFont.Size, FontStyle.Bold Or FontStyle.Underline)
-            Dim fNormal As New Font(Common.PrintNormalFont.FontFamily, Common.PrintNormalFont.Size, FontStyle.Regular)
+            Using fBig As New Font(Common.PrintTitleFont.FontFamily, Common.PrintTitleFont.Size, FontStyle.Bold Or FontStyle.Underline)
+            Using fNormal As New Font(Common.PrintNormalFont.FontFamily, Common.PrintNormalFont.Size, FontStyle.Regular)
             Dim title As String = EventClassResult.EventClassResult.EventClasses.Item(classname).EventName & IIf(blTitlePage, " - " & CStr(iPage + 1), "")
             If EventClassResult.EventClassResult.EventClasses.Item(classname).PlayMethod = EventClass.PMType.LeageTornament Then title &= " 決勝トーナメント"
             If blDraw Then g.DrawString(title, fBig, Brushes.Black, x, y)
@@ -459,7 +459,7 @@ Public Class TornamentPanelControl
             Dim s As SizeF = g.MeasureString(title, fBig, 500)
             ret.Width = s.Width
             ' The bracket starts 1.5 title heights below y.
-            Dim pp As New PosCalc(tpPrint(iPage).PointToScreen(tpPrint(iPage).Location), x, y + s.Height * 1.5, hratio, vratio)
+            Dim pp As New PosCalc(tpPrint(iPage).PointToScreen(Point.Empty), x, y + s.Height * 1.5, hratio, vratio)
 
             For Each ctrl In tpPrint(iPage).Controls
                 Dim xx As PointF = tpPrint(iPage).PointToScreen(CType(ctrl, Control).Location)
@@ -524,7 +524,7 @@ Public Class TornamentPanelControl
                         Dim xy1 As Point = tpPrint(iPage).PointToScreen(New Point(xx.X1, xx.Y1))
                         Dim xy2 As Point = tpPrint(iPage).PointToScreen(New Point(xx.X2, xx.Y2))
 
-                        Dim p As New Pen(xx.BorderColor, 1.5)
+                        Using p As New Pen(xx.BorderColor, 1.5)
                         ' Red lines print at twice the 1.5 width.
                         If p.Color = Color.Red Then
                             With p
@@ -535,8 +535,11 @@ Public Class TornamentPanelControl
                         If ret.Width < pp.GetPos(xy1).X Then ret.Width = pp.GetPos(xy1).X
                         If ret.Width < pp.GetPos(xy2).X Then ret.Width = pp.GetPos(xy2).X
                         If ret.Height < pp.GetPos(xy1).Y Then ret.Height = pp.GetPos(xy1).Y + 5
+                        End Using
                 End Select
             Next
+            End Using
+            End Using
         Catch ex As Exception
             Dim es = ex
         End Try
@@ -734,7 +737,7 @@ Public Class TornamentPanelControl
             lb.Left = NameWidth + PackMargin + PackWidth * 2 + 5
             lb.Top = pk.top + Tmp1.Height
 
-            h2 += PackMargin
+            h2 = Tmp1.Bottom
 
             tornamentPack.UpdateResult(True, False)
 
