@@ -2,6 +2,7 @@ Public Class UploadTimer
     Private Const InternetAccessSpan As Integer = 5
     Private timer As System.Threading.Timer
     Private resetevent As System.Threading.AutoResetEvent
+    Private Shared ReadOnly WebAccessLock As New Object
 
     Sub New()
         resetevent = New System.Threading.AutoResetEvent(True)
@@ -61,6 +62,7 @@ Public Class UploadTimer
     Private Shared Function WebAccess(blAuto As Boolean) As Integer
         ' Returns 0 on success, 1 when the timetable upload fails, and 2 when the result sync
         ' fails or the sub folder is missing.
+        SyncLock WebAccessLock
         Dim rc As Integer = 0
         If Common.setting.NetworkWeb Then
             rc = EventClassResult.EventClassResult.CallUpload(12)
@@ -83,5 +85,6 @@ Public Class UploadTimer
             If rc = 0 AndAlso Not EventClassResult.EventClassResult.UploadTimetable(False) Then Return 1
         End If
         Return 0
+        End SyncLock
     End Function
 End Class
