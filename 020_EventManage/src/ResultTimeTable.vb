@@ -827,6 +827,7 @@ Partial Public Class ResultTimeTable
                     If AutoCheckKind = False Then
                         Continue For
                     End If
+                    If Not Entrants(iPlayer(n)).Values.ContainsKey(j) Then Continue For
                     Dim strPlayers() As Long
                     strPlayers = Entrants.SearchMember(Entrants(iPlayer(n)).Values(j)(0), Entrants(iPlayer(n)).Values(j)(2))
                     For ii As Integer = 0 To strPlayers.Length - 1
