@@ -86,7 +86,7 @@ Public Class MemberByTeam
     Private Class Team
         Public lvil As New List(Of System.Windows.Forms.ListViewItem)
         Public weight As Long = 0
-        Private r As New Random()
+        Private Shared r As New Random()
 
         Public ReadOnly Property Count()
             Get

@@ -454,7 +454,7 @@ Public Class TornamentPanelControl
             End If
 
             If vl Is Nothing Then Exit Sub
-            Dim rnd As New Random
+            Static rnd As New Random
             ' The slot is chosen at random among all vacancies of the chosen range, so repeated
             ' auto-fills can give different brackets.
             Dim n As Long = rnd.Next Mod vl.Count
