@@ -185,10 +185,10 @@ Public Class ResultInputWeb
                     iResult(j) = iRem
                 Next
             End If
-            EventClassResult.MatchResults.SetResult(txtGameNo.Text, iResult, False)
+            If EventClassResult.MatchResults.SetResult(txtGameNo.Text, iResult, False) Then EventClassResult.MatchResults.WriteConfig2()
         ElseIf EventClassResult.MatchResults.GetGameStat(txtGameNo.Text) <> MatchResult.GameStatus.DropOut Then
             If EventClassResult.MatchResults(txtGameNo.Text).PointString(True, TextBox1.Value)(0) IsNot Nothing Then
-                EventClassResult.MatchResults.SetResult(txtGameNo.Text, Nothing, False)
+                If EventClassResult.MatchResults.SetResult(txtGameNo.Text, Nothing, False) Then EventClassResult.MatchResults.WriteConfig2()
             End If
         End If
 

@@ -95,7 +95,7 @@ Public Class ResultTeamInputWeb
                 ' Shuttles are totalled across all games.
                 nos += EventClassResult.MatchResults(gameno).TeamResult(i).NumofShuttles 'V4.8
             Next
-            EventClassResult.MatchResults.SetResult(gameno, rs)
+            If EventClassResult.MatchResults.SetResult(gameno, rs) Then EventClassResult.MatchResults.WriteConfig2()
             'V2.9.0
             EventClassResult.MatchResults.SetGameInfo(gameno, stime, etime, nos, New String() {txtUmpire.Text, ""}, Nothing)   'V4.8
             EventClassResult.MatchResults.WriteResult(gameno)

@@ -140,7 +140,7 @@ Public Class DropOutQry
                                         ' on before WriteResult. If Owner is not a
                                         ' ResultTimeTable, this cast throws.
                                         CType(Owner, ResultTimeTable).AutoWayUpdate(False)
-                                        EventClassResult.MatchResults.SetResult(mth.GameNo, dblResult, False)
+                                        If EventClassResult.MatchResults.SetResult(mth.GameNo, dblResult, False) Then EventClassResult.MatchResults.WriteConfig2()
                                         CType(Owner, ResultTimeTable).AutoWayUpdate(True)
                                         EventClassResult.MatchResults.WriteResult(mth.GameNo)
                                         ' Leaves the slot loop once this match is written, so the
@@ -187,7 +187,7 @@ Public Class DropOutQry
                 If TypeOf DataGridView1.Rows(e.RowIndex).Cells(2) Is DataGridViewTextBoxCell Then
                     Dim gme As String = DataGridView1.Rows(e.RowIndex).Cells(2).Value
                     If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.DropOut Then
-                        EventClassResult.MatchResults.SetResult(gme, Nothing, False)
+                        If EventClassResult.MatchResults.SetResult(gme, Nothing, False) Then EventClassResult.MatchResults.WriteConfig2()
                         EventClassResult.MatchResults.WriteResult(gme)
                     End If
                 Else
@@ -196,7 +196,7 @@ Public Class DropOutQry
                     Dim cmb As DataGridViewComboBoxCell = DataGridView1.Rows(e.RowIndex).Cells(2)
                     For Each gme As String In cmb.Items
                         If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.DropOut Then
-                            EventClassResult.MatchResults.SetResult(gme, Nothing, False)
+                            If EventClassResult.MatchResults.SetResult(gme, Nothing, False) Then EventClassResult.MatchResults.WriteConfig2()
                             EventClassResult.MatchResults.WriteResult(gme)
                         End If
                     Next
