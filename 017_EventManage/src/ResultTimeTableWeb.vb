@@ -638,7 +638,7 @@ Public Class ResultTimeTableWeb
 
             Dim hti As DataGridView.HitTestInfo = DataGridView1.HitTest(pos.X, pos.Y)
             If MatchResults.GetGameStat(SourceCell.Value) <> MatchResult.GameStatus.OnGame OrElse
-                CType(DataGridView1.Columns(hti.ColumnIndex), DataGridViewCourtColumnEx).OnGame = False Then
+                (hti.ColumnIndex >= 0 AndAlso CType(DataGridView1.Columns(hti.ColumnIndex), DataGridViewCourtColumnEx).OnGame = False) Then
                 e.Effect = DragDropEffects.Move
             End If
         End If

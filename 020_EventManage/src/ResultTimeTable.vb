@@ -1636,14 +1636,14 @@ Partial Public Class ResultTimeTable
             Dim cell = CType(e.Data.GetData(GetType(DataGridViewCheckBoxLabelCellEx)), DataGridViewCheckBoxLabelCellEx)
             Dim hInfo = DataGridView1.HitTest(DataGridView1.PointToClient(New Point(e.X, e.Y)).X, DataGridView1.PointToClient(New Point(e.X, e.Y)).Y)
             If EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.OnGame AndAlso
-                CType(DataGridView1.Columns(hInfo.ColumnIndex), DataGridViewCourtColumn).EnableTablet Then
+                hInfo.ColumnIndex >= 0 AndAlso CType(DataGridView1.Columns(hInfo.ColumnIndex), DataGridViewCourtColumn).EnableTablet Then
                 Exit Sub
             End If
         ElseIf Not cbDragEdit.Checked Then
             Dim cell = CType(e.Data.GetData(GetType(DataGridViewCheckBoxLabelCellEx)), DataGridViewCheckBoxLabelCellEx)
             Dim hInfo = DataGridView1.HitTest(DataGridView1.PointToClient(New Point(e.X, e.Y)).X, DataGridView1.PointToClient(New Point(e.X, e.Y)).Y)
             If EventClassResult.MatchResults.GetGameStat(CType(cell.Value, String)) = MatchResult.GameStatus.OnGame AndAlso
-                CType(DataGridView1.Columns(hInfo.ColumnIndex), DataGridViewCourtColumn).OnGame Then
+                hInfo.ColumnIndex >= 0 AndAlso CType(DataGridView1.Columns(hInfo.ColumnIndex), DataGridViewCourtColumn).OnGame Then
                 Exit Sub
             End If
         End If
@@ -1654,6 +1654,7 @@ Partial Public Class ResultTimeTable
         If e.Data.GetDataPresent(GetType(DataGridViewCheckBoxLabelCellEx)) Then
             Dim sourceCell = CType(e.Data.GetData(GetType(DataGridViewCheckBoxLabelCellEx)), DataGridViewCheckBoxLabelCellEx)
             Dim hInfo = DataGridView1.HitTest(DataGridView1.PointToClient(New Point(e.X, e.Y)).X, DataGridView1.PointToClient(New Point(e.X, e.Y)).Y)
+            If hInfo.ColumnIndex < 0 Then Exit Sub
             ' DragButton is recorded in ItemDrag. A left drag moves a match; a right drag offers
             ' the context menu.
             If DragButton = MouseButtons.Left Then
