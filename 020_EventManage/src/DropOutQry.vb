@@ -128,7 +128,7 @@ Public Class DropOutQry
                                                 ' 3 games give 2 and 4 give 2. The withdrawing side
                                                 ' gets -99 in its column.
                                                 Dim gread As Integer = Math.Ceiling(ec.TeamGame.Games(jj) / 2)
-                                                dblResult(jj) = New Integer() {IIf(ii = 0, -99, gread), IIf(ii = 1, -99, gread)}
+                                                dblResult(jj) = New Integer() {IIf(ii = 0 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gread), IIf(ii = 1 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gread)}
                                             Next
                                             t.WriteConfig()
                                             ec = Nothing
@@ -140,7 +140,7 @@ Public Class DropOutQry
                                         ' on before WriteResult. If Owner is not a
                                         ' ResultTimeTable, this cast throws.
                                         CType(Owner, ResultTimeTable).AutoWayUpdate(False)
-                                        EventClassResult.MatchResults.SetResult(mth.GameNo, dblResult, False)
+                                        If EventClassResult.MatchResults.SetResult(mth.GameNo, dblResult, False) Then EventClassResult.MatchResults.WriteConfig2()
                                         CType(Owner, ResultTimeTable).AutoWayUpdate(True)
                                         EventClassResult.MatchResults.WriteResult(mth.GameNo)
                                         ' Leaves the slot loop once this match is written, so the
@@ -187,7 +187,7 @@ Public Class DropOutQry
                 If TypeOf DataGridView1.Rows(e.RowIndex).Cells(2) Is DataGridViewTextBoxCell Then
                     Dim gme As String = DataGridView1.Rows(e.RowIndex).Cells(2).Value
                     If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.DropOut Then
-                        EventClassResult.MatchResults.SetResult(gme, Nothing, False)
+                        If EventClassResult.MatchResults.SetResult(gme, Nothing, False) Then EventClassResult.MatchResults.WriteConfig2()
                         EventClassResult.MatchResults.WriteResult(gme)
                     End If
                 Else
@@ -196,7 +196,7 @@ Public Class DropOutQry
                     Dim cmb As DataGridViewComboBoxCell = DataGridView1.Rows(e.RowIndex).Cells(2)
                     For Each gme As String In cmb.Items
                         If EventClassResult.MatchResults.GetGameStat(gme) = MatchResult.GameStatus.DropOut Then
-                            EventClassResult.MatchResults.SetResult(gme, Nothing, False)
+                            If EventClassResult.MatchResults.SetResult(gme, Nothing, False) Then EventClassResult.MatchResults.WriteConfig2()
                             EventClassResult.MatchResults.WriteResult(gme)
                         End If
                     Next
