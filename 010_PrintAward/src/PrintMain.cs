@@ -55,8 +55,8 @@ namespace PrintAward
                 // be read, nothing is printed.
                 if (!File.Exists(fname) || !PrintMain.CreateAutoTable(fname))
                     return;
-                bool flag = true;
-                StreamReader streamReader = (StreamReader)null;
+                bool layoutRead = true;
+                StreamReader streamReader = null;
                 try
                 {
                     streamReader = new StreamReader(ElravanConfig, Common.ste);
@@ -70,7 +70,7 @@ namespace PrintAward
                             if (Operators.CompareString(strArray[0], "オフセット", false) == 0)
                             {
                                 strArray = strArray[1].Split(',');
-                                if (strArray.Length == 2 && Information.IsNumeric((object)strArray[0]) && Information.IsNumeric((object)strArray[1]))
+                                if (strArray.Length == 2 && Information.IsNumeric(strArray[0]) && Information.IsNumeric(strArray[1]))
                                     PrintMain.margin = new int[2]
                                     {
                       Conversions.ToInteger(strArray[0]),
@@ -95,7 +95,7 @@ namespace PrintAward
                                     checked { ++index; }
                                 }
                             }
-                            else if (Operators.CompareString(strArray[0].ToLower(), "version", false) == 0 && Information.IsNumeric((object)strArray[1]))
+                            else if (Operators.CompareString(strArray[0].ToLower(), "version", false) == 0 && Information.IsNumeric(strArray[1]))
                                 PrintMain.CfgVersion = Conversions.ToInteger(strArray[1]);
                         }
                     }
@@ -104,18 +104,18 @@ namespace PrintAward
                 {
                     ProjectData.SetProjectError(ex);
                     Exception exception = ex;
-                    flag = false;
+                    layoutRead = false;
                     Common.Log("Error: " + exception.Message, Common.PathToName(Application.ExecutablePath, true), true, exception);
                     ProjectData.ClearProjectError();
                 }
                 if (streamReader != null)
                     streamReader.Close();
-                if (!flag)
+                if (!layoutRead)
                     return;
                 PrintDocument pd = new PrintDocument();
                 // StandardPrintController prints without showing a progress dialog.
-                pd.PrintController = (PrintController)new StandardPrintController();
-                PaperSize paperSize = (PaperSize)null;
+                pd.PrintController = new StandardPrintController();
+                PaperSize paperSize = null;
                 PrinterSettings printerSettings = pd.PrinterSettings;
                 foreach (PaperSize paperSize1 in printerSettings.PaperSizes)
                 {
@@ -127,7 +127,6 @@ namespace PrintAward
                         break;
                     }
                 }
-                printerSettings = (PrinterSettings)null;
                 if (paperSize != null)
                     pd.DefaultPageSettings.PaperSize = paperSize;
                 pd.DefaultPageSettings.Landscape = false;
@@ -136,9 +135,9 @@ namespace PrintAward
                 // to it. Otherwise the user picks a printer, and cancelling prints nothing.
                 foreach (string allString in PrinterSettings.InstalledPrinters)
                 {
-                    if (!PrintMain.dAutoTable.ContainsKey("print") || Operators.CompareString(allString, Conversions.ToString(PrintMain.dAutoTable["print"]), false) != 0)
+                    if (!PrintMain.dAutoTable.ContainsKey("print") || Operators.CompareString(allString, PrintMain.dAutoTable["print"], false) != 0)
                         continue;
-                    pd.PrinterSettings.PrinterName = Conversions.ToString(PrintMain.dAutoTable["print"]);
+                    pd.PrinterSettings.PrinterName = PrintMain.dAutoTable["print"];
                     pd.Print();
                     return;
                 }
@@ -178,7 +177,7 @@ namespace PrintAward
                 e.Graphics.ScaleTransform(72f / 25.4f, 72f / 25.4f);
             }
             PrintMain.pageTransform = e.Graphics.Transform;
-            StreamReader streamReader = (StreamReader)null;
+            StreamReader streamReader = null;
             try
             {
                 string[] strArray;
@@ -188,69 +187,69 @@ namespace PrintAward
                     strArray = streamReader.ReadLine().Split('=');
                     if (strArray.Length >= 2 && Operators.CompareString(strArray[0], "文字列", false) == 0)
                     {
-                        string[] strArrayJ1 = strArray[1].Split(',');
-                        if (strArrayJ1.Length == 7)
+                        string[] fields = strArray[1].Split(',');
+                        if (fields.Length == 7)
                         {
-                            string str1 = "";
-                            string index1 = "";
-                            List<string> str2 = (List<string>)null;
+                            string text = "";
+                            string key = "";
+                            List<string> values = null;
                             // The text field can be a known conversion key, an "&" followed by a
                             // raw settings key, or literal text. Keys that repeat in the settings
                             // file are drawn as a list, and that check comes before the
                             // single-value check.
-                            if (PrintMain.dConvTable.ContainsKey(strArrayJ1[6]))
+                            if (PrintMain.dConvTable.ContainsKey(fields[6]))
                             {
-                                index1 = PrintMain.dConvTable[strArrayJ1[6]];
+                                key = PrintMain.dConvTable[fields[6]];
                             }
-                            else if (strArrayJ1[6].StartsWith("&"))
+                            else if (fields[6].StartsWith("&"))
                             {
-                                index1 = strArrayJ1[6].Substring(1);
+                                key = fields[6].Substring(1);
                             }
-                            if (PrintMain.dAutoArrayTable.ContainsKey(index1))
+                            if (PrintMain.dAutoArrayTable.ContainsKey(key))
                             {
-                                str2 = PrintMain.dAutoArrayTable[index1];
-                                PrintMain.DrawArray(e.Graphics, str2, Conversions.ToSingle(strArrayJ1[0]), Conversions.ToSingle(strArrayJ1[1]), Conversions.ToSingle(strArrayJ1[2]), Conversions.ToSingle(strArrayJ1[3]), Conversions.ToSingle(strArrayJ1[4]), Conversions.ToSingle(strArrayJ1[5]));
+                                values = PrintMain.dAutoArrayTable[key];
+                                PrintMain.DrawArray(e.Graphics, values, Conversions.ToSingle(fields[0]), Conversions.ToSingle(fields[1]), Conversions.ToSingle(fields[2]), Conversions.ToSingle(fields[3]), Conversions.ToSingle(fields[4]), Conversions.ToSingle(fields[5]));
                             }
-                            else if (PrintMain.dAutoTable.ContainsKey(index1))
+                            else if (PrintMain.dAutoTable.ContainsKey(key))
                             {
-                                str1 = PrintMain.dAutoTable[index1];
+                                text = PrintMain.dAutoTable[key];
                             }
                             else
                             {
                                 // If the name resolved but has no value in either table, the line
                                 // is skipped. Only unresolved text reaches the literal and "@"
                                 // handling.
-                                if (Operators.CompareString(index1, "", false) != 0)
+                                if (Operators.CompareString(key, "", false) != 0)
                                     continue;
                                 // Text without "@" prints as written. With "@", the parts are
                                 // joined in order: keys are replaced by their values and other
                                 // parts are kept as written. For example, "&大会名称@ 表彰" becomes the
                                 // tournament name followed by " 表彰".
-                                string[] strArrayJ2 = strArrayJ1[6].Split('@');
-                                if (strArrayJ2.Length < 2)
+                                string[] parts = fields[6].Split('@');
+                                if (parts.Length < 2)
                                 {
-                                    str1 = strArrayJ1[6];
+                                    text = fields[6];
                                 }
                                 else
                                 {
                                     bool missing = false;
-                                    int upperBound = strArrayJ2.Length - 1;
-                                    for (int index2 = 0; index2 <= upperBound; index2 = checked(index2 + 1))
+                                    int upperBound = parts.Length - 1;
+                                    for (int i = 0; i <= upperBound; i = checked(i + 1))
                                     {
-                                        if (PrintMain.dConvTable.ContainsKey(strArrayJ2[index2]))
+                                        if (PrintMain.dConvTable.ContainsKey(parts[i]))
                                         {
-                                            index1 = PrintMain.dConvTable[strArrayJ2[index2]];
+                                            key = PrintMain.dConvTable[parts[i]];
                                         }
-                                        else if (strArrayJ2[index2].StartsWith("&"))
+                                        else if (parts[i].StartsWith("&"))
                                         {
-                                            index1 = strArrayJ2[index2].Remove(0, 1);
+                                            key = parts[i].Remove(0, 1);
                                         }
                                         else
                                         {
-                                            str1 += strArrayJ2[index2];
+                                            text += parts[i];
                                             continue;
                                         }
-                                        if (!PrintMain.dAutoTable.ContainsKey(index1))
+                                        if (!PrintMain.dAutoTable.ContainsKey(key))
                                         {
                                             // If any key in an "@" template has no value, the
                                             // whole line is dropped rather than printed with a
@@ -258,29 +257,29 @@ namespace PrintAward
                                             missing = true;
                                             break;
                                         }
-                                        str1 += PrintMain.dAutoTable[index1];
+                                        text += PrintMain.dAutoTable[key];
                                     }
                                     if (missing)
                                         continue;
                                 }
                             }
                             // An empty result draws nothing.
-                            if (Operators.CompareString(str1, "", false) != 0)
+                            if (Operators.CompareString(text, "", false) != 0)
                             {
                                 // A right edge of 0 means fixed-pitch left alignment. A pitch of 0
                                 // means the text is spread across to the right edge. When both are
                                 // set, the method chosen depends on whether the text fits.
-                                if (Conversions.ToDouble(strArrayJ1[5]) == 0.0)
+                                if (Conversions.ToDouble(fields[5]) == 0.0)
                                 {
-                                    PrintMain.DrawLeftAlign(e.Graphics, str1, Conversions.ToSingle(strArrayJ1[0]), Conversions.ToSingle(strArrayJ1[1]), Conversions.ToSingle(strArrayJ1[2]), Conversions.ToSingle(strArrayJ1[3]), Conversions.ToSingle(strArrayJ1[4]));
+                                    PrintMain.DrawLeftAlign(e.Graphics, text, Conversions.ToSingle(fields[0]), Conversions.ToSingle(fields[1]), Conversions.ToSingle(fields[2]), Conversions.ToSingle(fields[3]), Conversions.ToSingle(fields[4]));
                                 }
-                                else if (Conversions.ToDouble(strArrayJ1[4]) == 0.0)
+                                else if (Conversions.ToDouble(fields[4]) == 0.0)
                                 {
-                                    PrintMain.DrawJustify(e.Graphics, str1, Conversions.ToSingle(strArrayJ1[0]), Conversions.ToSingle(strArrayJ1[1]), Conversions.ToSingle(strArrayJ1[2]), Conversions.ToSingle(strArrayJ1[3]), Conversions.ToSingle(strArrayJ1[5]));
+                                    PrintMain.DrawJustify(e.Graphics, text, Conversions.ToSingle(fields[0]), Conversions.ToSingle(fields[1]), Conversions.ToSingle(fields[2]), Conversions.ToSingle(fields[3]), Conversions.ToSingle(fields[5]));
                                 }
                                 else
                                 {
-                                    PrintMain.DrawLeftAndJustify(e.Graphics, str1, Conversions.ToSingle(strArrayJ1[0]), Conversions.ToSingle(strArrayJ1[1]), Conversions.ToSingle(strArrayJ1[2]), Conversions.ToSingle(strArrayJ1[3]), Conversions.ToSingle(strArrayJ1[4]), Conversions.ToSingle(strArrayJ1[5]));
+                                    PrintMain.DrawLeftAndJustify(e.Graphics, text, Conversions.ToSingle(fields[0]), Conversions.ToSingle(fields[1]), Conversions.ToSingle(fields[2]), Conversions.ToSingle(fields[3]), Conversions.ToSingle(fields[4]), Conversions.ToSingle(fields[5]));
                                 }
                             }
                         }
@@ -326,13 +325,13 @@ namespace PrintAward
             // The height is converted from mm to points with 72 / 25.4. For example, 10 mm gives
             // floor(28.35) = 28 pt. The size then drops in 0.5 pt steps until the width of "あ" is
             // no more than the height.
-            double num1 = Math.Floor(checked(height * 72) / 25.4);
-            while ((double)(float)num1 > 0.0)
+            double points = Math.Floor(checked(height * 72) / 25.4);
+            while ((double)(float)points > 0.0)
             {
-                Font font = new Font(PrintMain.strFontName, (float)num1);
+                Font font = new Font(PrintMain.strFontName, (float)points);
                 if (Utility.GetPrintWidth(g, "あ", font) <= (double)height)
                     return font;
-                num1 = (float)((double)(float)num1 - 0.5);
+                points = (float)((double)(float)points - 0.5);
             }
             // If no point size fits, the font is sized directly in millimetres.
             return new Font(PrintMain.strFontName, (float)height, GraphicsUnit.Millimeter);
@@ -342,11 +341,11 @@ namespace PrintAward
         {
             // The font is sized from the smaller of width and height. The other axis is then
             // stretched with ScaleTransform to reach the requested shape.
-            float num1 = Conversions.ToSingle(Interaction.IIf(width < height, (object)width, (object)height));
-            Font font = PrintMain.GetFont(g, checked((int)Math.Round((double)num1)));
+            float size = Conversions.ToSingle(Interaction.IIf(width < height, (object)width, (object)height));
+            Font font = PrintMain.GetFont(g, checked((int)Math.Round((double)size)));
             // The start moves left by 17% of the glyph size. A 10 mm glyph starts 1.7 mm earlier.
-            float num2 = (float)((float)PrintMain.margin[0] + x - num1 * 0.17);
-            float num3 = y + (float)PrintMain.margin[1];
+            float posX = (float)((float)PrintMain.margin[0] + x - size * 0.17);
+            float posY = y + (float)PrintMain.margin[1];
             if ((double)width < (double)height)
             {
                 g.TextRenderingHint = TextRenderingHint.AntiAlias;
@@ -355,14 +354,14 @@ namespace PrintAward
                 // ScaleTransform also scales the coordinates, so the position is divided by the
                 // factor beforehand. With width 5 and height 10, y 40 becomes 20 and lands at 40
                 // after the ×2 scale.
-                num3 = (float)((double)num3 * ((double)width / (double)height));
+                posY = (float)((double)posY * ((double)width / (double)height));
             }
             else if ((double)width > (double)height)
             {
                 g.TextRenderingHint = TextRenderingHint.AntiAlias;
                 g.PixelOffsetMode = PixelOffsetMode.HighQuality;
                 g.ScaleTransform(width / height, 1f);
-                num2 = (float)((double)num2 * ((double)height / (double)width));
+                posX = (float)((double)posX * ((double)height / (double)width));
                 // The pitch is in the scaled space too, so it shrinks by the same factor as x.
                 term = (float)((double)term * ((double)height / (double)width));
             }
@@ -372,8 +371,8 @@ namespace PrintAward
             // glyph widths.
             while (startIndex <= index)
             {
-                g.DrawString(Conversions.ToString(str[startIndex]), font, Brushes.Black, num2, num3);
-                num2 += term;
+                g.DrawString(Conversions.ToString(str[startIndex]), font, Brushes.Black, posX, posY);
+                posX += term;
                 checked { ++startIndex; }
             }
             // The page's transform is put back only when a stretch was applied.
@@ -384,23 +383,23 @@ namespace PrintAward
 
         private static void DrawJustify(Graphics g, string str, float x, float y, float height, float width, float x2)
         {
-            string str1 = str;
+            string text = str;
             // IndexOf equals LastIndexOf when a space kind occurs zero or one time. In that case
             // the count used for fitting ignores spaces, and full-width spaces are drawn as
             // half-width ones.
-            if (str1.IndexOf(" ") == str1.LastIndexOf(" ") || str1.IndexOf("　") == str1.LastIndexOf("　"))
+            if (text.IndexOf(" ") == text.LastIndexOf(" ") || text.IndexOf("　") == text.LastIndexOf("　"))
             {
-                str1 = str1.Trim().Replace(" ", "").Replace("　", "");
+                text = text.Trim().Replace(" ", "").Replace("　", "");
                 str = str.Replace("　", " ");
             }
             // Glyphs are narrowed so the characters fit between x and the right edge. For example,
             // width 6 with 10 characters and a 50 mm span gives width 5.
-            if ((double)width * (double)str1.Length > (double)x2 - (double)x)
-                width = (float)((double)width * ((double)x2 - (double)x) / ((double)width * (double)str1.Length));
-            float num1 = Conversions.ToSingle(Interaction.IIf(width < height, (object)width, (object)height));
-            Font font = PrintMain.GetFont(g, checked((int)Math.Round((double)num1)));
+            if ((double)width * (double)text.Length > (double)x2 - (double)x)
+                width = (float)((double)width * ((double)x2 - (double)x) / ((double)width * (double)text.Length));
+            float size = Conversions.ToSingle(Interaction.IIf(width < height, (object)width, (object)height));
+            Font font = PrintMain.GetFont(g, checked((int)Math.Round((double)size)));
             Rectangle rectangle = default(Rectangle);
-            rectangle.X = checked((int)Math.Round((double)PrintMain.margin[0] + (double)x - (double)num1 * 0.17));
+            rectangle.X = checked((int)Math.Round((double)PrintMain.margin[0] + (double)x - (double)size * 0.17));
             rectangle.Y = checked((int)Math.Round((double)((float)PrintMain.margin[1] + y)));
             rectangle.Height = checked((int)Math.Round((double)height));
             rectangle.Width = checked((int)Math.Round((double)x2 - (double)x));
@@ -430,21 +429,21 @@ namespace PrintAward
 
         private static void DrawJustify2(Graphics g, string str, float x, float y, float height, float width, float x2)
         {
-            string str1 = str;
-            if (str1.IndexOf(" ") == str1.LastIndexOf(" ") || str1.IndexOf("　") == str1.LastIndexOf("　"))
+            string text = str;
+            if (text.IndexOf(" ") == text.LastIndexOf(" ") || text.IndexOf("　") == text.LastIndexOf("　"))
             {
-                str1 = str1.Trim().Replace(" ", "").Replace("　", "");
+                text = text.Trim().Replace(" ", "").Replace("　", "");
                 str = str.Replace("　", " ");
             }
-            if ((double)width * (double)str1.Length > (double)x2 - (double)x)
-                width = (float)((double)width * ((double)x2 - (double)x) / ((double)width * (double)str1.Length));
+            if ((double)width * (double)text.Length > (double)x2 - (double)x)
+                width = (float)((double)width * ((double)x2 - (double)x) / ((double)width * (double)text.Length));
             // Unlike DrawJustify, this sizes the font from the larger dimension, uses reversed
             // scale directions and uses distributed alignment. DrawArray passes width equal to
             // height, so no transform happens from there.
-            float num1 = Conversions.ToSingle(Interaction.IIf(width > height, (object)width, (object)height));
-            Font font = PrintMain.GetFont(g, checked((int)Math.Round((double)num1)));
+            float size = Conversions.ToSingle(Interaction.IIf(width > height, (object)width, (object)height));
+            Font font = PrintMain.GetFont(g, checked((int)Math.Round((double)size)));
             Rectangle rectangle = default(Rectangle);
-            rectangle.X = checked((int)Math.Round((double)PrintMain.margin[0] + (double)x - (double)num1 * 0.17));
+            rectangle.X = checked((int)Math.Round((double)PrintMain.margin[0] + (double)x - (double)size * 0.17));
             rectangle.Y = checked((int)Math.Round((double)((float)PrintMain.margin[1] + y)));
             rectangle.Height = checked((int)Math.Round((double)height));
             rectangle.Width = checked((int)Math.Round((double)x2 - (double)x));
@@ -488,19 +487,19 @@ namespace PrintAward
         /// </summary>
         private static void DrawArray(Graphics g, List<string> lst, float x, float y, float height, float width, float term, float x2)
         {
-            int num1 = checked((int)Math.Round((double)x));
+            int posX = checked((int)Math.Round((double)x));
             int upperBound = checked(lst.Count - 1);
             int index = 0;
             while (index <= upperBound)
             {
-                PrintMain.DrawJustify2(g, lst[index], (float)num1, y, height, height, (float)num1 + width);
+                PrintMain.DrawJustify2(g, lst[index], (float)posX, y, height, height, (float)posX + width);
                 // Positions are rounded to whole millimetres, so a fractional x or pitch builds up
                 // rounding.
-                num1 = checked((int)Math.Round((double)((float)num1 + (width + term))));
-                if ((float)num1 > x2)
+                posX = checked((int)Math.Round((double)((float)posX + (width + term))));
+                if ((float)posX > x2)
                 {
                     y += height + 3f;
-                    num1 = checked((int)Math.Round((double)x));
+                    posX = checked((int)Math.Round((double)x));
                 }
                 checked { ++index; }
             }
@@ -534,8 +533,8 @@ namespace PrintAward
         /// </summary>
         private static bool CreateAutoTable(string fname)
         {
-            bool flag = true;
-            StreamReader streamReader = (StreamReader)null;
+            bool ok = true;
+            StreamReader streamReader = null;
             try
             {
                 streamReader = new StreamReader(fname, Common.ste);
@@ -567,13 +566,13 @@ namespace PrintAward
             {
                 ProjectData.SetProjectError(ex);
                 Exception exception = ex;
-                flag = false;
+                ok = false;
                 Common.Log("Error: " + exception.Message, Common.PathToName(Application.ExecutablePath, true), true, exception);
                 ProjectData.ClearProjectError();
             }
             if (streamReader != null)
                 streamReader.Close();
-            return flag;
+            return ok;
         }
     }
 }
