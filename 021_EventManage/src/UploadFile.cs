@@ -59,16 +59,16 @@ namespace EventManage
                         using StreamReader streamReader = new StreamReader(Common.ConfigDir + "\\pass.cfg", Common.ste);
                         while (!streamReader.EndOfStream)
                         {
-                            string[] array = streamReader.ReadLine().Split(Conversions.ToChar("="));
-                            if (array.Length == 2)
+                            string[] keyValue = streamReader.ReadLine().Split('=');
+                            if (keyValue.Length == 2)
                             {
-                                if (Operators.CompareString(array[0], "mail", TextCompare: false) == 0)
+                                if (Operators.CompareString(keyValue[0], "mail", TextCompare: false) == 0)
                                 {
-                                    mail = array[1];
+                                    mail = keyValue[1];
                                 }
-                                if (Operators.CompareString(array[0], "pass", TextCompare: false) == 0)
+                                if (Operators.CompareString(keyValue[0], "pass", TextCompare: false) == 0)
                                 {
-                                    pass = array[1];
+                                    pass = keyValue[1];
                                 }
                             }
                         }
@@ -92,10 +92,10 @@ namespace EventManage
                     {
                         while (!streamReader2.EndOfStream)
                         {
-                            string[] array2 = streamReader2.ReadLine().Split(Conversions.ToChar("="));
-                            if (array2.Length == 2 && Operators.CompareString(array2[0], "accesskey", TextCompare: false) == 0)
+                            string[] keyValue = streamReader2.ReadLine().Split('=');
+                            if (keyValue.Length == 2 && Operators.CompareString(keyValue[0], "accesskey", TextCompare: false) == 0)
                             {
-                                EventKey = array2[1];
+                                EventKey = keyValue[1];
                             }
                         }
                     }
@@ -113,16 +113,16 @@ namespace EventManage
                         using StreamReader streamReader3 = new StreamReader(Path.GetDirectoryName(Common.EventDir) + "\\pass.cfg", Common.ste);
                         while (!streamReader3.EndOfStream)
                         {
-                            string[] array3 = streamReader3.ReadLine().Split(Conversions.ToChar("="));
-                            if (array3.Length == 2)
+                            string[] keyValue = streamReader3.ReadLine().Split('=');
+                            if (keyValue.Length == 2)
                             {
-                                if (Operators.CompareString(array3[0], "mail", TextCompare: false) == 0)
+                                if (Operators.CompareString(keyValue[0], "mail", TextCompare: false) == 0)
                                 {
-                                    mail = array3[1];
+                                    mail = keyValue[1];
                                 }
-                                if (Operators.CompareString(array3[0], "pass", TextCompare: false) == 0)
+                                if (Operators.CompareString(keyValue[0], "pass", TextCompare: false) == 0)
                                 {
-                                    pass = array3[1];
+                                    pass = keyValue[1];
                                 }
                             }
                         }
@@ -140,7 +140,7 @@ namespace EventManage
             // TLS 1.0, 1.1 and 1.2 are all allowed for the request.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls | SecurityProtocolType.Tls11 | SecurityProtocolType.Tls12;
             Dictionary<string, string> files = new Dictionary<string, string>();
-            int num = 0;
+            int exitCode = 0;
             switch (Pattern)
             {
                 case 1:
@@ -158,25 +158,25 @@ namespace EventManage
                         {
                             files.Add("2.txt", Common.EventDir + "\\memo2.txt");
                         }
-                        foreach (string text2 in Directory.GetFiles(Common.EventDir, "*.html"))
+                        foreach (string htmlFile in Directory.GetFiles(Common.EventDir, "*.html"))
                         {
-                            files.Add(Path.GetFileName(text2), text2);
+                            files.Add(Path.GetFileName(htmlFile), htmlFile);
                         }
                         if (Pattern == 1 || Pattern == 2)
                         {
-                            foreach (string text3 in Directory.GetFiles(Common.EventDir, "*.png"))
+                            foreach (string pngFile in Directory.GetFiles(Common.EventDir, "*.png"))
                             {
-                                files.Add(Path.GetFileName(text3), text3);
+                                files.Add(Path.GetFileName(pngFile), pngFile);
                             }
                         }
                         if (File.Exists(Common.EventDir + "\\0.pdf"))
                         {
                             files.Add("0.pdf", Common.EventDir + "\\0.pdf");
                         }
-                        num = Upload(EventKey, "", "", Pattern, files);
+                        exitCode = Upload(EventKey, "", "", Pattern, files);
                         // Local files are deleted only after an upload that returned 0, and only
                         // the files that were sent.
-                        if (files.Count > 0 && num == 0)
+                        if (files.Count > 0 && exitCode == 0)
                         {
                             foreach (string current in files.Values)
                             {
@@ -186,7 +186,7 @@ namespace EventManage
                         break;
                     }
                 case 10:
-                    num = Upload(EventKey, mail, pass, Pattern, files);
+                    exitCode = Upload(EventKey, mail, pass, Pattern, files);
                     break;
                 case 11:
                     {
@@ -220,16 +220,16 @@ namespace EventManage
                                 }
                                 break;
                         }
-                        num = Upload(EventKey, mail, pass, Pattern, files);
+                        exitCode = Upload(EventKey, mail, pass, Pattern, files);
                         File.Delete(Common.EventDir + "\\" + cfgname[1]);
                         break;
                     }
                 case 12:
-                    num = Upload(EventKey, "", "", Pattern, files);
+                    exitCode = Upload(EventKey, "", "", Pattern, files);
                     break;
                 case 21:
                 case 23:
-                    num = Upload(EventKey, mail, pass, Pattern, files);
+                    exitCode = Upload(EventKey, mail, pass, Pattern, files);
                     break;
                 case 22:
                     {
@@ -238,14 +238,14 @@ namespace EventManage
                         {
                             path = Environment.GetCommandLineArgs()[3] + "*";
                         }
-                        string[] files2 = Directory.GetFiles(Common.EventDir + "\\result", path);
-                        for (int k = 0; k < files2.Length; k = checked(k + 1))
+                        string[] resultFiles = Directory.GetFiles(Common.EventDir + "\\result", path);
+                        for (int i = 0; i < resultFiles.Length; i = checked(i + 1))
                         {
-                            string text = files2[k];
+                            string file = resultFiles[i];
                             // ".none" is added to each key here and removed again in Upload.
-                            files.Add(Path.GetFileName(text) + ".none", text);
+                            files.Add(Path.GetFileName(file) + ".none", file);
                         }
-                        num = Upload(EventKey, "", "", Pattern, files);
+                        exitCode = Upload(EventKey, "", "", Pattern, files);
                         break;
                     }
             }
@@ -270,7 +270,7 @@ namespace EventManage
             // The exit code is Upload's result: 0 for success, 1 when the service cannot be
             // reached, 2 when the server's reply is not "OK", 3 when a save fails, 4 for other
             // errors, and -1 from code 21. Codes not listed in the switch exit with 0.
-            Environment.Exit(num);
+            Environment.Exit(exitCode);
         }
 
         private static int Upload(string accesskey, string mail, string pass, int type, Dictionary<string, string> files)
@@ -278,36 +278,36 @@ namespace EventManage
             // The boundary is the tick count as text. It is never checked against file contents,
             // so a file containing "--" plus that number would break the multipart body.
             int tickCount = Environment.TickCount;
-            string text = tickCount.ToString();
+            string boundary = tickCount.ToString();
             HttpWebRequest httpWebRequest = (HttpWebRequest)WebRequest.Create(ResultUrl);
             httpWebRequest.Method = "POST";
-            httpWebRequest.ContentType = "multipart/form-data; boundary=" + text;
+            httpWebRequest.ContentType = "multipart/form-data; boundary=" + boundary;
             List<byte[]> list = new List<byte[]>();
-            int num = 0;
-            string text2 = "";
+            int contentLength = 0;
+            string part = "";
             switch (type)
             {
                 case 10:
                 case 11:
                 case 21:
-                    text2 = "--" + text + "\r\nContent-Disposition: form-data; name=\"mail\"\r\n\r\n";
-                    text2 = text2 + mail + "\r\n";
-                    list.Add(Common.ste.GetBytes(text2));
-                    num += list[checked(list.Count - 1)].Length;
-                    text2 = "--" + text + "\r\nContent-Disposition: form-data; name=\"pass\"\r\n\r\n";
-                    text2 = text2 + pass + "\r\n";
-                    list.Add(Common.ste.GetBytes(text2));
-                    num += list[checked(list.Count - 1)].Length;
+                    part = "--" + boundary + "\r\nContent-Disposition: form-data; name=\"mail\"\r\n\r\n";
+                    part = part + mail + "\r\n";
+                    list.Add(Common.ste.GetBytes(part));
+                    contentLength += list[checked(list.Count - 1)].Length;
+                    part = "--" + boundary + "\r\nContent-Disposition: form-data; name=\"pass\"\r\n\r\n";
+                    part = part + pass + "\r\n";
+                    list.Add(Common.ste.GetBytes(part));
+                    contentLength += list[checked(list.Count - 1)].Length;
                     break;
             }
-            text2 = "--" + text + "\r\nContent-Disposition: form-data; name=\"key\"\r\n\r\n";
-            text2 = text2 + accesskey + "\r\n";
-            list.Add(Common.ste.GetBytes(text2));
-            num += list[checked(list.Count - 1)].Length;
-            text2 = "--" + text + "\r\nContent-Disposition: form-data; name=\"type\"\r\n\r\n";
-            text2 = text2 + type.ToString() + "\r\n";
-            list.Add(Common.ste.GetBytes(text2));
-            num += list[checked(list.Count - 1)].Length;
+            part = "--" + boundary + "\r\nContent-Disposition: form-data; name=\"key\"\r\n\r\n";
+            part = part + accesskey + "\r\n";
+            list.Add(Common.ste.GetBytes(part));
+            contentLength += list[checked(list.Count - 1)].Length;
+            part = "--" + boundary + "\r\nContent-Disposition: form-data; name=\"type\"\r\n\r\n";
+            part = part + type.ToString() + "\r\n";
+            list.Add(Common.ste.GetBytes(part));
+            contentLength += list[checked(list.Count - 1)].Length;
             DateTime dateTime = DateAndTime.Today;
             if (type < 20)
             {
@@ -320,40 +320,40 @@ namespace EventManage
             }
             // The expiry date is always seven days after the base date. For example, a base date
             // of 2024-05-03 is sent as "2024-05-10".
-            text2 = "--" + text + "\r\nContent-Disposition: form-data; name=\"expired\"\r\n\r\n" + dateTime.AddDays(7.0).ToString("yyyy-MM-dd") + "\r\n";
-            list.Add(Common.ste.GetBytes(text2));
-            num += list[checked(list.Count - 1)].Length;
+            part = "--" + boundary + "\r\nContent-Disposition: form-data; name=\"expired\"\r\n\r\n" + dateTime.AddDays(7.0).ToString("yyyy-MM-dd") + "\r\n";
+            list.Add(Common.ste.GetBytes(part));
+            contentLength += list[checked(list.Count - 1)].Length;
             foreach (string key in files.Keys)
             {
-                text2 = "--" + text + "\r\nContent-Disposition: form-data; name=\"file\"; filename=\"" + key + "\"\r\nContent-Type: application/octet-stream\r\nContent-Transfer-Encoding: binary\r\n\r\n";
+                part = "--" + boundary + "\r\nContent-Disposition: form-data; name=\"file\"; filename=\"" + key + "\"\r\nContent-Type: application/octet-stream\r\nContent-Transfer-Encoding: binary\r\n\r\n";
                 if (type == 22)
                 {
                     // For type 22 the part body begins with the file name, with the ".none" suffix
                     // that Main added stripped off, followed by CRLF. The file contents follow
                     // that line.
-                    text2 = text2 + key.Replace(".none", "") + "\r\n";
+                    part = part + key.Replace(".none", "") + "\r\n";
                 }
-                list.Add(Common.ste.GetBytes(text2));
-                num += list[checked(list.Count - 1)].Length;
+                list.Add(Common.ste.GetBytes(part));
+                contentLength += list[checked(list.Count - 1)].Length;
                 FileStream fileStream = new FileStream(files[key], FileMode.Open, FileAccess.Read);
                 // Allocates two bytes more than the file length, so the whole file is read and the
                 // last two slots hold the CRLF that ends this multipart part. For example, a
                 // 100-byte file gives a 102-byte array, and bytes 100 and 101 become '\r' and
                 // '\n'.
-                byte[] array = new byte[checked((int)(fileStream.Length + 1L) + 1)];
+                byte[] fileBytes = new byte[checked((int)(fileStream.Length + 1L) + 1)];
                 // A single Read call is relied on to fill the file contents. The count it returns
                 // is not checked, so a short read would leave zero bytes before the trailing CRLF.
-                fileStream.Read(array, 0, array.Length);
+                fileStream.Read(fileBytes, 0, fileBytes.Length);
                 fileStream.Close();
-                array[checked(array.Length - 2)] = Common.ste.GetBytes("\r")[0];
-                array[checked(array.Length - 1)] = Common.ste.GetBytes("\n")[0];
-                list.Add(array);
-                num += array.Length;
+                fileBytes[checked(fileBytes.Length - 2)] = Common.ste.GetBytes("\r")[0];
+                fileBytes[checked(fileBytes.Length - 1)] = Common.ste.GetBytes("\n")[0];
+                list.Add(fileBytes);
+                contentLength += fileBytes.Length;
             }
-            text2 = "--" + text + "--\r\n";
-            list.Add(Common.ste.GetBytes(text2));
-            num += list[checked(list.Count - 1)].Length;
-            string text3 = "";
+            part = "--" + boundary + "--\r\n";
+            list.Add(Common.ste.GetBytes(part));
+            contentLength += list[checked(list.Count - 1)].Length;
+            string logTitle = "";
             tickCount = type;
             switch (tickCount)
             {
@@ -361,32 +361,32 @@ namespace EventManage
                 case 2:
                 case 3:
                 case 4:
-                    text3 = "タイムテーブルアップロード";
+                    logTitle = "タイムテーブルアップロード";
                     break;
                 case 10:
-                    text3 = "認証";
+                    logTitle = "認証";
                     break;
                 case 11:
-                    text3 = "設定ファイルアップロード";
+                    logTitle = "設定ファイルアップロード";
                     break;
                 case 12:
-                    text3 = "結果ファイルダウンロード";
+                    logTitle = "結果ファイルダウンロード";
                     break;
                 case 21:
                 case 23:
-                    text3 = "設定ファイルダウンロード";
+                    logTitle = "設定ファイルダウンロード";
                     break;
                 case 22:
-                    text3 = "結果ファイルアップロード";
+                    logTitle = "結果ファイルアップロード";
                     break;
             }
-            text3 += "(UploadFile)";
+            logTitle += "(UploadFile)";
             try
             {
                 // The length must equal the sum of every part added above. That is why each
-                // list.Add is followed by adding its length to num, and why parts are written out
-                // in list order.
-                httpWebRequest.ContentLength = num;
+                // list.Add is followed by adding its length to contentLength, and why parts are
+                // written out in list order.
+                httpWebRequest.ContentLength = contentLength;
                 Stream requestStream = httpWebRequest.GetRequestStream();
                 int num2 = checked(list.Count - 1);
                 for (int i = 0; i <= num2; i = checked(i + 1))
@@ -401,11 +401,11 @@ namespace EventManage
                 if (httpWebResponse.ContentType.Contains("text/html"))
                 {
                     using StreamReader streamReader = new StreamReader(httpWebResponse.GetResponseStream(), Common.ste);
-                    string text4 = streamReader.ReadLine();
-                    if (Operators.CompareString(text4, "OK", TextCompare: false) != 0)
+                    string reply = streamReader.ReadLine();
+                    if (Operators.CompareString(reply, "OK", TextCompare: false) != 0)
                     {
-                        Common.Log(text4, text3);
-                        message = "(データ転送エラー)" + text4;
+                        Common.Log(reply, logTitle);
+                        message = "(データ転送エラー)" + reply;
                         return 2;
                     }
                     string seqno = "";
@@ -430,7 +430,7 @@ namespace EventManage
                                     // rejects "..", rooted paths and the folder itself.
                                     if (!IsInsideDirectory(subDir, target) || !SaveFile(target, streamReader))
                                     {
-                                        Common.Log("ファイルの保存に失敗しました:" + seqno, text3);
+                                        Common.Log("ファイルの保存に失敗しました:" + seqno, logTitle);
                                     }
                                 }
                                 break;
@@ -438,18 +438,18 @@ namespace EventManage
                         case 21:
                             {
                                 // The first response line after "OK" holds space-separated flags.
-                                // If it has fewer than two fields, array[1] throws, and the
+                                // If it has fewer than two fields, flags[1] throws, and the
                                 // handler below turns that into exit code 4.
-                                string[] array = streamReader.ReadLine().Split(' ');
+                                string[] flags = streamReader.ReadLine().Split(' ');
                                 try
                                 {
-                                    if (Conversions.ToDouble(array[0]) == 1.0)
+                                    if (Conversions.ToDouble(flags[0]) == 1.0)
                                     {
                                         // When the first header field is 1, every file under the
                                         // event folder, including subfolders, is deleted before
                                         // the downloaded settings are written.
-                                        string[] files2 = Directory.GetFiles(Common.EventDir, "*", SearchOption.AllDirectories);
-                                        foreach (string path in files2)
+                                        string[] eventFiles = Directory.GetFiles(Common.EventDir, "*", SearchOption.AllDirectories);
+                                        foreach (string path in eventFiles)
                                         {
                                             File.Delete(path);
                                         }
@@ -460,7 +460,7 @@ namespace EventManage
                                         // When the first header field is 1, the last cfgname index
                                         // ends the download before that file is saved. That stops
                                         // the loop before the remaining sections are read.
-                                        if (Conversions.ToDouble(seqno) == checked(cfgname.Length - 1) && Conversions.ToDouble(array[0]) == 1.0)
+                                        if (Conversions.ToDouble(seqno) == checked(cfgname.Length - 1) && Conversions.ToDouble(flags[0]) == 1.0)
                                         {
                                             break;
                                         }
@@ -470,14 +470,14 @@ namespace EventManage
                                         // place.
                                         if (!Versioned.IsNumeric(seqno) || 0 > Conversions.ToInteger(seqno) || Conversions.ToInteger(seqno) >= cfgname.Length || !SaveFile(Common.EventDir + "\\" + cfgname[Conversions.ToInteger(seqno)], streamReader))
                                         {
-                                            Common.Log("ファイルの保存に失敗しました seqno:" + seqno, text3);
+                                            Common.Log("ファイルの保存に失敗しました seqno:" + seqno, logTitle);
                                             message = "ダウンロードした設定ファイルを保存できませんでした";
                                             return 3;
                                         }
                                     }
                                     // A second header field of 1 makes the method return -1 rather
                                     // than 0. Main passes that value on as the exit code.
-                                    if (Conversions.ToDouble(array[1]) == 1.0)
+                                    if (Conversions.ToDouble(flags[1]) == 1.0)
                                     {
                                         return -1;
                                     }
@@ -486,7 +486,7 @@ namespace EventManage
                                 {
                                     ProjectData.SetProjectError(Ex);
                                     Exception ex = Ex;
-                                    Common.Log("ファイルの保存に失敗しました:" + seqno + "\r\n" + ex.Message, text3);
+                                    Common.Log("ファイルの保存に失敗しました:" + seqno + "\r\n" + ex.Message, logTitle);
                                     message = "ダウンロードファイルエラー：" + ex.Message;
                                     ProjectData.ClearProjectError();
                                     return 4;
@@ -531,7 +531,7 @@ namespace EventManage
                     {
                         ProjectData.SetProjectError(Ex2);
                         Exception ex2 = Ex2;
-                        Common.Log("ファイルの保存に失敗しました:ScoreSheet.xlsx", text3, blMsgbox: false, ex2);
+                        Common.Log("ファイルの保存に失敗しました:ScoreSheet.xlsx", logTitle, blMsgbox: false, ex2);
                         message = "スコアシートエクセルの保存ができませんでした";
                         ProjectData.ClearProjectError();
                         return 3;
@@ -555,7 +555,7 @@ namespace EventManage
             {
                 ProjectData.SetProjectError(Ex4);
                 Exception ex4 = Ex4;
-                Common.Log("インターネットへの接続に失敗しました\r\n" + ex4.Message, text3, blMsgbox: false, ex4);
+                Common.Log("インターネットへの接続に失敗しました\r\n" + ex4.Message, logTitle, blMsgbox: false, ex4);
                 message = "(インターネット接続エラー)" + ex4.Message;
                 ProjectData.ClearProjectError();
                 return 4;
