@@ -627,14 +627,14 @@ Public Class ResultManage
             ' on the next page.
             Static iConstItems As Integer = iConstTopPos '常に１オリジン
             Dim iMnBottomLine As Integer = e.MarginBounds.Y   '上部印字座標
-            Dim blNoView As Boolean = True '最初は「印刷する」が常にTrue
+            Dim blPrint As Boolean = True '最初は「印刷する」が常にTrue
             Dim cpd = DirectCast(sender, CountPrintDocument) 'PrintDocument呼び出し
             ' Pages outside FromPage..ToPage are still laid out so the counters advance, but
             ' nothing is drawn on them.
             If cpd.PrinterSettings.PrintRange = PrintRange.SomePages AndAlso
                 (cpd.PrintedPage < cpd.PrinterSettings.FromPage OrElse
                  cpd.PrintedPage > cpd.PrinterSettings.ToPage) Then
-                blNoView = False ''今回印刷しないページ
+                blPrint = False ''今回印刷しないページ
             End If
             While PrintCollection.Count >= iCntItems '残りのデータ
                 '種目タブがある場合は常に０行目にタブテキストをセットする
@@ -643,7 +643,7 @@ Public Class ResultManage
                     'トーナメントから表示
                     If PrintTornamentFromForm(e.Graphics, e.MarginBounds,
                                  PrintCollection.Item(iCntItems).source,
-                                 blNoView, iMnBottomLine, iConstItems) = False Then
+                                 blPrint, iMnBottomLine, iConstItems) = False Then
                         'トーナメント終了
                         iConstItems = iConstTopPos
                     Else
@@ -697,7 +697,7 @@ Public Class ResultManage
                         If Y + iMnBottomLine + sz1st.Height > e.MarginBounds.Bottom Then
                             Exit While
                         End If
-                        If blNoView Then
+                        If blPrint Then
                             'その後の描画
                             If iConstItems = 1 Then
                                 e.Graphics.DrawString(ClassTabs(ClassTabs.Count), fnt, Brushes.Black, e.MarginBounds.X, iMnBottomLine)
@@ -725,7 +725,7 @@ Public Class ResultManage
             End While
 NextPage:
             '印刷されたときの処理
-            If blNoView AndAlso blPrintPage Then
+            If blPrint AndAlso blPrintPage Then
                 ' Page number drawn just below the bottom margin line.
                 e.Graphics.DrawString("- " & cpd.PrintedPage & " -",
                                       PrintNormalFont, Brushes.Black,
@@ -745,7 +745,7 @@ NextPage:
             e.HasMorePages = True
             ' A drawn page returns so the printing system asks for the next one. A skipped page
             ' only bumps the page counter and lays out the next page in this same call.
-            If blNoView Then Exit While
+            If blPrint Then Exit While
             cpd.GoNextPage()
         End While
     End Sub
@@ -755,13 +755,13 @@ NextPage:
         While True
             Static iConstItems As Integer = iConstTopPos '常に１オリジン
             Dim iMnBottomLine As Integer = e.MarginBounds.Y   '上部印字座標
-            Dim blNoView As Boolean = True '最初は「印刷する」が常にTrue
+            Dim blPrint As Boolean = True '最初は「印刷する」が常にTrue
             Dim fnt As New Font(PrintTitleFont, FontStyle.Bold Or FontStyle.Underline)
             Dim cpd = DirectCast(sender, CountPrintDocument) 'PrintDocument呼び出し
             If cpd.PrinterSettings.PrintRange = PrintRange.SomePages AndAlso
              (cpd.PrintedPage < cpd.PrinterSettings.FromPage OrElse
               cpd.PrintedPage > cpd.PrinterSettings.ToPage) Then
-                blNoView = False ''今回印刷しないページ
+                blPrint = False ''今回印刷しないページ
             End If
             While PrintCollection.Count >= iCntItems  '残りのデータ
                 '次の印刷スペースを確保する
@@ -781,7 +781,7 @@ NextPage:
                         g.Dispose()
                         bmp.Dispose()
                         If retArry(0) <> 0 Then
-                            If blNoView Then
+                            If blPrint Then
                                 PrintTornament(e.Graphics, PrintCollection.Item(iCntItems).key,
                                    e.MarginBounds.X, iMnBottomLine, e.MarginBounds.Width, e.MarginBounds.Bottom - iMnBottomLine,
                                      PrintCollection.Item(iCntItems).page, sz1st) '本文印刷
@@ -802,7 +802,7 @@ NextPage:
                                 Else
                                     sz1st = New Size(sz1st.Width, retArry(2))
                                 End If
-                                If blNoView Then
+                                If blPrint Then
                                     PrintTornament(e.Graphics, PrintCollection.Item(iCntItems).key,
                                     e.MarginBounds.X, iMnBottomLine, e.MarginBounds.Width, BottomLine - iMnBottomLine,
                                      PrintCollection.Item(iCntItems).page, sz1st) '本文印刷
@@ -815,7 +815,7 @@ NextPage:
                         'トーナメントから表示
                         If PrintTornamentFromForm(e.Graphics, e.MarginBounds,
                                 PrintCollection.Item(iCntItems).source,
-                                blNoView, iMnBottomLine, iConstItems) = False Then
+                                blPrint, iMnBottomLine, iConstItems) = False Then
                             'トーナメント終了
                             iConstItems = iConstTopPos
                         Else
@@ -829,7 +829,7 @@ NextPage:
                     ' The block list is 0-based and iConstItems is 1-based, so block n is
                     ' ccls(n-1). Only the first block gets True for the last argument.
                     While ccls.Count > iConstItems - 1
-                        Dim ch As Integer = PrintLeague(e.Graphics, blNoView, PrintCollection.Item(iCntItems).key,
+                        Dim ch As Integer = PrintLeague(e.Graphics, blPrint, PrintCollection.Item(iCntItems).key,
                             ccls(iConstItems - 1),
                             e.MarginBounds.X, iMnBottomLine, e.MarginBounds.Width, e.MarginBounds.Bottom - iMnBottomLine, iConstItems = 1)
                         ' A result of zero or less means the block did not fit, and it is kept for
@@ -858,7 +858,7 @@ NextPage:
 NextPage:
             fnt.Dispose()
             '印刷されたときの処理
-            If blNoView AndAlso blPrintPage Then
+            If blPrint AndAlso blPrintPage Then
                 e.Graphics.DrawString("- " & cpd.PrintedPage & " -",
                                       PrintNormalFont, Brushes.Black,
                                       e.MarginBounds.Width / 2 + 10, e.MarginBounds.Bottom)
@@ -873,7 +873,7 @@ NextPage:
                 Exit While
             End If
             e.HasMorePages = True
-            If blNoView Then Exit While
+            If blPrint Then Exit While
             cpd.GoNextPage()
         End While
     End Sub
