@@ -114,7 +114,7 @@ Public Class RemoteClient
         End Try
     End Sub
 
-    Private Sub rc_RaisePutEvent(ByVal type As DataType, ByVal message As String) Handles rc.RaiseReturnEvent
+    Private Sub rc_RaiseReturnEvent(ByVal type As DataType, ByVal message As String) Handles rc.RaiseReturnEvent
         If SetTextDic.ContainsKey(type) Then
             Dim f As Form = SetTextDic(type).Target
             If f.Created Then

@@ -165,11 +165,11 @@ Public Class CourtGroupSet
         InzDGV()
     End Sub
 
-    Private Sub CourtQry_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub CourtGroupSet_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
         SaveCourtInfo()
     End Sub
 
-    Private Sub CourtQry_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
+    Private Sub CourtGroupSet_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
         'DGVの高さを求める
         Dim dgHeight As Integer = 0
         For Each row As DataGridViewRow In DataGridView1.Rows

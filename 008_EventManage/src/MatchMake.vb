@@ -1,7 +1,7 @@
 Imports System.Threading
 Public Class MatchMake
 
-    Private Sub MatchMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MatchMake_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Common.SetControlFont(Me, Nothing)
 
         SetListView(False)

@@ -8,13 +8,13 @@ Public Class MemberTeamEdit
     Dim onExchange As Boolean = False
     Dim ExchangeMsg As MovableMessage = Nothing
     Dim ExchangeRow As Integer
-    Private Sub MemberEdit_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub MemberTeamEdit_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         'ファイルへの書き込み
         MemberTeamEditMain.Entrants.WriteConfig()
         MemberTeamEditMain.EventClasses.WriteConfig()
     End Sub
 
-    Private Sub MemberEdit_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub MemberTeamEdit_Load(sender As Object, e As EventArgs) Handles Me.Load
         Common.SetControlFont(Me, Nothing)
         DataGridView1.Font = New Font(Common.NormalFont.OriginalFontName, Common.NormalFont.Size + 1, FontStyle.Regular)
         ' Positions follow Label5 because the font was just changed.

@@ -4,7 +4,7 @@ Public Class OnGameQryClient
 	Inherits clsOnGameQry
 
 	Private strOnGameList As String
-	Private Sub OnGameQry_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub OnGameQryClient_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Common.SetControlFont(Me, Nothing)
 
 		Dim Lst() As String = strOnGameList.Split(New String() {vbCrLf}, StringSplitOptions.None)

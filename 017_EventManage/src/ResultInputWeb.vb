@@ -226,7 +226,7 @@ Public Class ResultInputWeb
         txtLine2.Text = ""
     End Sub
 
-    Private Sub ResultInput_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub ResultInputWeb_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ResultMain.ResltInputOn = False
     End Sub
 

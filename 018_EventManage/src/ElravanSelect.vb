@@ -1,6 +1,6 @@
 Public Class ElravanSelect
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ElravanSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SetControlFont(Me, Nothing)
 
         Dim strDrives() As String = System.IO.Directory.GetLogicalDrives
@@ -21,7 +21,7 @@ Public Class ElravanSelect
         End If
     End Sub
 
-    Private Sub EventSelect_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub ElravanSelect_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim dir As String = setting.lastpath
         If Not System.IO.Directory.Exists(dir) Then
             dir = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments)

@@ -13,7 +13,7 @@ Public Class CourtQry
     End Sub
 
     '----- フォームロード
-    Private Sub UnuseCourtQry_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub CourtQry_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SetControlFont(Me, Nothing)
         UpdateList()
     End Sub
