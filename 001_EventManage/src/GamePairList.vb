@@ -581,9 +581,9 @@ Public Class GamePairList
                                 ' A string entry is "block/rank". The rank must be a positive
                                 ' number no greater than that block's rank count, so rank 3 fails
                                 ' when the block ranks only 2.
-                                Dim entent() As String = CStr(mbr).Split("/"c)
-                                If IsNumeric(entent(1)) AndAlso CInt(entent(1)) > 0 Then
-                                    If EventClasses(item.Key.Replace("-@", "")).pm(1).block(entent(0)).rank < CInt(entent(1)) Then
+                                Dim blockRank() As String = CStr(mbr).Split("/"c)
+                                If IsNumeric(blockRank(1)) AndAlso CInt(blockRank(1)) > 0 Then
+                                    If EventClasses(item.Key.Replace("-@", "")).pm(1).block(blockRank(0)).rank < CInt(blockRank(1)) Then
                                         miss = True
                                     End If
                                 Else
@@ -632,9 +632,9 @@ Public Class GamePairList
                                     End If
 
                                 ElseIf mbr.GetType.Name = "String" Then
-                                    Dim entent() As String = CStr(mbr).Split("/"c)
-                                    If IsNumeric(entent(1)) AndAlso CInt(entent(1)) > 0 Then
-                                        If EventClasses(item.Key).pm(1).block(entent(0)).rank < CInt(entent(1)) Then
+                                    Dim blockRank() As String = CStr(mbr).Split("/"c)
+                                    If IsNumeric(blockRank(1)) AndAlso CInt(blockRank(1)) > 0 Then
+                                        If EventClasses(item.Key).pm(1).block(blockRank(0)).rank < CInt(blockRank(1)) Then
                                             miss = True
                                         End If
                                     Else

@@ -51,21 +51,21 @@ Public Class TornamentBase(Of T As {New})
     Private Sub CreateRankOrder()
         Try
             '2の乗数分だけ確保
-            Dim rum As Integer = 2
+            Dim slots As Integer = 2
             ' Rounds count up to a power of two, with a minimum of 2. For example, count 5 gives 8
             ' slots.
-            While count > rum
-                rum *= 2
+            While count > slots
+                slots *= 2
             End While
-            ReDim RankArray(0 To rum - 1)
-            Array.Clear(RankArray, 0, rum)
+            ReDim RankArray(0 To slots - 1)
+            Array.Clear(RankArray, 0, slots)
             ' Each rank goes into the half with fewer filled slots. A tie goes to the half holding
             ' the higher rank, then by low. With 4 slots the result is [1,4,3,2], so 1 plays 4 and
             ' 3 plays 2.
-            For ix As Integer = 1 To rum
-                SetRankToArray(RankArray, 0, rum - 1, ix, True)
+            For ix As Integer = 1 To slots
+                SetRankToArray(RankArray, 0, slots - 1, ix, True)
             Next
-            For ix As Integer = 0 To rum - 1
+            For ix As Integer = 0 To slots - 1
                 ' Ranks beyond count become 0, which marks a bye. With count 3, [1,0,3,2] gives
                 ' rank 1 a bye.
                 If RankArray(ix) > count Then RankArray(ix) = 0

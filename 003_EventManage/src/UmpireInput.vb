@@ -44,13 +44,13 @@ Public Class UmpireInput
             ' and 3 courts the slots are 0:[k0,k1,k2], 1:[k3,k4,k5] and 2:[k6], so the last slot
             ' may be shorter than the court count.
             While ind < lst.Count
-                Dim dttt As New List(Of String)
+                Dim slotKeys As New List(Of String)
                 For c As Integer = 0 To CourtNum(i) - 1
-                    dttt.Add(lst(ind).Key)
+                    slotKeys.Add(lst(ind).Key)
                     ind += 1
                     If ind >= lst.Count Then Exit For
                 Next
-                dTT(i).Add(no, dttt)
+                dTT(i).Add(no, slotKeys)
 
                 ' Both time-slot lists come only from the main arena (i = 0). The sub arena is
                 ' looked up with the same slot numbers.

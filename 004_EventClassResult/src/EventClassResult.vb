@@ -447,18 +447,18 @@ EndResult:
         ' Team events give no line. The class is the part of the game number before the first "-".
         If EventClasses.Item(strGameno.Split("-")(0)).type = EventManage.EventClass.TYPE_TEAM Then Return ""
 
-        Dim ltmp As Integer = MatchResults.GetPlayers(strGameno, 0, True)
-        Dim lrmp As Integer = MatchResults.GetPlayers(strGameno, 1, True)
-        If lrmp = 0 OrElse ltmp = 0 Then Return ""
+        Dim leftPlayer As Integer = MatchResults.GetPlayers(strGameno, 0, True)
+        Dim rightPlayer As Integer = MatchResults.GetPlayers(strGameno, 1, True)
+        If rightPlayer = 0 OrElse leftPlayer = 0 Then Return ""
 
         ' Court 0, or PrintwithoutCourt, writes an empty quoted field instead of the number.
         Dim courtstr As String = IIf(iCourt = 0 OrElse Common.setting.PrintwithoutCourt = True, """""", iCourt.ToString)
 
         ' This is team1, plus "・team2" only when team2 is set and differs. "A","B" gives "A・B";
         ' "A","A" gives "A".
-        Dim strly As String = Entrants.Item(ltmp).team1 & IIf(Entrants.Item(ltmp).team1 = Entrants.Item(ltmp).team2 OrElse Entrants.Item(ltmp).team2 = "", "", "・" & Entrants.Item(ltmp).team2)
-        Dim strry As String = Entrants.Item(lrmp).team1 & IIf(Entrants.Item(lrmp).team1 = Entrants.Item(lrmp).team2 OrElse
-                                                           Entrants.Item(lrmp).team2 = "", "", "・" & Entrants.Item(lrmp).team2)
+        Dim strly As String = Entrants.Item(leftPlayer).team1 & IIf(Entrants.Item(leftPlayer).team1 = Entrants.Item(leftPlayer).team2 OrElse Entrants.Item(leftPlayer).team2 = "", "", "・" & Entrants.Item(leftPlayer).team2)
+        Dim strry As String = Entrants.Item(rightPlayer).team1 & IIf(Entrants.Item(rightPlayer).team1 = Entrants.Item(rightPlayer).team2 OrElse
+                                                           Entrants.Item(rightPlayer).team2 = "", "", "・" & Entrants.Item(rightPlayer).team2)
 
         Dim umpire As String = DivideUmpire(MatchResults.Item(strGameno).strUmpire)
         Dim linesman As String = DivideUmpire(MatchResults.Item(strGameno).strLinesman)
@@ -472,10 +472,10 @@ EndResult:
                courtstr & " " &
                EventDate & " """ &
                 EventClasses.Item(MatchResults.Item(strGameno).ClassName).EventName & """ """ &
-                Entrants.Item(ltmp).kana1 & """ """ & Entrants.Item(ltmp).name1 & """ """ &
-                Entrants.Item(ltmp).kana2 & """ """ & Entrants.Item(ltmp).name2 & """ """ &
-                Entrants.Item(lrmp).kana1 & """ """ & Entrants.Item(lrmp).name1 & """ """ &
-                Entrants.Item(lrmp).kana2 & """ """ & Entrants.Item(lrmp).name2 & """ """ &
+                Entrants.Item(leftPlayer).kana1 & """ """ & Entrants.Item(leftPlayer).name1 & """ """ &
+                Entrants.Item(leftPlayer).kana2 & """ """ & Entrants.Item(leftPlayer).name2 & """ """ &
+                Entrants.Item(rightPlayer).kana1 & """ """ & Entrants.Item(rightPlayer).name1 & """ """ &
+                Entrants.Item(rightPlayer).kana2 & """ """ & Entrants.Item(rightPlayer).name2 & """ """ &
                 strly & """ """ &
                 strry & """ """ &
                 umpire & """ """ &

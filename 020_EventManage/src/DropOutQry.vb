@@ -127,8 +127,8 @@ Public Class DropOutQry
                                                 ' Half the games, rounded up, is the winning count:
                                                 ' 3 games give 2 and 4 give 2. The withdrawing side
                                                 ' gets -99 in its column.
-                                                Dim gread As Integer = Math.Ceiling(ec.TeamGame.Games(jj) / 2)
-                                                dblResult(jj) = New Integer() {IIf(ii = 0 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gread), IIf(ii = 1 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gread)}
+                                                Dim gamesToWin As Integer = Math.Ceiling(ec.TeamGame.Games(jj) / 2)
+                                                dblResult(jj) = New Integer() {IIf(ii = 0 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gamesToWin), IIf(ii = 1 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gamesToWin)}
                                             Next
                                             t.WriteConfig()
                                             ec = Nothing

@@ -490,8 +490,8 @@ Module ResultMain
             Else
                 ' A non-numeric entry has the form "block/rank" and is shown as that block's
                 ' ranked qualifier.
-                Dim uma() As String = load(i).ToString.Split(CChar("/"))
-                g.DrawString(uma(0) & " ブロック" & uma(1) & " 位", fNorm, Brushes.Black, cellX, y + NameSize.Height * 3 / 4)
+                Dim blockRank() As String = load(i).ToString.Split(CChar("/"))
+                g.DrawString(blockRank(0) & " ブロック" & blockRank(1) & " 位", fNorm, Brushes.Black, cellX, y + NameSize.Height * 3 / 4)
             End If
             cellX += cellWi
         Next
@@ -543,8 +543,8 @@ Module ResultMain
                 If ent.team2 <> "" Then DrawJustify(g, "(" & ent.team2 & ")", f, x, y + NameSize.Height, NameSize.Width, NameSize.Height)
             End If
         Else
-            Dim uma() As String = str.Split(CChar("/"))
-            DrawJustify(g, uma(0) & " ブロック" & uma(1) & " 位", f, x, y - NameSize.Height / 2, NameSize.Width, NameSize.Height)
+            Dim blockRank() As String = str.Split(CChar("/"))
+            DrawJustify(g, blockRank(0) & " ブロック" & blockRank(1) & " 位", f, x, y - NameSize.Height / 2, NameSize.Width, NameSize.Height)
         End If
     End Sub
 
