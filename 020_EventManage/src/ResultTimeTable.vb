@@ -501,13 +501,12 @@ Partial Public Class ResultTimeTable
 			Next
 			If cell.Style.BackColor = sc.Finish OrElse cell.Style.BackColor = sc.Temporary Then Mainform.ReleasePostPone(strGameNo)
 			'記録席のオート選択が有効なら、すぐ隣にある試合を表示対象にする
-			'#280		仮試合終了してもオートモードが働かない
-			If isAutoModeEnabled AndAlso (cell.Style.BackColor = sc.Finish OrElse cell.Style.BackColor = sc.Temporary) Then	'#280
+			If isAutoModeEnabled AndAlso (cell.Style.BackColor = sc.Finish OrElse cell.Style.BackColor = sc.Temporary) Then
 				Dim strPostPone As String = ""
 				SkipReasons.Clear()
 				' Each pass assigns one game and marks its court in play, which ends the loop once
 				' no automatic court is free.
-				Do While IsExistVacantCourt()		'#299	引き続きの入力コートがない場合はページNo.のリセットを行わない
+				Do While IsExistVacantCourt()		'引き続きの入力コートがない場合はページNo.のリセットを行わない
 					Dim strUmpire As String() = Nothing
 					Dim strLinesman As String() = Nothing
 					Dim nextCell As DataGridViewCheckBoxLabelCellEx = GetNextGameSearchAuto(cell.Tag, SkipReasons, strUmpire, strLinesman, False)
@@ -684,15 +683,15 @@ Partial Public Class ResultTimeTable
 							Exit For
 						End If
 						If reason.Exists(cellTemp.Value) Then Continue For
-						'コート毎オートの場合は自コート正順または他コート逆順とする	'#215
+						'コート毎オートの場合は自コート正順または他コート逆順とする
 						If (blCourt OrElse Not (AutoMode <> AutoWay.LeagueCourt OrElse Not EventClasses.IsLeague(cellTemp.Value.ToString))) AndAlso
 							cellTemp.Tag <> iCourt Then Continue For
 						If Not blCourt AndAlso AutoMode = AutoWay.LeagueCourt AndAlso EventClasses.IsLeague(cellTemp.Value.ToString) Then Continue For
-						'対戦中の試合を待つ設定、かつ未入力の試合であれば、冒頭で試合を記録する	#215
+						'対戦中の試合を待つ設定、かつ未入力の試合であれば、冒頭で試合を記録する
 						If blTablet AndAlso gs = MatchResult.GameStatus.OnGame Then
 							If cellTemp.Tag <> iCourt Then Continue For
 						End If
-						'コートオートでリーグ戦な場合はコート未入力分を引き受ける	#215
+						'コートオートでリーグ戦な場合はコート未入力分を引き受ける
 						If blCourt AndAlso AutoMode = AutoWay.LeagueCourt AndAlso gs <> MatchResult.GameStatus.GameFinished AndAlso gs <> MatchResult.GameStatus.DropOut AndAlso
 							gs <> MatchResult.GameStatus.Temporary AndAlso Not EventClasses.IsLeague(cellTemp.Value.ToString) Then
 							iRowIndex = iRow
@@ -2603,7 +2602,7 @@ Partial Public Class ResultTimeTable
         ' Upper-casing lets a lowercase key open the search too.
         Dim key As String = StrConv(e.KeyChar, VbStrConv.Uppercase)
         Select Case key
-            Case "M", "W", "X", "F" 'Add v1.5.3
+            Case "M", "W", "X", "F"
                 Dim f As New NewInputBox("試合番号を入力してください(小文字OK)", "検索中...", key)
                 f.input.CharacterCasing = CharacterCasing.Upper
                 f.input.SelectionStart = key.Length
@@ -2656,11 +2655,11 @@ Partial Public Class ResultTimeTable
             ElseIf MatchResults.ContainsKey(tb.Text) Then
 
                 Dim r As DataGridViewCell = DataGridView1.FindCell(tb.Text)
-                If r IsNot Nothing Then CType(DataGridView1, DataGridView).CurrentCell = r  'Upd v1.2.0 塗りつぶす
+                If r IsNot Nothing Then CType(DataGridView1, DataGridView).CurrentCell = r  '塗りつぶす
                 ' A known game with no cell in this grid belongs to another arena.
                 tb.Parent.Text = IIf(r Is Nothing, "アリーナが違います", "見つかりました")
 
-                tb.Tag = r 'Upd v1.2.0 塗りつぶす
+                tb.Tag = r '塗りつぶす
                 If r IsNot Nothing Then
                     r.Style.Font = New Font(DataGridView1.Font, FontStyle.Underline Or FontStyle.Bold)
                     r.Style.SelectionForeColor = Color.DarkRed
@@ -2690,7 +2689,7 @@ Partial Public Class ResultTimeTable
         End If
         ' Assigning Text moves the caret, so it is put back at the end.
         tb.SelectionStart = tb.Text.Length
-        tb.Parent.Text = "検索中..." 'Add V1.2.0
+        tb.Parent.Text = "検索中..."
     End Sub
 
     Private Sub tsmiResultWrite_Click(sender As Object, e As EventArgs) Handles tsmiResultWrite.Click
