@@ -27,7 +27,7 @@ Public Module Remote
                         Continue For
                     End If
                 End If
-                Return CType(address.ToString, String)
+                Return address.ToString
             End If
         Next
         Return ""

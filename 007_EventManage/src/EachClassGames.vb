@@ -27,7 +27,7 @@ Public Class EachClassGames
         Common.SetControlFont(Me, Nothing)
         Dim matchResultCount As Integer = TimeTableMain.MatchResults.MatchResultInClass(ec.key, 0, False).Count
         Label1.Text = ec.EventName
-        Label2.Tag = CInt(matchResultCount)
+        Label2.Tag = matchResultCount
         Label2.Text = CStr(Label2.Tag) & " 試合"
         Dim pm As PM_League = Nothing
         Dim num As Integer = 0
@@ -151,7 +151,7 @@ Public Class EachClassGames
                     ' The final league's pairings live under the class key with "-@" and block
                     ' "@".
                     Dim gp As GamePairLeague = TryCast(EventClassSetting.SettingCommon.GamePair.GetList(ec.key & "-@", EventClass.PMType.League), GamePairLeague)
-                    Dim n As Integer = gp.NoHeld(CStr("@")).Count()
+                    Dim n As Integer = gp.NoHeld("@").Count()
                     Dim lvi As ListViewItem = ListView2.Items.Add("")
                     lvi.SubItems.Add("決勝ブロック")
                     lvi.SubItems.Add(CStr(Common.setting.LeagueOrder(lb.entries).Length - n) & " 試合")

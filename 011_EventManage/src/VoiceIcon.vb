@@ -230,7 +230,7 @@ Public Class VoiceIcon
                 voice.StartConect(RemoteIP, RemotePort)
                 ' opt2 carries "volume,offtime", as sent by "release 0 -1,0". Anything other than
                 ' two numbers falls back to StartPlay(-1).
-                Dim args() As String = CStr(opt2).Split(",")
+                Dim args() As String = opt2.Split(",")
                 If args.Length = 2 AndAlso IsNumeric(args(0)) AndAlso IsNumeric(args(1)) Then
                     chat.StartPlay(CInt(args(0)), CInt(args(1)))
                     If UdpVoiceData.IsValidAddr(RemoteIP) AndAlso opt = "0" Then

@@ -207,7 +207,7 @@ Public Class ResultTimeTableWeb
         ' Stops a pending single-click toggle so the double-click does not also start or stop the
         ' match.
         Me.Timer1.Stop()
-        If EventClasses.Item(GameNo.ToString.Split("-")(0)).type = 0 Then
+        If EventClasses.Item(GameNo.Split("-")(0)).type = 0 Then
             '団体個人
             Dim dlg As New ResultTeamInputWeb(GameNo)
             If Not dlg.error_ Then dlgRes = dlg.ShowDialog

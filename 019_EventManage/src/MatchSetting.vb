@@ -576,7 +576,7 @@ Public Class MatchSetting
                 Exit Sub
             End If
         End If
-        SettingCommon.GamePair.AddReplace(type, cls, CStr(parm))
+        SettingCommon.GamePair.AddReplace(type, cls, parm)
     End Sub
     Private Sub ReleaseClass(ByVal cls As String)
         If EdittedClass.ContainsKey(cls) Then

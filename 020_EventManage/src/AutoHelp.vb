@@ -10,7 +10,7 @@ Public Class AutoHelp
         ' Setting the index raises SelectedIndexChanged, which fills the list. This must happen
         ' before the index 2 branch reads the item rectangles.
         ComboBox1.SelectedIndex = 0
-        SetControlFont(CType(Me, Control), Nothing)
+        SetControlFont(Me, Nothing)
         Select Case index
             Case 1
                 ListView1.Visible = False

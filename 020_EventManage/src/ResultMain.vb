@@ -205,7 +205,7 @@ Module ResultMain
         Dim Title As String = EventClasses(key).EventName & IIf(EventClasses(key).PlayMethod = EventClass.PMType.LeageTornament, " 決勝トーナメント", "")
         Dim size As SizeF = g.MeasureString(Title, fKey, 500)
         Dim margin As Integer = 10
-        Dim roundsize As String = CStr(4)
+        Dim roundsize As Double = 4
 
         Dim ax As Single = x + NameSize.Width + 5
         Dim bx As Single = x + width - NameSize.Width
@@ -244,7 +244,7 @@ Module ResultMain
 
                         g.DrawLine(Pens.Black, ax, ay, ax + NameSize.Width, ay)
                         Dim fsize As SizeF = g.MeasureString(round.ToString, fNorm, 50)
-                        g.DrawString(round.ToString, fNorm, Brushes.Black, ax - fsize.Width - CType(roundsize, Double), ay - CType(roundsize, Double))
+                        g.DrawString(round.ToString, fNorm, Brushes.Black, ax - fsize.Width - roundsize, ay - roundsize)
                         round += 1
 
                         g.DrawLine(Pens.Black, ax, palList.Item(i), ax, palList.Item(i + 1))
@@ -348,9 +348,9 @@ Module ResultMain
 
                             If i < startW Then
                                 Dim fsize As SizeF = g.MeasureString(round.ToString, fNorm, 50)
-                                g.DrawString(round.ToString, fNorm, Brushes.Black, rx - fsize.Width - CType(roundsize, Double), ay - CType(roundsize, Double))
+                                g.DrawString(round.ToString, fNorm, Brushes.Black, rx - fsize.Width - roundsize, ay - roundsize)
                             Else
-                                g.DrawString(round.ToString, fNorm, Brushes.Black, rx + CType(roundsize, Double), ay - CType(roundsize, Double))
+                                g.DrawString(round.ToString, fNorm, Brushes.Black, rx + roundsize, ay - roundsize)
                             End If
 
                             round += 1
@@ -374,9 +374,9 @@ Module ResultMain
             Dim fsz As SizeF = g.MeasureString(round.ToString, fNorm, 50)
             ' These two numbers label the last match of each half. The Quana block below refers to
             ' them as round-2 and round-1.
-            g.DrawString(round.ToString, fNorm, Brushes.Black, fnLx - fsz.Width - CType(roundsize, Double), (fnLy + fnRy) / 2 - CType(roundsize, Double))
+            g.DrawString(round.ToString, fNorm, Brushes.Black, fnLx - fsz.Width - roundsize, (fnLy + fnRy) / 2 - roundsize)
             round += 1
-            g.DrawString(round.ToString, fNorm, Brushes.Black, rx + CType(roundsize, Double), (fnLy + fnRy) / 2 - CType(roundsize, Double))
+            g.DrawString(round.ToString, fNorm, Brushes.Black, rx + roundsize, (fnLy + fnRy) / 2 - roundsize)
             round += 1
             If blQuana Then
                 rx = x + NameSize.Width
@@ -389,8 +389,8 @@ Module ResultMain
                 g.DrawString((round - 2) & " の敗者", fNorm, Brushes.Black, x, ay - CType(NameSize.Height, Double) \ 2)
                 g.DrawString((round - 1) & " の敗者", fNorm, Brushes.Black, x, ay + NameSize.Height * 1.5)
 
-                g.DrawString(round.ToString, fNorm, Brushes.Black, rx + (dsx * 2) - fsz.Width - CType(roundsize, Double), ay + CInt(NameSize.Height) \ 2)
-                g.DrawString("３位", fNorm, Brushes.Black, rx + (dsx * 4) + CType(roundsize, Double), ay + CInt(NameSize.Height) \ 2)
+                g.DrawString(round.ToString, fNorm, Brushes.Black, rx + (dsx * 2) - fsz.Width - roundsize, ay + CInt(NameSize.Height) \ 2)
+                g.DrawString("３位", fNorm, Brushes.Black, rx + (dsx * 4) + roundsize, ay + CInt(NameSize.Height) \ 2)
                 round += 1
             End If
             ay = (fnLy + fnRy) / 2

@@ -371,7 +371,7 @@ Partial Public Class ResultTimeTable
             ' The part of the game number before the first "-" is the event class key. Type 0
             ' opens the team dialog, and any other type opens the individual dialog. No dialog
             ' opens when error_ is set.
-            If EventClassResult.EventClasses(GameNo.ToString.Split("-")(0)).type = 0 Then
+            If EventClassResult.EventClasses(GameNo.Split("-")(0)).type = 0 Then
 
                 Dim frm As New ResultTeamInput(GameNo)
                 If Not frm.error_ Then frm.ShowDialog()
@@ -2655,7 +2655,7 @@ Partial Public Class ResultTimeTable
             ElseIf MatchResults.ContainsKey(tb.Text) Then
 
                 Dim r As DataGridViewCell = DataGridView1.FindCell(tb.Text)
-                If r IsNot Nothing Then CType(DataGridView1, DataGridView).CurrentCell = r  '塗りつぶす
+                If r IsNot Nothing Then DataGridView1.CurrentCell = r  '塗りつぶす
                 ' A known game with no cell in this grid belongs to another arena.
                 tb.Parent.Text = IIf(r Is Nothing, "アリーナが違います", "見つかりました")
 
