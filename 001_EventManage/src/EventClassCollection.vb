@@ -89,7 +89,7 @@ Public Class EventClassCollection
             Dim l As New List(Of EventClass)
             For Each ec As EventClass In Items
                 If blAll OrElse ec.MemberCount > 0 Then
-                    If Team = 0 OrElse (Team = 1 AndAlso ec.type = 0) OrElse (Team = 2 AndAlso ec.type > 0) Then
+                    If Team = 0 OrElse (Team = 1 AndAlso ec.type = EventClass.TYPE_TEAM) OrElse (Team = 2 AndAlso ec.type > 0) Then
                         l.Add(ec)
                     End If
                 End If
@@ -361,7 +361,7 @@ Public Class EventClassCollection
             fs = New StreamWriter(EventDir & "\" & FileName, False, ste)
             fs.WriteLine("大会名=" & FormalEventName)
             For Each ec As EventClass In Items
-                If ec.type = 0 Then TeamGameExists = True
+                If ec.type = EventClass.TYPE_TEAM Then TeamGameExists = True
                 fs.WriteLine("::Class")
                 fs.WriteLine(Join(ec.EventName, ec.key, ec.type, CInt(IIf(ec.rallypoint, 1, 0))))
 

@@ -494,7 +494,7 @@ Public Class MemberListView
             Me.Columns.Add("所属１")
             Me.Columns.Add("名前２")
             Me.Columns.Add("所属２")
-        ElseIf ec.type = 0 Then
+        ElseIf ec.type = EventManage.EventClass.TYPE_TEAM Then
             Me.Columns.Add("名前")
         End If
 
@@ -518,7 +518,7 @@ Public Class MemberListView
                     lvi.SubItems(0).ForeColor = Color.DarkBlue
                     lvi.SubItems(0).Tag = True
                 End If
-            ElseIf ec.type = 0 Then
+            ElseIf ec.type = EventManage.EventClass.TYPE_TEAM Then
                 lvi.Text = Entrants(no).TeamName
             End If
 

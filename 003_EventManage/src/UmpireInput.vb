@@ -736,7 +736,7 @@ Public Class UmpireInput
                 If kv.Key = "" Then Continue For
                 ' The class name is the part of the key before "-". Classes of type 0 are never
                 ' printed.
-                If EventClassResult.EventClasses(kv.Key.ToString.Split("-"c)(0)).type = 0 Then Continue For
+                If EventClassResult.EventClasses(kv.Key.ToString.Split("-"c)(0)).type = EventClass.TYPE_TEAM Then Continue For
                 Dim st As MatchResult.GameStatus = EventClassResult.MatchResults.GetGameStat(kv.Key)
                 If st <> MatchResult.GameStatus.NotStart AndAlso st <> MatchResult.GameStatus.OnGame Then Continue For
 

@@ -162,7 +162,7 @@ Public Class ResultDisplay
                 ' For events of four or fewer entrants the third-place names are left blank, but
                 ' the cell Tag still holds the entrant number.
                 If i < 2 OrElse eMember > 4 Then
-                    If ResultDisplayMain.EventClasses(strClassKey).type = 0 Then
+                    If ResultDisplayMain.EventClasses(strClassKey).type = EventClass.TYPE_TEAM Then
                         strEntrant = ResultDisplayMain.Entrants(lEntrant).TeamName
                     Else
                         strEntrant = ResultDisplayMain.Entrants(lEntrant).LongName(1)
@@ -686,7 +686,7 @@ Public Class ResultDisplay
         Dim c As DataGridViewCell = dgvDisplay.SelectedCells(0)
         If c.RowIndex >= 0 AndAlso c.ColumnIndex >= 0 Then
             ' Removes exactly the items added in ContextMenuStrip1_Opening for team rows.
-            If ResultDisplayMain.EventClasses(dgvDisplay.Rows(c.RowIndex).Cells(0).Tag).type = 0 Then
+            If ResultDisplayMain.EventClasses(dgvDisplay.Rows(c.RowIndex).Cells(0).Tag).type = EventClass.TYPE_TEAM Then
                 賞状印刷ToolStripMenuItem.DropDownItems.RemoveAt(1)
                 ContextMenuStrip1.Items.RemoveAt(ContextMenuStrip1.Items.Count - 1)
             End If
@@ -706,7 +706,7 @@ Public Class ResultDisplay
             e.Cancel = True
             Exit Sub
         End If
-        If ResultDisplayMain.EventClasses(dgvDisplay.Rows(c.RowIndex).Cells(0).Tag).type = 0 Then
+        If ResultDisplayMain.EventClasses(dgvDisplay.Rows(c.RowIndex).Cells(0).Tag).type = EventClass.TYPE_TEAM Then
             賞状印刷ToolStripMenuItem.DropDownItems.Insert(1, New ToolStripMenuItem("賞状印刷(チーム人数分)", Nothing, AddressOf 印刷_Click))
             ContextMenuStrip1.Items.Add("対戦結果表印刷", Nothing, AddressOf PrintTeamGameList_Click)
         End If

@@ -24,7 +24,7 @@ Public Class SelectMember
         If EventClasses.Item(strClassKey).type = 2 Then
             lvMember.Columns.Add("名前")
             lvMember.Columns.Add("チーム")
-        ElseIf EventClasses.Item(strClassKey).type = 0 Then
+        ElseIf EventClasses.Item(strClassKey).type = EventClass.TYPE_TEAM Then
             lvMember.Columns.RemoveAt(1)
         End If
 
@@ -33,7 +33,7 @@ Public Class SelectMember
             lvi = New ListViewItem(Entrants(member).name1)
             ' The Tag holds the entrant key that is returned on double-click.
             lvi.Tag = member
-            If EventClasses.Item(strClassKey).type <> 0 Then
+            If EventClasses.Item(strClassKey).type <> EventClass.TYPE_TEAM Then
                 lvi.SubItems.Add(Entrants(member).team1)
                 If EventClasses.Item(strClassKey).type = 2 Then
                     lvi.SubItems.Add(Entrants(member).name2)

@@ -207,7 +207,7 @@ Public Class ResultTimeTableWeb
         ' Stops a pending single-click toggle so the double-click does not also start or stop the
         ' match.
         Me.Timer1.Stop()
-        If EventClasses.Item(GameNo.Split("-")(0)).type = 0 Then
+        If EventClasses.Item(GameNo.Split("-")(0)).type = EventClass.TYPE_TEAM Then
             '団体個人
             Dim dlg As New ResultTeamInputWeb(GameNo)
             If Not dlg.error_ Then dlgRes = dlg.ShowDialog
@@ -601,7 +601,7 @@ Public Class ResultTimeTableWeb
 
     Private Function PrintScoreSheet(ByVal strGameno As String, ByVal iCourt As Integer) As Boolean
         Dim strPrint As String
-        If EventClasses.Item(strGameno.Split("-")(0)).type = 0 Then
+        If EventClasses.Item(strGameno.Split("-")(0)).type = EventClass.TYPE_TEAM Then
             Return False
         End If
 

@@ -331,7 +331,7 @@ Public Class ElravanSelect
                     ent.Add(ss(1).Replace("(", "<").Replace(")", ">").Trim, f, ss(3).Replace("(", "<").Replace(")", ">").Trim, -1)
                     f = StrConv(ss(7).Trim, VbStrConv.Hiragana)
                     ent.Add(ss(2).Replace("(", "<").Replace(")", ">").Trim, f, ss(4).Replace("(", "<").Replace(")", ">").Trim, -1)
-                ElseIf EventClasses.Item(ss(0)).type = 0 Then
+                ElseIf EventClasses.Item(ss(0)).type = EventClass.TYPE_TEAM Then
                     ' Team entrants get only category and team name here. Their members come from
                     ' the third section.
                     ent.Classname = ss(0)

@@ -161,7 +161,7 @@ Public Class EventCreate
         For Each r As DataGridViewRow In DataGridView1.Rows
             ' EventDiv 0 is team, and 1 and 2 are singles and doubles. Team and individual events
             ' may not share one tournament.
-            If (EventManageMain.EventClasses(CStr(r.Cells(ColumnNo.ShortName).Value)).type > 0 AndAlso EventDiv = 0) OrElse (EventManageMain.EventClasses(CStr(r.Cells(ColumnNo.ShortName).Value)).type = 0 AndAlso EventDiv > 0) Then
+            If (EventManageMain.EventClasses(CStr(r.Cells(ColumnNo.ShortName).Value)).type > 0 AndAlso EventDiv = 0) OrElse (EventManageMain.EventClasses(CStr(r.Cells(ColumnNo.ShortName).Value)).type = EventClass.TYPE_TEAM AndAlso EventDiv > 0) Then
                 MsgBox("団体戦と個人戦は混在できません", MsgBoxStyle.Exclamation, "エラー")
                 Exit Sub
             End If

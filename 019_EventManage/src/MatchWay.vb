@@ -170,7 +170,7 @@ Public Class MatchWay
         Label10.Visible = ec.type > 0
         Label6.Visible = ec.type > 0
         Label13.Visible = ec.type > 0
-        If ec.type = 0 Then GroupBox6.Visible = False
+        If ec.type = EventClass.TYPE_TEAM Then GroupBox6.Visible = False
     End Sub
     Private Sub SetTornament(ByRef pm As Object)
         Dim obj As PM_Tornament

@@ -114,7 +114,7 @@ Public Class Network
                     End Select
                 Case DataType.Detailput
                     'データの設定
-                    If EventClassResult.EventClassResult.EventClasses.Item(EventClassResult.EventClassResult.MatchResults.Item(values(0)).ClassName).type = 0 Then
+                    If EventClassResult.EventClassResult.EventClasses.Item(EventClassResult.EventClassResult.MatchResults.Item(values(0)).ClassName).type = EventClass.TYPE_TEAM Then
                         'チーム戦
                         If values(1) = "" Then
                             values(1) = values(2)
@@ -253,7 +253,7 @@ Public Class Network
                     ret = ev.type & "," & parm & "," & ev.EventName & ","
                     If player0 = 0 OrElse player1 = 0 Then
                         Throw New Exception(parm & ":対戦者／チームが確定していません")
-                    ElseIf ev.type = 0 Then
+                    ElseIf ev.type = EventClass.TYPE_TEAM Then
                         ret &= IIf(EventClassResult.EventClassResult.MatchResults.Item(parm).dropper >= 0, "1,", "0,") _
                              & setting.defaultmaxpoint & "," & _
                              ev.TeamGame.Count.ToString & vbCrLf

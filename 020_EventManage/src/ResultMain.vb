@@ -199,7 +199,7 @@ Module ResultMain
 
         ' szm is the row height per entrant, in name heights: 1.5, 2.5 or 4.5 depending on the
         ' class type.
-        Dim szm As Single = CSng(IIf(EventClasses(key).type = 0, 1.5, IIf(EventClasses(key).type = 1, 2.5, 4.5)))
+        Dim szm As Single = CSng(IIf(EventClasses(key).type = EventClass.TYPE_TEAM, 1.5, IIf(EventClasses(key).type = 1, 2.5, 4.5)))
         Dim fKey As New Font(PrintTitleFont, FontStyle.Bold Or FontStyle.Underline)
         Dim fNorm As Font = PrintNormalFont
         Dim Title As String = EventClasses(key).EventName & IIf(EventClasses(key).PlayMethod = EventClass.PMType.LeageTornament, " 決勝トーナメント", "")

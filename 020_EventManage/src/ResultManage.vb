@@ -164,7 +164,7 @@ Public Class ResultManage
             End If
             ' An event with type 0 has a time table file. If none does, the screen offers only
             ' blanket postponement.
-            If e.type = 0 Then
+            If e.type = EventClass.TYPE_TEAM Then
                 'タイムテーブルファイルがある
                 blanket = False
             End If

@@ -371,7 +371,7 @@ Partial Public Class ResultTimeTable
             ' The part of the game number before the first "-" is the event class key. Type 0
             ' opens the team dialog, and any other type opens the individual dialog. No dialog
             ' opens when error_ is set.
-            If EventClassResult.EventClasses(GameNo.Split("-")(0)).type = 0 Then
+            If EventClassResult.EventClasses(GameNo.Split("-")(0)).type = EventClass.TYPE_TEAM Then
 
                 Dim frm As New ResultTeamInput(GameNo)
                 If Not frm.error_ Then frm.ShowDialog()
@@ -1052,7 +1052,7 @@ Partial Public Class ResultTimeTable
                 ' throws and the run goes to the error path.
                 For Each objCell As DataGridViewCheckBoxLabelCellEx In row.Cells
                     ' The event class key is the part of the game number before the first "-".
-                    If objCell.Value = "" OrElse EventClasses(objCell.Value.ToString().Split("-")(0)).type = 0 Then
+                    If objCell.Value = "" OrElse EventClasses(objCell.Value.ToString().Split("-")(0)).type = EventClass.TYPE_TEAM Then
                         Continue For
                     End If
                     ' Tag holds the 1-based court column number; courts with tablet entry get no
@@ -1258,7 +1258,7 @@ Partial Public Class ResultTimeTable
     Private Sub LastGame_Click(sender As Object, e As EventArgs)
         ' The part of the tag before the first hyphen is the event class key. Type 0 opens team
         ' result input, and any other type opens individual input.
-        If EventClasses(sender.Tag.ToString.Split("-"c)(0)).type = 0 Then
+        If EventClasses(sender.Tag.ToString.Split("-"c)(0)).type = EventClass.TYPE_TEAM Then
             Dim r As New ResultTeamInput(sender.Tag)
             If Not r.error_ Then r.ShowDialog()
         Else
@@ -1602,7 +1602,7 @@ Partial Public Class ResultTimeTable
     End Sub
     Friend Function PrintScoreSheet(ByVal strGameno As String, ByVal iCourt As Integer) As Boolean
         ' The event class key is the part of the game number before the first "-".
-        If EventClassResult.EventClasses(strGameno.Split("-"c)(0)).type = 0 Then
+        If EventClassResult.EventClasses(strGameno.Split("-"c)(0)).type = EventClass.TYPE_TEAM Then
             'リーグ戦はスコアシートはない
             Return False
         End If

@@ -141,7 +141,7 @@ Friend Class TornamentPack
         Dim ob As ResultManage = CType(tp.Parent.Parent, ResultManage)
         ' The event class key is the text before the first hyphen, so "A-3" looks up "A".
         Dim ec As EventClass = EventClassResult.EventClassResult.EventClasses.Item(strGameNo.Split("-")(0))
-        If ec.type = 0 Then
+        If ec.type = EventClass.TYPE_TEAM Then
             Dim TeamInput As New ResultTeamInput(strGameNo)
             ' error_ is set by the dialog's constructor, and the dialog is not shown in that case.
             If Not TeamInput.error_ Then
@@ -161,7 +161,7 @@ Friend Class TornamentPack
         Dim msg As String = ""
         ' Only team events (type 0) build a tooltip. For other events msg stays empty and nothing
         ' is shown.
-        If EventClassResult.EventClassResult.EventClasses.Item(strGameNo.Split("-")(0)).type = 0 Then
+        If EventClassResult.EventClassResult.EventClasses.Item(strGameNo.Split("-")(0)).type = EventClass.TYPE_TEAM Then
             If EventClassResult.EventClassResult.MatchResults.Item(strGameNo).TeamResult IsNot Nothing Then
                 Dim e1 As Entrant = EventClassResult.EventClassResult.Entrants.Item(EventClassResult.EventClassResult.MatchResults.GetPlayers(strGameNo, 0, False))
                 Dim e2 As Entrant = EventClassResult.EventClassResult.Entrants.Item(EventClassResult.EventClassResult.MatchResults.GetPlayers(strGameNo, 1, False))
