@@ -10,7 +10,7 @@ Public Class AlignListBoxItem
     End Get
   End Property
   Private Function GetPoint(ByVal txt As String, ByVal dp As Integer) As Integer
-    If txt = "Ｘ" Then Return -99
+    If txt = "Ｘ" Then Return MatchResult.DropoutPoint
     If txt = "" Then Return dp
     If IsNumeric(txt) Then Return CInt(txt)
     ' "3x" reads back as -3.

@@ -229,9 +229,9 @@ Public Class TeamResultDetail
             ' more sets gets the game point and the other side gets -99.
             If intS < Math.Ceiling(TextBox2.Value / 2) Then
                 '棄権の場合
-                Dim intDP As Integer() = {TextBox1.Value, -99}
+                Dim intDP As Integer() = {TextBox1.Value, EventManage.MatchResult.DropoutPoint}
                 If CInt(TextBox6.Text) < CInt(TextBox7.Text) Then
-                    intDP = {-99, TextBox1.Value}
+                    intDP = {EventManage.MatchResult.DropoutPoint, TextBox1.Value}
                 End If
                 For intS = intS To Math.Ceiling(TextBox2.Value / 2) - 1
                     intP(intS) = intDP

@@ -244,7 +244,7 @@ Module PrintMain
     Function GetPointString(ByVal point As Integer) As String
         ' -99 prints a bare X; any other negative prints its size followed by X, e.g. -11 gives
         ' "11X" and 5 gives " 5".
-        If point = -99 Then
+        If point = MatchResult.DropoutPoint Then
             Return " X"
         Else
             Return String.Format("{0,2:#0}", Math.Abs(point)) & IIf(point < 0, "X", "")

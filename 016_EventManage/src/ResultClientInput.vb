@@ -172,9 +172,9 @@ Public Class ResultClientInput
             If i < Math.Ceiling(TextBox2.Value / 2) Then
                 If CInt(TextBox6.Text) > CInt(TextBox7.Text) Then
                     'ストレートで終わった場合
-                    j = {TextBox1.Value, -99}
+                    j = {TextBox1.Value, MatchResult.DropoutPoint}
                 Else
-                    j = {-99, TextBox1.Value}
+                    j = {MatchResult.DropoutPoint, TextBox1.Value}
                 End If
                 For i = i To Math.Ceiling(TextBox2.Value / 2) - 1
                     scores &= "," & j(0).ToString & ":" & j(1).ToString

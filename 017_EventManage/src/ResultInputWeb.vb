@@ -177,9 +177,9 @@ Public Class ResultInputWeb
             ' the win point.
             If i < Math.Ceiling(TextBox2.Value / 2) Then
                 'ブロックの時等'
-                Dim iRem() As Integer = {TextBox1.Value, -99}
+                Dim iRem() As Integer = {TextBox1.Value, MatchResult.DropoutPoint}
                 If CInt(TextBox6.Text) < CInt(TextBox7.Text) Then
-                    iRem = New Integer() {-99, TextBox1.Value}
+                    iRem = New Integer() {MatchResult.DropoutPoint, TextBox1.Value}
                 End If
                 For j As Integer = i To CInt(Math.Ceiling(TextBox2.Value / 2) - 1)
                     iResult(j) = iRem

@@ -128,7 +128,7 @@ Public Class DropOutQry
                                                 ' 3 games give 2 and 4 give 2. The withdrawing side
                                                 ' gets -99 in its column.
                                                 Dim gamesToWin As Integer = Math.Ceiling(ec.TeamGame.Games(jj) / 2)
-                                                dblResult(jj) = New Integer() {IIf(ii = 0 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gamesToWin), IIf(ii = 1 OrElse gstat = MatchResult.GameStatus.DropOut, -99, gamesToWin)}
+                                                dblResult(jj) = New Integer() {IIf(ii = 0 OrElse gstat = MatchResult.GameStatus.DropOut, MatchResult.DropoutPoint, gamesToWin), IIf(ii = 1 OrElse gstat = MatchResult.GameStatus.DropOut, MatchResult.DropoutPoint, gamesToWin)}
                                             Next
                                             t.WriteConfig()
                                             ec = Nothing
@@ -168,11 +168,11 @@ Public Class DropOutQry
     Private Function SetPoint(pg() As Integer, blLeft As Boolean, blDrop As Boolean) As Integer()()
         Dim ret()() As Integer = New Integer(Math.Ceiling(pg(1) / 2))() {}
 
-        Dim l As Integer = IIf(blLeft, -99, pg(0))
-        Dim r As Integer = IIf(blLeft, pg(0), -99)
+        Dim l As Integer = IIf(blLeft, MatchResult.DropoutPoint, pg(0))
+        Dim r As Integer = IIf(blLeft, pg(0), MatchResult.DropoutPoint)
         If blDrop Then ' 双方向け棄権
-            l = -99
-            r = -99
+            l = MatchResult.DropoutPoint
+            r = MatchResult.DropoutPoint
         End If
         For ii As Integer = 0 To Math.Ceiling(pg(1) / 2) - 1
             ret(ii) = New Integer() {l, r}

@@ -211,8 +211,8 @@ Public Class ResultInput
             ' Missing games are padded with TextBox1.Value for the leading side and -99 for the
             ' other. The left side leads unless TextBox6 < TextBox7.
             If i < Math.Ceiling(TextBox2.Value / 2) Then
-                Dim sc() As Integer = {TextBox1.Value, -99}
-                If CInt(TextBox6.Text) < CInt(TextBox7.Text) Then sc = {-99, TextBox1.Value}
+                Dim sc() As Integer = {TextBox1.Value, MatchResult.DropoutPoint}
+                If CInt(TextBox6.Text) < CInt(TextBox7.Text) Then sc = {MatchResult.DropoutPoint, TextBox1.Value}
                 For j = i To Math.Ceiling(TextBox2.Value / 2) - 1
                     result(j) = sc
                 Next
