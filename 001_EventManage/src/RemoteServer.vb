@@ -107,7 +107,7 @@ Public MustInherit Class clsRemoteServer
     Private ServerUri As String
 
     Protected Sub RegisterChannel(ByVal UdpPort As Integer)
-        UDP_PORT = CInt(IIf(UdpPort = 0, 8070, UdpPort))
+        UDP_PORT = CInt(IIf(UdpPort = 0, Remote.DEFAULT_PORT, UdpPort))
 
         Dim prop As New Hashtable
         prop("port") = UDP_PORT
@@ -199,7 +199,7 @@ Public MustInherit Class clsRemoteClient
 
     Protected Function Open(ByVal port As Integer) As Boolean
         Try
-            iPort = CInt(IIf(port = 0, 8070, port))
+            iPort = CInt(IIf(port = 0, Remote.DEFAULT_PORT, port))
 
             Dim blConnect As Boolean = False
             If ConnectWord = "" Then
@@ -207,7 +207,7 @@ Public MustInherit Class clsRemoteClient
                     blConnect = Connect()
                 End If
 
-                If blConnect = False Then iPort = CInt(IIf(port = 0, 8070, port))
+                If blConnect = False Then iPort = CInt(IIf(port = 0, Remote.DEFAULT_PORT, port))
                 If blConnect = False AndAlso Connect() = False Then
                     Return False
                 End If
@@ -254,7 +254,7 @@ Public MustInherit Class clsRemoteClient
             End If
             blCon = False
             ipHost = CType(IIf(Remote.ipv6, System.Net.IPAddress.Parse(Remote.MulticastID), Net.IPAddress.Broadcast), System.Net.IPAddress)
-            iPort = 8070
+            iPort = Remote.DEFAULT_PORT
         Finally
             UdpCl.Close()
         End Try
@@ -308,7 +308,7 @@ Public MustInherit Class clsRemoteClient
             End While
         Catch
             ipHost = CType(IIf(Remote.ipv6, System.Net.IPAddress.Parse(Remote.MulticastID), Net.IPAddress.Broadcast), System.Net.IPAddress)
-            iPort = 8070
+            iPort = Remote.DEFAULT_PORT
             blConnect = False
         End Try
         If sr IsNot Nothing Then sr.Close()
