@@ -43,9 +43,9 @@ Public Module Common
     Public setting As SystemSetting = Nothing
     Public Class SystemSetting
         Public lastpath As String
-        Public defaultpoint As Long = 21
-        Public defaultgames As Long = 3
-        Public defaultmaxpoint As Long = 30
+        Public defaultpoint As Long = Common.DefaultPoint
+        Public defaultgames As Long = Common.DefaultGames
+        Public defaultmaxpoint As Long = Common.DefaultMaxPoint
         Public LeagueOrder As Dictionary(Of Long, Long())
 
         Public MainPrinter As String
@@ -694,7 +694,7 @@ Public Module Common
     Public Sub SetControlFont(ByVal c As Control, Optional ByVal f As Font = Nothing)
         ' Controls whose current font is below 9 points get SmallFont. The test uses the fixed 9,
         ' not NormalFont.Size.
-        c.Font = IIf(c.Font.Size < 9, SmallFont, IIf(f Is Nothing, NormalFont, f))
+        c.Font = IIf(c.Font.Size < DesignFontSize, SmallFont, IIf(f Is Nothing, NormalFont, f))
         ' Errors from this point on are skipped silently, but an error in the font assignment
         ' above still reaches the caller.
         On Error Resume Next

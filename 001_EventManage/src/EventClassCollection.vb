@@ -234,7 +234,7 @@ Public Class EventClassCollection
                             pmtornament.type = CType(l(1), PM_Tornament.TornamentType)
                             pmtornament.rank = CInt(l(2))
                             pmtornament.games = CInt(l(3))
-                            pmtornament.maxpoint = 30
+                            pmtornament.maxpoint = DefaultMaxPoint
                             If l.Length > 4 Then pmtornament.maxpoint = CInt(l(4))
                             If l.Length > 5 Then pmtornament.UmpireTwice = (l(5) = "1")
 
@@ -256,7 +256,7 @@ Public Class EventClassCollection
 
                             ' Block fields are name, entries, games, point, then optional maxpoint
                             ' (default 30) and rank (default the league rank).
-                            Dim Maxpoint As Long = 30
+                            Dim Maxpoint As Long = DefaultMaxPoint
                             Dim Rank As Integer = leag.rank
                             If l.Length > 4 Then Maxpoint = CLng(l(4))
                             If l.Length > 5 Then Rank = CInt(l(5))
