@@ -62,10 +62,6 @@ Partial Public Class OptionInput
     ''' </summary>
     Dim radioupdate As Object, blGymListChanged As Boolean
 
-End Class
-
-Partial Public Class OptionInput
-    Inherits System.Windows.Forms.Form
 
 #Region "オプション設定 初期処理"
     ''' <summary>
@@ -299,10 +295,6 @@ Partial Public Class OptionInput
     End Sub
 #End Region
 
-End Class
-
-Partial Public Class OptionInput
-    Inherits System.Windows.Forms.Form
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         ' 初期設定書込み処理

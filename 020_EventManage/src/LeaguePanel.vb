@@ -285,9 +285,6 @@ Partial Public Class LeaguePanel
             If text = "" Then text = "オーダー設定なし"
         End If
     End Sub
-End Class
-
-Partial Public Class LeaguePanel
 
     ''' <summary>
     ''' Shows the result of the game in square (x, y) and in its mirror (y, x): the game scores

@@ -62,10 +62,6 @@ Partial Public Class ResultTimeTable
             MyBase.Dispose(disposing)
         End Try
     End Sub
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
     Private blClose As Boolean = False
     Public chkAutoWay As Boolean = True '自動設定
@@ -411,10 +407,6 @@ Partial Public Class ResultTimeTable
         Timer1.Start()
     End Sub
 
-End Class
-
-Partial Public Class ResultTimeTable
-	Inherits System.Windows.Forms.Form
 
 	'タイマーを使用してマウスのダブルクリックに対処する
 	Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -788,10 +780,6 @@ Partial Public Class ResultTimeTable
 		Next
 		Return False
 	End Function
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
     Private Function GameInputCheck(ByVal strGameno As String, ByRef strLoser() As String, ByRef strWinner() As String) As ReasonPair
         Dim iPlayer() As Integer = {MatchResults.GetPlayers(strGameno, 0, False), MatchResults.GetPlayers(strGameno, 1, False)}
@@ -1152,10 +1140,6 @@ Partial Public Class ResultTimeTable
         End If
     End Sub
 
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
     Private Sub 試合中ToolStripMenuItem_Click(sender As Object, e As EventArgs)
         Dim c = CType(DataGridView1.SelectedCells(0), DataGridViewCheckBoxLabelCellEx)
@@ -1478,10 +1462,6 @@ Partial Public Class ResultTimeTable
         MatchResults.WriteResult(str(0))
     End Sub
 
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
 #Region "自動計算"
     ''' <summary>
@@ -1864,10 +1844,6 @@ Partial Public Class ResultTimeTable
 #End Region
 
 
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
     Public Function GetOngameCourt(Court As Integer) As String
         For r As Integer = 0 To DataGridView1.RowCount - 1
@@ -2312,10 +2288,6 @@ Partial Public Class ResultTimeTable
             End If
         End If
     End Sub
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
 #Region "変数宣言"
     ''' <summary>
@@ -2819,10 +2791,6 @@ Partial Public Class ResultTimeTable
 
 #End Region
 
-End Class
-
-Partial Public Class ResultTimeTable
-    Inherits System.Windows.Forms.Form
 
     Private Enum AutoWay
         Court = 1
