@@ -151,6 +151,18 @@ Public Class MainProgramTests
         Assert.Equal(1, classes("MSA").MemberCount)
     End Sub
 
+    ''' <summary>A renamed class keeps its place, the last and the second-last too.</summary>
+    <Fact>
+    Public Sub RenamedLastAndSecondLastClassesKeepTheirPlace()
+        Dim classes As New EventClassCollection
+        For Each k As String In {"MS1", "WS1", "XD1"}
+            classes.Add(New EventClass(k, k, 1))
+        Next
+        classes.ChangeKey("XDA", classes("XD1"))
+        classes.ChangeKey("WSA", classes("WS1"))
+        Assert.Equal({"MS1", "WSA", "XDA"}, classes.Values(True).Select(Function(c) c.key).ToArray())
+    End Sub
+
     <Fact>
     Public Sub TaiFileBecomesANewEvent()
         Dim tai As String = Path.Combine(root, "春季大会.tai")
