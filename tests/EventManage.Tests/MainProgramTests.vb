@@ -203,6 +203,18 @@ Public Class MainProgramTests
         Assert.Equal(2, classes("MT1").TeamGame.Count)
     End Sub
 
+    ''' <summary>A team whose second member was deleted, as Entrant.cfg keeps it: positions 1 and 3.</summary>
+    <Fact>
+    Public Sub TeamWithAGapInItsPositionsIsSearchedAndSorted()
+        Dim cfg As String = Path.Combine(root, "Entrant.cfg")
+        File.WriteAllText(cfg, String.Join(vbCrLf, {"Team=北クラブ,3", "1,山田,やまだ,M", "3,鈴木,すずき,M"}), ste)
+        Dim ents As New EntrantCollection
+        Assert.True(ents.ReadConfig(cfg))
+        Assert.Equal({3L}, ents.SearchMember("鈴木", ""))
+        ents(3).Sort()
+        Assert.Equal(3, ents(3).Add("田中", "たなか", "M"))
+    End Sub
+
     ''' <summary>持ち出し: the event folder packed by GZip and unpacked into another data folder.</summary>
     <Fact>
     Public Sub TakeOutArchiveRoundTrip()
