@@ -251,10 +251,12 @@ Public Class MainProgramTests
     Public Sub ConfigClearOfOneClassLeavesTheOthers()
         MakeEvent()
         File.WriteAllText(Path.Combine(EventDir, "TimeTable.cfg"), String.Join(vbCrLf, {"MainArena=2", "SubArena=0", "Start=2026/05/10 9:00:00",
-            "Term=30", "TimeTableMain=", "MS1-1,1", "WD1-1,1", "", "TimeTableSub=", "", ""}), Encoding.UTF8)
+            "Term=30", "TimeTableMain=", "MS1-1,1", "WD1-1,1", "MS10-1,1", "", "TimeTableSub=", "", ""}), Encoding.UTF8)
         Directory.CreateDirectory(Path.Combine(EventDir, "result"))
-        File.WriteAllText(Path.Combine(EventDir, "result", "MS1-1.txt"), "")
-        File.WriteAllText(Path.Combine(EventDir, "result", "WD1-1.txt"), "")
+        ' MS10 starts with the key MS1 but is another class.
+        For Each f As String In {"MS1-1.txt", "WD1-1.txt", "MS10-1.txt"}
+            File.WriteAllText(Path.Combine(EventDir, "result", f), "")
+        Next
         Dim dlg As New ConfigClear
         dlg.Show()
         Ctl(Of ComboBox)(dlg, "cmbClass").SelectedIndex = 1
@@ -266,8 +268,26 @@ Public Class MainProgramTests
 
         Dim tt As New TimeTableCollection
         tt.ReadConfig(Main.EventClasses)
-        Assert.Equal({"", "WD1-1"}, tt.List(1).Select(Function(g) g.Key).ToArray())
-        Assert.Equal({"WD1-1.txt"}, Directory.GetFiles(Path.Combine(EventDir, "result")).Select(Function(f) Path.GetFileName(f)).ToArray())
+        Assert.Equal({"", "WD1-1", "MS10-1"}, tt.List(1).Select(Function(g) g.Key).ToArray())
+        Assert.Equal({"MS10-1.txt", "WD1-1.txt"}, Directory.GetFiles(Path.Combine(EventDir, "result")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+    End Sub
+
+    ''' <summary>An event without results has no result folder yet: clearing its results still succeeds.</summary>
+    <Fact>
+    Public Sub ConfigClearOfResultsWithoutResultFolderSucceeds()
+        MakeEvent()
+        Dim dlg As New ConfigClear
+        Using t As New Timer With {.Interval = 300, .Enabled = True}
+            ' The timer answers the message box that OK shows.
+            AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(m) m.Modal).ToList.ForEach(Sub(m) m.Close())
+            dlg.Show()
+            Dim grid As DataGridView = Ctl(Of DataGridView)(dlg, "dgvConfig")
+            grid(0, grid.Rows.Count - 1).Value = True
+            Ctl(Of Button)(dlg, "btnOK").PerformClick()
+        End Using
+        ' Set when an error was shown in place of the success message.
+        Assert.False(GetType(ConfigClear).GetField("mDeleteFailed", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg))
+        dlg.Close()
     End Sub
 
     <Fact>
