@@ -60,6 +60,18 @@ Public Class ResultDisplayTests
     End Sub
 
     <Fact>
+    Public Sub TeamPointsSkipTheUnplayedThirdGame()
+        ' A best-of-3 sub-game won 2-0 is written with an empty third game.
+        Dim ev As String = NewEvent()
+        File.WriteAllText(Path.Combine(ev, "result", "TM-1-t"), "No=0|Player0=1,2|Player1=1,2|Point=21:15,21:18,|No=1|Player0=3|Player1=3|Point=19:21,18:21,|No=2|Player0=1|Player1=2|Point=21:10,21:11,|".Replace("|", vbCrLf), Common.ste)
+        Dim ent As New EntrantCollection, ecc As New EventClassCollection, mrc As New MatchResultCollection
+        ent.ReadConfig("")
+        ecc.ReadConfig(ent, "")
+        mrc.ReadConfig(ecc)
+        Assert.Equal({121, 96, 0}, mrc("TM-1").TeamResult.GetPoint(0))
+    End Sub
+
+    <Fact>
     Public Sub AwardDocFillsPlaceholdersSplitOverRuns()
         Dim doc As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".docx")
         Using w As WordprocessingDocument = WordprocessingDocument.Create(doc, DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
