@@ -53,6 +53,19 @@ Public Class ResultInputTests
         Assert.True(File.Exists(Path.Combine(dir, "1.png")))
     End Sub
     <Fact>
+    Public Sub LeagueTabTallerThanThePageEndsPrinting()
+        Dim dir As String = ResultEvent.Create()
+        ' Under Mono a page image is the paper less the margins, and the margin box is taken off
+        ' again: these margins leave a box lower than WS's league table with its title.
+        Common.setting.PrintMargin = New Drawing.Printing.Margins(50, 50, 250, 250)
+        Dim th As New Threading.Thread(Sub() ResultEvent.NewManage().PrintGameContent("4")) With {.IsBackground = True}
+        th.Start()
+        Dim ended As Boolean = th.Join(60000)
+        If Not ended Then th.Abort()
+        Assert.True(ended)
+        Assert.False(File.Exists(Path.Combine(dir, "3.png")))
+    End Sub
+    <Fact>
     Public Sub NameFittedIntoItsCellKeepsThePrintedPagesScale()
         ' Under Mono a printed page is drawn on a Graphics scaled 3 times (001's MonoPrint); a name
         ' squeezed into its cell must leave that scale to the rest of the pairings page.
