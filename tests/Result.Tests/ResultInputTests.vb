@@ -144,6 +144,24 @@ Public Class ResultInputTests
     End Sub
 
     <Fact>
+    Public Sub StoredForfeitInAOneGameSubGameIsKept()
+        ResultEvent.Create()
+        Dim ent As Entrant() = {New Entrant(11), New Entrant(12)}
+        For Each t In ent
+            t.TeamName = "クラブ" & t.no
+            t.Add("選手" & t.no, "センシュ", "M", 1)
+        Next
+        Dim r As New MatchTeamResultDetail With {.Player0 = {1}, .MCPlayer0 = {0}, .Player1 = {1}, .MCPlayer1 = {0}}
+        r.SetResult({New Integer() {21, -99}})
+        Dim f As New EventClassResult.TeamResultDetail("男単1", "TM-1 2", 21, 1, 30, "S", r, ent, Nothing, 1)
+        f.Show()
+        ' The left side has won the one game it needs, and 入力 keeps the result.
+        Assert.Equal("1", ResultEvent.Find(Of TextBox)(f, "TextBox6").Text)
+        ResultEvent.Find(Of Button)(f, "btnInput").PerformClick()
+        Assert.Equal("21:-99", r.PointString(False)(0))
+    End Sub
+
+    <Fact>
     Public Sub HeaderAndListMenusOfTheTimetableOpen()
         ResultEvent.Create()
         Dim tt As New ResultTimeTable("メイン", 2, ResultEvent.NewManage())
