@@ -162,6 +162,34 @@ Public Class ResultInputTests
     End Sub
 
     <Fact>
+    Public Sub TeamWithdrawingAfterItsOpponentIsADoubleForfeit()
+        Dim dir As String = ResultEvent.Create()
+        ' A team class: teams 11 and 12 meet in TM-1, one singles sub-game of 3 games.
+        Dim add = Sub(f As String, s As String) File.AppendAllText(Path.Combine(dir, f), s.Replace("|", vbCrLf) & vbCrLf, Common.ste)
+        add("Entrant.cfg", "Team=クラブ11,11|1,選手11,センシュ,M|Team=クラブ12,12|1,選手12,センシュ,M")
+        add("EventClass.cfg", "::Class|団体戦,TM,0,1|11,12,|::Tornament|21,0,0,3,30,0|::EndClass")
+        add("TeamGame.cfg", "::Class,TM|21,3,1,M,30|::EndClass")
+        add("MatchResult.cfg", "TM,1,11,0,12,0,1,1,0")
+        ResultEvent.Load(dir)
+        ' Team 11 has already withdrawn.
+        R.MatchResults.SetResult("TM-1", {New Integer() {-99, 2}})
+        Dim m As ResultManage = ResultEvent.NewManage()
+        Dim tt As New ResultTimeTable("メイン", 2, m)
+        m.GetType.GetField("ttMain", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(m, tt)
+        Dim q As New DropOutQry With {.Owner = tt}
+        q.Show()
+        ' The confirmation is answered OK.
+        Dim ok As New Timer With {.Interval = 200}
+        AddHandler ok.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(b) b.GetType.Name = "MessageBoxForm").ToList.ForEach(Sub(b) b.DialogResult = DialogResult.OK)
+        ok.Start()
+        ResultEvent.Find(Of TextBox)(q, "TextBox1").Text = "クラブ12"
+        ResultEvent.Find(Of Button)(q, "Button1").PerformClick()
+        ok.Dispose()
+        q.Close()
+        Assert.Equal(2, R.MatchResults("TM-1").winner)
+    End Sub
+
+    <Fact>
     Public Sub HeaderAndListMenusOfTheTimetableOpen()
         ResultEvent.Create()
         Dim tt As New ResultTimeTable("メイン", 2, ResultEvent.NewManage())
