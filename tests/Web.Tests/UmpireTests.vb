@@ -83,6 +83,40 @@ Public Class UmpireTests
         Assert.Equal({"山田太郎(A高校)", "", "鈴木一郎(B高校)"}, {R.MatchResults("MS-1").strUmpire(0), R.MatchResults("MS-1").strUmpire(1), R.MatchResults("MS-1").strLinesman(0)})
     End Sub
 
+    ''' <summary>A tab-separated paste of one header line and one name line fills the first official row of each court.</summary>
+    <Fact>
+    Public Sub ShortTabSeparatedPasteFillsItsRow()
+        MainEvent()
+        Using f As New UmpireInput
+            f.Show()
+            Clipboard.SetText("MS-1" & vbTab & "MS-2" & vbCrLf & "佐藤" & vbTab & "田中" & vbCrLf, TextDataFormat.UnicodeText)
+            Find(Of Button)(f, "btnPaste").PerformClick()
+        End Using
+        Assert.Equal({"佐藤", "田中"}, {R.MatchResults("MS-1").strUmpire(0), R.MatchResults("MS-2").strUmpire(0)})
+    End Sub
+
+    ''' <summary>
+    ''' A sub arena with fewer slots than the main one: its second slot, shown in the player grid,
+    ''' is empty.
+    ''' </summary>
+    <Fact>
+    Public Sub SubArenaShorterThanTheMainShowsAnEmptySlot()
+        Dim dir As String = MainEvent()
+        Dim tt As String = Path.Combine(dir, "TimeTable.cfg")
+        File.WriteAllText(tt, File.ReadAllText(tt, Common.ste).Replace("WS-3,1" & vbCrLf, ""), Common.ste)
+        Load(dir)
+        Using f As New UmpireInput, t As New Timer With {.Interval = 300, .Enabled = True}
+            ' The timer closes an error message, should one come up.
+            AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(m) m.Modal).ToList.ForEach(Sub(m) m.Close())
+            f.Show()
+            Dim dg As DataGridView = Find(Of DataGridView)(f, "DataGridView2")
+            Find(Of ComboBox)(f, "ComboBox3").SelectedIndex = 1
+            ' The headers are set only when the slot was read without an error.
+            Assert.Equal("左選手１", dg.Rows(1).HeaderCell.Value)
+            Assert.Null(dg(0, 1).Value)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' コートグループの設定: a group whose time slot is chosen in the grid is saved when the dialog
     ''' closes, and the umpire screen comes back. Opened again, the saved action shows as 設定する;
