@@ -162,6 +162,25 @@ Public Class MemberEditTests
     End Sub
 
     <Fact>
+    Public Sub SwapModeEndsWhenTheEventChanges()
+        ' Class T has pairings, so its button swaps teams; class U has none.
+        Dim dir As String = NewEvent("Team=東京クラブ,1" & NL & "Team=大阪クラブ,2" & NL & "Team=京都クラブ,3" & NL,
+                                     TEAM.Replace(NL & NL, NL & "1,2," & NL) & TEAM.Replace("団体戦,T", "団体戦二,U").Replace(NL & NL, NL & "3," & NL))
+        File.WriteAllText(Path.Combine(dir, "GamePairLeague.cfg"), "T,A,1" & NL)
+        LoadEvent(dir, GetType(MemberTeamEdit), "MemberTeamEditMain")
+        Using f As New MemberTeamEdit
+            f.Show()
+            Dim lv As ListView = Member(f, "ListView1")
+            Handler(f, "btnAdd_Click", EventArgs.Empty)
+            lv.Items(1).Checked = True
+            CType(Member(f, "ComboBox1"), ComboBox).SelectedIndex = 1
+            Assert.Equal("追加", CType(Member(f, "btnAdd"), Button).Text)
+            Assert.False(lv.CheckBoxes)
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TeamWindowShowsTheWholeGrid()
         Dim dir As String = NewEvent("Team=東京クラブ,1" & NL & "1,選手一,せんしゅいち,M" & NL, TEAM.Replace(NL & NL, NL & "1," & NL))
         LoadEvent(dir, GetType(MemberTeamEdit), "MemberTeamEditMain")
