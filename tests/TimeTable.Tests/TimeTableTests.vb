@@ -163,6 +163,23 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
+    Public Sub LeagueEntryWithoutABlockRankEndsThePairingCheck()
+        Assert.True(LoadEvent())
+        Dim gl As String = Path.Combine(Common.EventDir, "GamePairLeague.cfg")
+        File.WriteAllText(gl, File.ReadAllText(gl).Replace("NoHold:", "WS,A,X" & NL & "NoHold:"))
+        SettingCommon.GamePair.ReadConfig()
+        ' On a thread of its own, with its messages closed: a check that rescans without end is cut off.
+        Dim th As New Threading.Thread(Sub()
+                                           Using t As New Timer With {.Interval = 300, .Enabled = True}
+                                               AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(m) m.Modal).ToList.ForEach(Sub(m) m.Close())
+                                               SettingCommon.GamePair.CheckGamePair(SettingCommon.EventClasses)
+                                           End Using
+                                       End Sub) With {.IsBackground = True}
+        th.Start()
+        Assert.True(th.Join(30000))
+    End Sub
+
+    <Fact>
     Public Sub RoundPlacedCancelledAndUndone()
         Assert.True(LoadEvent())
         Dim f As New TimeTableManage
