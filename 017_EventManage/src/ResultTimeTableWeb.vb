@@ -351,32 +351,24 @@ Public Class ResultTimeTableWeb
         End With
     End Sub
     ''' <summary>
-    ''' Returns 1 when either name of either player equals any umpire name. Player number 0 means no
-    ''' entrant and is skipped.
+    ''' Returns 1 when either name of either player equals any umpire name, else 2 when one equals any
+    ''' linesman name. Player number 0 means no entrant and is skipped.
     ''' </summary>
     Private Function CheckUmipre(ByVal iPlayer() As Integer, ByVal strUmpire() As String, ByVal strLinsman() As String) As Integer
         '同じ人が主審、副審をするのを防ぐ
         '自分の試合の主審、線審をしている人を呼んではいけない
         '1=主審のエラー
-        For i As Integer = 0 To 1
-            If iPlayer(i) = 0 Then Continue For
-            For j As Integer = 0 To strUmpire.Length - 1
-                For k As Integer = 1 To 2
-                    If Entrants(iPlayer(i)).LongName(k) = "" Then Continue For
-                    If Entrant.Compare(Entrants(iPlayer(i)).LongName(k), strUmpire(j)) = True Then
-                        Return 1
-                    End If
-                Next
-            Next
-        Next
-        For i As Integer = 0 To 1
-            If iPlayer(i) = 0 Then Continue For
-            For j As Integer = 0 To strLinsman.Length - 1
-                For k As Integer = 1 To 2
-                    If Entrants(iPlayer(i)).LongName(k) = "" Then Continue For
-                    If Entrant.Compare(Entrants(iPlayer(i)).LongName(k), strLinsman(j)) = True Then
-                        Return 2
-                    End If
+        Dim officials()() As String = {strUmpire, strLinsman}
+        For n As Integer = 0 To 1
+            For i As Integer = 0 To 1
+                If iPlayer(i) = 0 Then Continue For
+                For j As Integer = 0 To officials(n).Length - 1
+                    For k As Integer = 1 To 2
+                        If Entrants(iPlayer(i)).LongName(k) = "" Then Continue For
+                        If Entrant.Compare(Entrants(iPlayer(i)).LongName(k), officials(n)(j)) = True Then
+                            Return n + 1
+                        End If
+                    Next
                 Next
             Next
         Next
