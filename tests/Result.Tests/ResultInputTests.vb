@@ -52,6 +52,7 @@ Public Class ResultInputTests
         ResultEvent.NewManage().PrintGameContent("3")
         Assert.True(File.Exists(Path.Combine(dir, "1.png")))
     End Sub
+
     <Fact>
     Public Sub LeagueTabTallerThanThePageEndsPrinting()
         Dim dir As String = ResultEvent.Create()
@@ -121,17 +122,23 @@ Public Class ResultInputTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TeamGameTimeTypedWithItsColonIsSaved()
+    ''' <summary>The shown detail dialog of sub-game 2 of TM-1 (teams 11 and 12), with the given game count.</summary>
+    Private Shared Function TeamDetail(r As MatchTeamResultDetail, games As Integer) As EventClassResult.TeamResultDetail
         ResultEvent.Create()
         Dim ent As Entrant() = {New Entrant(11), New Entrant(12)}
         For Each t In ent
             t.TeamName = "クラブ" & t.no
             t.Add("選手" & t.no, "センシュ", "M", 1)
         Next
-        Dim r As New MatchTeamResultDetail With {.Player0 = {1}, .MCPlayer0 = {0}, .Player1 = {1}, .MCPlayer1 = {0}}
-        Dim f As New EventClassResult.TeamResultDetail("男単1", "TM-1 2", 21, 3, 30, "S", r, ent, Nothing, 1)
+        Dim f As New EventClassResult.TeamResultDetail("男単1", "TM-1 2", 21, games, 30, "S", r, ent, Nothing, 1)
         f.Show()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub TeamGameTimeTypedWithItsColonIsSaved()
+        Dim r As New MatchTeamResultDetail With {.Player0 = {1}, .MCPlayer0 = {0}, .Player1 = {1}, .MCPlayer1 = {0}}
+        Dim f As EventClassResult.TeamResultDetail = TeamDetail(r, 3)
         Dim tb As TextBox = ResultEvent.Find(Of TextBox)(f, "txtStart")
         ' Typed as the user does: key down, key press, then the character lands at the caret.
         For Each c As Char In "09:10"
@@ -145,16 +152,9 @@ Public Class ResultInputTests
 
     <Fact>
     Public Sub StoredForfeitInAOneGameSubGameIsKept()
-        ResultEvent.Create()
-        Dim ent As Entrant() = {New Entrant(11), New Entrant(12)}
-        For Each t In ent
-            t.TeamName = "クラブ" & t.no
-            t.Add("選手" & t.no, "センシュ", "M", 1)
-        Next
         Dim r As New MatchTeamResultDetail With {.Player0 = {1}, .MCPlayer0 = {0}, .Player1 = {1}, .MCPlayer1 = {0}}
         r.SetResult({New Integer() {21, -99}})
-        Dim f As New EventClassResult.TeamResultDetail("男単1", "TM-1 2", 21, 1, 30, "S", r, ent, Nothing, 1)
-        f.Show()
+        Dim f As EventClassResult.TeamResultDetail = TeamDetail(r, 1)
         ' The left side has won the one game it needs, and 入力 keeps the result.
         Assert.Equal("1", ResultEvent.Find(Of TextBox)(f, "TextBox6").Text)
         ResultEvent.Find(Of Button)(f, "btnInput").PerformClick()
