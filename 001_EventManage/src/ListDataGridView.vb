@@ -225,8 +225,8 @@ Public Class ListDataGridView
     Private Sub ListDataGridView_RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles Me.RowsAdded
         ' Every new entry in this loop is inserted at the same fixed position, ahead of the ones
         ' added before it. All of them are empty, so their order among themselves does not show.
-        ' With an empty model they are appended.
-        Dim lastreserve As Integer = IIf(CellCollection.Count > 0, ToIndex(0, e.RowIndex), 0)
+        ' Rows added after the last entry, or to an empty model, are appended.
+        Dim lastreserve As Integer = IIf(CellCollection.Count >= ToIndex(0, e.RowIndex), ToIndex(0, e.RowIndex), 0)
 
         For i As Integer = 0 To e.RowCount - 1
             For j As Integer = 0 To ColumnCount - 1
