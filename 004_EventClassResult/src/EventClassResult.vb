@@ -322,7 +322,7 @@ Public Module EventClassResult
                     Loop While idx <> prev AndAlso MatchResults(condGame).NoHold = True
 
                     If LeagueBase.EndsWith("-@") Then
-                        Dim BaseW, BaseL As Long
+                        Dim BaseW, BaseL As String
                         ' The two sides of that match supply the officials. In the first half of
                         ' the block (prev <= c/2, e.g. matches 1 to 5 of 10), side 0 umpires and
                         ' side 1 judges lines; in the second half they swap. Anyone playing this
