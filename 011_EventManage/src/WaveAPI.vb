@@ -6,8 +6,8 @@ Friend Module WaveAPI
     ''' is read according to the CALLBACK_* value in dwFlags.
     ''' </summary>
     Friend Declare Function waveInOpen Lib "winmm.dll" _
-                  (ByRef lphWaveIn As UInteger, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As UInteger, _
-                   ByVal dwInstance As UInteger, ByVal dwFlags As UInteger) As UInteger
+                  (ByRef lphWaveIn As IntPtr, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As IntPtr, _
+                   ByVal dwInstance As IntPtr, ByVal dwFlags As UInteger) As UInteger
 
 
     Public Const CALLBACK_NULL As Integer = &H0
@@ -82,21 +82,21 @@ Friend Module WaveAPI
     ''' uSize must be Marshal.SizeOf(GetType(WAVEHDR)), the same value passed to add and unprepare.
     ''' </summary>
     Friend Declare Function waveInPrepareHeader Lib "winmm.dll" _
-         (ByVal hWaveIn As UInteger, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+         (ByVal hWaveIn As IntPtr, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
     Friend Declare Function waveInAddBuffer Lib "winmm.dll" _
-        (ByVal hWaveIn As UInteger, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+        (ByVal hWaveIn As IntPtr, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
 
 
-    Friend Declare Function waveInStart Lib "winmm.dll" (ByVal hWaveIn As UInteger) As UInteger
-    Friend Declare Function waveInStop Lib "winmm.dll" (ByVal hWaveIn As UInteger) As UInteger
+    Friend Declare Function waveInStart Lib "winmm.dll" (ByVal hWaveIn As IntPtr) As UInteger
+    Friend Declare Function waveInStop Lib "winmm.dll" (ByVal hWaveIn As IntPtr) As UInteger
     ''' <summary>
     ''' Reset stops recording and returns every pending buffer marked done; do it before unprepare
     ''' and close.
     ''' </summary>
-    Friend Declare Function waveInReset Lib "winmm.dll" (ByVal hWaveIn As UInteger) As UInteger
-    Friend Declare Function waveInUnprepareHeader Lib "winmm.dll" (ByVal hWaveIn As UInteger, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Declare Function waveInReset Lib "winmm.dll" (ByVal hWaveIn As IntPtr) As UInteger
+    Friend Declare Function waveInUnprepareHeader Lib "winmm.dll" (ByVal hWaveIn As IntPtr, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
 
-    Friend Declare Function waveInClose Lib "winmm.dll" (ByVal hWaveIn As UInteger) As UInteger
+    Friend Declare Function waveInClose Lib "winmm.dll" (ByVal hWaveIn As IntPtr) As UInteger
 
     Friend Declare Function waveInGetNumDevs Lib "winmm.dll" () As UInteger
     Friend Declare Function waveInGetDevCaps Lib "winmm.dll" Alias "waveInGetDevCapsA" (ByVal uDeviceID As UInteger, _
@@ -202,23 +202,23 @@ Friend Module WaveAPI
     ' SEE ALSO
     '   waveInClose(), waveInStart(), waveOutClose()
     Friend Declare Function waveOutOpen Lib "winmm.dll" _
-           (ByRef lphWaveOut As UInteger, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As UInteger, _
-            ByVal dwInstance As UInteger, ByVal dwFlags As UInteger) As UInteger
+           (ByRef lphWaveOut As IntPtr, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As IntPtr, _
+            ByVal dwInstance As IntPtr, ByVal dwFlags As UInteger) As UInteger
 
     Friend Declare Function waveOutPrepareHeader Lib "winmm.dll" _
-        (ByVal hWaveOut As UInteger, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+        (ByVal hWaveOut As IntPtr, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
 
     ''' <summary>
     ''' Queues a prepared buffer; the device reports MM_WOM_DONE when it has been played.
     ''' </summary>
     Friend Declare Function waveOutWrite Lib "winmm.dll" _
-         (ByVal hWaveOut As UInteger, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+         (ByVal hWaveOut As IntPtr, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
     ''' <summary>
     ''' Returns every queued buffer marked done, which waveOutClose needs before it succeeds.
     ''' </summary>
-    Friend Declare Function waveOutReset Lib "winmm.dll" (ByVal hWaveOut As UInteger) As UInteger
-    Friend Declare Function waveOutUnprepareHeader Lib "winmm.dll" (ByVal hWaveOut As UInteger, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
-    Friend Declare Function waveOutClose Lib "winmm.dll" (ByVal hWaveOut As UInteger) As UInteger
+    Friend Declare Function waveOutReset Lib "winmm.dll" (ByVal hWaveOut As IntPtr) As UInteger
+    Friend Declare Function waveOutUnprepareHeader Lib "winmm.dll" (ByVal hWaveOut As IntPtr, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Declare Function waveOutClose Lib "winmm.dll" (ByVal hWaveOut As IntPtr) As UInteger
     Friend Declare Function waveOutGetNumDevs Lib "winmm.dll" () As UInteger
     ''' <summary>
     ''' dwSupport makes this larger than WAVEINCAPS, so cbwoc must be measured from this type.
@@ -279,7 +279,7 @@ Friend Module WaveAPI
     ''' cbmmt must be Marshal.SizeOf(GetType(MmTime)), which is 12.
     ''' </summary>
     Friend Declare Function waveOutGetPosition Lib "winmm.dll" _
-        (ByVal hWaveOut As UInteger, ByRef mmt As MmTime, ByVal cbmmt As UInteger) As UInteger
+        (ByVal hWaveOut As IntPtr, ByRef mmt As MmTime, ByVal cbmmt As UInteger) As UInteger
     ' -------------------------------------------------------------
 
     Friend Declare Function waveOutGetErrorText Lib "winmm.dll" Alias "waveOutGetErrorTextA" _
@@ -298,12 +298,12 @@ Friend Module WaveAPI
     ''' one, because the IntPtr fields grow from 4 to 8.
     ''' </summary>
     Friend Declare Sub CopyMemory Lib "kernel32.dll" Alias "RtlMoveMemory" (ByRef Destination As WAVEHDR, _
-                                                                ByVal Source As IntPtr, ByVal Length As Long)
+                                                                ByVal Source As IntPtr, ByVal Length As IntPtr)
     ''' <summary>
     ''' With a window and no timer function, WM_TIMER is posted every uElapse milliseconds until
     ''' KillTimer is called with the same hWnd and nIDEvent.
     ''' </summary>
-    Friend Declare Function SetTimer Lib "User32.dll" (ByVal hWnd As UInteger, ByVal nIDEvent As UInteger, _
+    Friend Declare Function SetTimer Lib "User32.dll" (ByVal hWnd As IntPtr, ByVal nIDEvent As UInteger, _
         ByVal uElapse As UInteger, ByVal lpTimerFunc As UInteger) As UInteger
-    Friend Declare Function KillTimer Lib "User32.dll" (ByVal hWnd As UInteger, ByVal nIDEvent As UInteger) As UInteger
+    Friend Declare Function KillTimer Lib "User32.dll" (ByVal hWnd As IntPtr, ByVal nIDEvent As UInteger) As UInteger
 End Module

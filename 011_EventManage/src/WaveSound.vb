@@ -16,13 +16,13 @@ Public Class WaveSound
     Private Const TIMERID_PLAY As Integer = 2
 
 
-    Private hWaveIn As UInteger
+    Private hWaveIn As IntPtr
     Private iWaveHeader(BufMaxInd) As WAVEHDR
     Private iWavePtr(BufMaxInd) As IntPtr
     Public Event RecordBufferFull(ByVal buffer As Byte())
 
 
-    Private hWaveOut As UInteger
+    Private hWaveOut As IntPtr
     Private oWaveHeader(BufMaxInd) As WAVEHDR
     Private oWavePtr(BufMaxInd) As IntPtr
     Private lstBuffer As New List(Of Byte())

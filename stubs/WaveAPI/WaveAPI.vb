@@ -56,51 +56,51 @@ Friend Module WaveAPI
     Friend PlayedBytes As Long
 
     Private Class WaveIn
-        Public Window As UInteger
+        Public Window As IntPtr
         Public Format As Multimedia.WaveFormat
         Public Queue As New Queue(Of WAVEHDR)
         Public Started As Boolean
         Public Closed As Boolean
         Public Position As Long
     End Class
-    Private ReadOnly Devices As New Dictionary(Of UInteger, WaveIn)
+    Private ReadOnly Devices As New Dictionary(Of IntPtr, WaveIn)
     Private ReadOnly Timers As New Dictionary(Of String, Timer)
     Private LastHandle As UInteger = 0
     Private ReadOnly WndProcMethod As Reflection.MethodInfo =
         GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
     ''' <summary>Hands a message to the window's WndProc on its thread, as PostMessage does.</summary>
-    Private Sub Post(ByVal hWnd As UInteger, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr)
-        Dim ctl As Control = Control.FromHandle(New IntPtr(hWnd))
+    Private Sub Post(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr)
+        Dim ctl As Control = Control.FromHandle(hWnd)
         If ctl Is Nothing OrElse ctl.IsDisposed Then Return
         ctl.BeginInvoke(New MethodInvoker(
             Sub()
-                WndProcMethod.Invoke(ctl, New Object() {Message.Create(New IntPtr(hWnd), msg, wParam, lParam)})
+                WndProcMethod.Invoke(ctl, New Object() {Message.Create(hWnd, msg, wParam, lParam)})
                 ' The header handed back in MM_WIM_DATA is a copy that lives only for the message.
                 If msg = MM_WIM_DATA Then Marshal.FreeHGlobal(lParam)
             End Sub))
     End Sub
 
-    Private Sub ReturnBuffer(ByVal h As UInteger, ByVal dev As WaveIn, ByVal hdr As WAVEHDR, ByVal recorded As UInteger)
+    Private Sub ReturnBuffer(ByVal h As IntPtr, ByVal dev As WaveIn, ByVal hdr As WAVEHDR, ByVal recorded As UInteger)
         hdr.dwBytesRecorded = recorded
         hdr.dwFlags = WHDR_PREPARED Or WHDR_DONE
         Dim p As IntPtr = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(WAVEHDR)))
         Marshal.StructureToPtr(hdr, p, False)
-        Post(dev.Window, MM_WIM_DATA, New IntPtr(h), p)
+        Post(dev.Window, MM_WIM_DATA, h, p)
     End Sub
 
-    Friend Function waveInOpen(ByRef lphWaveIn As UInteger, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As UInteger,
-                               ByVal dwInstance As UInteger, ByVal dwFlags As UInteger) As UInteger
+    Friend Function waveInOpen(ByRef lphWaveIn As IntPtr, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As IntPtr,
+                               ByVal dwInstance As IntPtr, ByVal dwFlags As UInteger) As UInteger
         SyncLock Devices
             LastHandle += 1UI
-            lphWaveIn = LastHandle
-            Devices.Add(lphWaveIn, New WaveIn With {.Window = If(dwFlags = CALLBACK_WINDOW, dwCallback, 0UI), .Format = lpFormat})
+            lphWaveIn = New IntPtr(LastHandle)
+            Devices.Add(lphWaveIn, New WaveIn With {.Window = If(dwFlags = CALLBACK_WINDOW, dwCallback, IntPtr.Zero), .Format = lpFormat})
         End SyncLock
-        If dwFlags = CALLBACK_WINDOW Then Post(dwCallback, MM_WIM_OPEN, New IntPtr(lphWaveIn), IntPtr.Zero)
+        If dwFlags = CALLBACK_WINDOW Then Post(dwCallback, MM_WIM_OPEN, lphWaveIn, IntPtr.Zero)
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveInPrepareHeader(ByVal hWaveIn As UInteger, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Function waveInPrepareHeader(ByVal hWaveIn As IntPtr, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
         lpWaveInHdr.dwFlags = WHDR_PREPARED
         Return MMSYSERR_NOERROR
     End Function
@@ -109,7 +109,7 @@ Friend Module WaveAPI
     ''' Queues a copy of the header. The caller's header is not marked in-queue, since a stand-in
     ''' cannot change it after the call returns; the copy handed back in MM_WIM_DATA is marked done.
     ''' </summary>
-    Friend Function waveInAddBuffer(ByVal hWaveIn As UInteger, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Function waveInAddBuffer(ByVal hWaveIn As IntPtr, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
         SyncLock Devices
             If Not Devices.ContainsKey(hWaveIn) Then Return MMSYSERR_INVALHANDLE
             Devices(hWaveIn).Queue.Enqueue(lpWaveInHdr)
@@ -118,7 +118,7 @@ Friend Module WaveAPI
     End Function
 
     ''' <summary>Fills the queued buffers in real time, one buffer's length of sound at a time.</summary>
-    Friend Function waveInStart(ByVal hWaveIn As UInteger) As UInteger
+    Friend Function waveInStart(ByVal hWaveIn As IntPtr) As UInteger
         Dim dev As WaveIn
         SyncLock Devices
             If Not Devices.ContainsKey(hWaveIn) Then Return MMSYSERR_INVALHANDLE
@@ -153,7 +153,7 @@ Friend Module WaveAPI
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveInStop(ByVal hWaveIn As UInteger) As UInteger
+    Friend Function waveInStop(ByVal hWaveIn As IntPtr) As UInteger
         SyncLock Devices
             If Not Devices.ContainsKey(hWaveIn) Then Return MMSYSERR_INVALHANDLE
             Devices(hWaveIn).Started = False
@@ -162,7 +162,7 @@ Friend Module WaveAPI
     End Function
 
     ''' <summary>Stops and hands every queued buffer back as done, with nothing recorded.</summary>
-    Friend Function waveInReset(ByVal hWaveIn As UInteger) As UInteger
+    Friend Function waveInReset(ByVal hWaveIn As IntPtr) As UInteger
         SyncLock Devices
             If Not Devices.ContainsKey(hWaveIn) Then Return MMSYSERR_INVALHANDLE
             Dim dev As WaveIn = Devices(hWaveIn)
@@ -174,12 +174,12 @@ Friend Module WaveAPI
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveInUnprepareHeader(ByVal hWaveIn As UInteger, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Function waveInUnprepareHeader(ByVal hWaveIn As IntPtr, ByRef lpWaveInHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
         lpWaveInHdr.dwFlags = 0UI
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveInClose(ByVal hWaveIn As UInteger) As UInteger
+    Friend Function waveInClose(ByVal hWaveIn As IntPtr) As UInteger
         Dim dev As WaveIn
         SyncLock Devices
             If Not Devices.ContainsKey(hWaveIn) Then Return MMSYSERR_INVALHANDLE
@@ -187,7 +187,7 @@ Friend Module WaveAPI
             dev.Closed = True
             Devices.Remove(hWaveIn)
         End SyncLock
-        If dev.Window <> 0 Then Post(dev.Window, MM_WIM_CLOSE, New IntPtr(hWaveIn), IntPtr.Zero)
+        If dev.Window <> IntPtr.Zero Then Post(dev.Window, MM_WIM_CLOSE, hWaveIn, IntPtr.Zero)
         Return MMSYSERR_NOERROR
     End Function
 
@@ -206,37 +206,37 @@ Friend Module WaveAPI
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveOutOpen(ByRef lphWaveOut As UInteger, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As UInteger,
-                                ByVal dwInstance As UInteger, ByVal dwFlags As UInteger) As UInteger
+    Friend Function waveOutOpen(ByRef lphWaveOut As IntPtr, ByVal uDeviceID As Integer, ByRef lpFormat As Multimedia.WaveFormat, ByVal dwCallback As IntPtr,
+                                ByVal dwInstance As IntPtr, ByVal dwFlags As UInteger) As UInteger
         SyncLock Devices
             LastHandle += 1UI
-            lphWaveOut = LastHandle
+            lphWaveOut = New IntPtr(LastHandle)
         End SyncLock
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveOutPrepareHeader(ByVal hWaveOut As UInteger, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Function waveOutPrepareHeader(ByVal hWaveOut As IntPtr, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
         lpWaveOutHdr.dwFlags = WHDR_PREPARED
         Return MMSYSERR_NOERROR
     End Function
 
     ''' <summary>Plays the buffer at once: its bytes are counted and the header is done.</summary>
-    Friend Function waveOutWrite(ByVal hWaveOut As UInteger, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Function waveOutWrite(ByVal hWaveOut As IntPtr, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
         Interlocked.Add(PlayedBytes, lpWaveOutHdr.dwBufferLength)
         lpWaveOutHdr.dwFlags = WHDR_PREPARED Or WHDR_DONE
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveOutReset(ByVal hWaveOut As UInteger) As UInteger
+    Friend Function waveOutReset(ByVal hWaveOut As IntPtr) As UInteger
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveOutUnprepareHeader(ByVal hWaveOut As UInteger, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
+    Friend Function waveOutUnprepareHeader(ByVal hWaveOut As IntPtr, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As UInteger) As UInteger
         lpWaveOutHdr.dwFlags = 0UI
         Return MMSYSERR_NOERROR
     End Function
 
-    Friend Function waveOutClose(ByVal hWaveOut As UInteger) As UInteger
+    Friend Function waveOutClose(ByVal hWaveOut As IntPtr) As UInteger
         Return MMSYSERR_NOERROR
     End Function
 
@@ -251,17 +251,17 @@ Friend Module WaveAPI
     End Function
 
     ''' <summary>Posts WM_TIMER with nIDEvent to the window every uElapse milliseconds until KillTimer.</summary>
-    Friend Function SetTimer(ByVal hWnd As UInteger, ByVal nIDEvent As UInteger, ByVal uElapse As UInteger, ByVal lpTimerFunc As UInteger) As UInteger
+    Friend Function SetTimer(ByVal hWnd As IntPtr, ByVal nIDEvent As UInteger, ByVal uElapse As UInteger, ByVal lpTimerFunc As UInteger) As UInteger
         KillTimer(hWnd, nIDEvent)
         SyncLock Timers
-            Timers(hWnd & "/" & nIDEvent) = New Timer(Sub(state) Post(hWnd, WM_TIMER, New IntPtr(nIDEvent), IntPtr.Zero), Nothing, uElapse, uElapse)
+            Timers(hWnd.ToString & "/" & nIDEvent) = New Timer(Sub(state) Post(hWnd, WM_TIMER, New IntPtr(nIDEvent), IntPtr.Zero), Nothing, uElapse, uElapse)
         End SyncLock
         Return nIDEvent
     End Function
 
-    Friend Function KillTimer(ByVal hWnd As UInteger, ByVal nIDEvent As UInteger) As UInteger
+    Friend Function KillTimer(ByVal hWnd As IntPtr, ByVal nIDEvent As UInteger) As UInteger
         SyncLock Timers
-            Dim key As String = hWnd & "/" & nIDEvent
+            Dim key As String = hWnd.ToString & "/" & nIDEvent
             If Not Timers.ContainsKey(key) Then Return 0UI
             Timers(key).Dispose()
             Timers.Remove(key)
