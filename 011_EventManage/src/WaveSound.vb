@@ -65,6 +65,9 @@ Public Class WaveSound
             iWavePtr(i) = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufSize)
             oWavePtr(i) = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufSize)
         Next i
+        ' The driver keeps the addresses of queued headers, so both header arrays stay pinned.
+        GCHandle.Alloc(iWaveHeader, GCHandleType.Pinned)
+        GCHandle.Alloc(oWaveHeader, GCHandleType.Pinned)
         print(ClassName, "New", " handle:" & MeHandle.ToString)
     End Sub
 
