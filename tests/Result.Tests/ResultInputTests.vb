@@ -190,6 +190,25 @@ Public Class ResultInputTests
     End Sub
 
     <Fact>
+    Public Sub FinalLeagueOfFiveTakesItsUmpiresFromTheNextMatch()
+        Dim dir As String = ResultEvent.Create()
+        ' A league-league class: blocks A (3 go through) and B (2) feed a final league of five,
+        ' played in the order of five, with its block umpires on.
+        Dim add = Sub(f As String, s As String) File.AppendAllText(Path.Combine(dir, f), s.Replace("|", vbCrLf) & vbCrLf, Common.ste)
+        add("EventClass.cfg", "::Class|混合リーグ,XL,1,1|1,2,3,4,5,6,7,8,|::LeagueLeague|1,0,0,1|1,5,10,21,30|A,0,0,2,2|A,4,6,21,30,3|B,4,6,21,30,2|::EndClass")
+        File.WriteAllText(Path.Combine(dir, "GamePairLeague.cfg"), "XL-1,1,A/1|XL-1,1,A/2|XL-1,1,A/3|XL-1,1,B/1|XL-1,1,B/2|NoHold:|Order:|Umpire:|XL-@,@|Sort:".Replace("|", vbCrLf) & vbCrLf, Common.ste)
+        add("MatchResult.cfg", "XL,1,A/1,2,A/2,2,4,1,0|XL,2,B/1,2,B/2,2,4,1,0|XL,3,A/1,2,A/3,2,5,1,0|XL,4,A/2,2,B/1,2,5,1,0|XL,5,A/3,2,B/2,2,6,1,0|" &
+                               "XL,6,A/1,2,B/1,2,6,1,0|XL,7,A/2,2,B/2,2,7,1,0|XL,8,A/3,2,B/1,2,7,1,0|XL,9,A/1,2,B/2,2,8,1,0|XL,10,A/2,2,A/3,2,8,1,0")
+        ResultEvent.Load(dir)
+        ' Opening the main timetable sets the block umpires. Game 1 (A/1 - A/2) is umpired by the
+        ' first side of the next game, B/1 of game 2.
+        Dim tt As New ResultTimeTable("メイン", 2, ResultEvent.NewManage())
+        tt.Show()
+        tt.CloseForm()
+        Assert.Equal("XL/B/1", R.MatchResults("XL-1").strUmpire(0))
+    End Sub
+
+    <Fact>
     Public Sub HeaderAndListMenusOfTheTimetableOpen()
         ResultEvent.Create()
         Dim tt As New ResultTimeTable("メイン", 2, ResultEvent.NewManage())
