@@ -181,15 +181,10 @@ Public Class TimeTableTests
 
     <Fact>
     Public Sub RoundPlacedCancelledAndUndone()
-        Assert.True(LoadEvent())
-        Dim f As New TimeTableManage
-        f.Show()
-        Application.DoEvents()
+        ' Setting round 2 takes round 1 with it, and round 2 starts right below the last game of round 1.
+        Dim f As TimeTableManage = PlaceByHand("MS", "ListView1", 1)
         Dim ecg As EachClassGames = Panel(f, "MS")
         Dim lv As ListView = Member(ecg, "ListView1")
-        lv.Items(1).Selected = True
-        ' Setting round 2 takes round 1 with it, and round 2 starts right below the last game of round 1.
-        ecg.SetTimeTable(lv, False)
         Assert.True(lv.Items(0).Checked AndAlso lv.Items(1).Checked)
         Assert.Equal({"MS-1", "MS-2", "MS-3", "MS-4"}, Cells(f).Take(4).ToArray())
         Assert.Equal("MS-5", Cells(f)(9))
@@ -205,13 +200,7 @@ Public Class TimeTableTests
 
     <Fact>
     Public Sub BlockPlacedByHandTakesOneRowPerRound()
-        Assert.True(LoadEvent())
-        Dim f As New TimeTableManage
-        f.Show()
-        Application.DoEvents()
-        Dim lv As ListView = Member(Panel(f, "WS"), "ListView2")
-        lv.Items(0).Selected = True
-        Panel(f, "WS").SetTimeTable(lv, False)
+        Dim f As TimeTableManage = PlaceByHand("WS", "ListView2", 0)
         Dim cl As List(Of String) = Cells(f)
         Dim games = Matches.MatchResultInClass("WS", 0, False).Where(Function(m) m.Key.StartsWith("WS-A-")).ToList()
         Assert.Equal(6, games.Count)
@@ -220,6 +209,18 @@ Public Class TimeTableTests
         Assert.Equal(0, CType(Member(f, "dgvMain"), ListDataGridView).GetCellList(-1)(0).Value)
         Leave(f)
     End Sub
+
+    ''' <summary>The timetable with the item-th entry of a class's list (a round, or a league block) placed by hand.</summary>
+    Private Shared Function PlaceByHand(cls As String, list As String, item As Integer) As TimeTableManage
+        Assert.True(LoadEvent())
+        Dim f As New TimeTableManage
+        f.Show()
+        Application.DoEvents()
+        Dim lv As ListView = Member(Panel(f, cls), list)
+        lv.Items(item).Selected = True
+        Panel(f, cls).SetTimeTable(lv, False)
+        Return f
+    End Function
 
     ''' <summary>The batch setting of the given classes on the main arena with the dialog's other defaults.</summary>
     Private Shared Function Batch(kinds As String()) As TimeTableManage
@@ -263,13 +264,7 @@ Public Class TimeTableTests
 
     <Fact>
     Public Sub SavedTimetableIsReadBackAndRestoresThePlacedRounds()
-        Assert.True(LoadEvent())
-        Dim f As New TimeTableManage
-        f.Show()
-        Application.DoEvents()
-        Dim lv As ListView = Member(Panel(f, "MS"), "ListView1")
-        lv.Items(0).Selected = True
-        Panel(f, "MS").SetTimeTable(lv, False)
+        Dim f As TimeTableManage = PlaceByHand("MS", "ListView1", 0)
         f.SaveTimeTable()
         Leave(f)
         Dim back As New TimeTableCollection
